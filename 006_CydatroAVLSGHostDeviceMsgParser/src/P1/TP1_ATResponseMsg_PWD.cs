@@ -1,0 +1,61 @@
+using System;
+using System.Text;
+
+namespace Cydatro.AVLS.GHost.DeviceMsgParser.P1
+{
+    public class TP1_ATResponseMsg_PWD : TP1_ATResponseMsg
+    {
+        SP1_Command_PWD BaseData;
+
+        public TP1_ATResponseMsg_PWD(TP1_MsgInfo msginfo, byte[] data)
+        {
+            MsgInfo = msginfo;
+            Fmsg = data;
+            CommandType = ECommandType.P1_PWD;
+
+            string stringData = "";
+            switch (msginfo.ConnectionType)
+            {
+                case EMsgConnectionType.tcp:
+                case EMsgConnectionType.udp:
+                    stringData = System.Text.Encoding.ASCII.GetString(data);
+                    break;
+                case EMsgConnectionType.sms:
+                case EMsgConnectionType.console:
+                    stringData = System.Text.Encoding.Unicode.GetString(data);
+                    break;
+            }
+
+            BaseData = Parser(stringData);
+        }
+
+        public override String DataToString()
+        {
+            String str = "";
+
+            str += BaseData.DataToString();
+
+            return str;
+        }
+
+        public SP1_Command_PWD DataToStruct()
+        {
+            return BaseData;
+        }
+
+        public static SP1_Command_PWD Parser(String ATCommand)
+        {
+            if (ATCommand.Length > 1)
+                if (ATCommand[0].Equals('$'))
+                    Utility.ByteStr.TByteArray.CutString(ref ATCommand, 1);
+
+            SP1_Command_PWD ATStruct = new SP1_Command_PWD();
+            string command = GetCommandValue(ATCommand);
+            // The password is the raw value after GetCommandValue, commas included, with no
+            // splitting or checks.
+            ATStruct.Password = "";
+            ATStruct.Password = command;
+            return ATStruct;
+        }
+    }
+}
