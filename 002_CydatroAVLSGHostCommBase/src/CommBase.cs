@@ -1,6 +1,6 @@
 using System;
 using System.Xml.Serialization;
-using Cydatro.AVLS.GHost.Utility.Log;
+using Cydatro.AVLS.GHost.Utility.ExtreSource;
 using Cydatro.AVLS.GHost.Connection;
 
 namespace Cydatro.AVLS.GHost.CommBase

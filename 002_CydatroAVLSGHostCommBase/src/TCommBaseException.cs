@@ -1,6 +1,6 @@
 using System;
 using System.Collections;
-using Cydatro.AVLS.GHost.Utility.ByteStruct;
+using Cydatro.AVLS.GHost.Utility.ByteStr;
 
 namespace Cydatro.AVLS.GHost.CommBase
 {

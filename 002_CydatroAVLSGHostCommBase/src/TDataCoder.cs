@@ -2,7 +2,7 @@ using System;
 using System.IO;
 using System.Runtime.Serialization.Formatters;
 using System.Runtime.Serialization.Formatters.Binary;
-using Cydatro.AVLS.GHost.Utility.ByteStruct;
+using Cydatro.AVLS.GHost.Utility.ByteStr;
 
 namespace Cydatro.AVLS.GHost.CommBase
 {

@@ -4,8 +4,6 @@ using Cydatro.AVLS.GHost.Connection;
 using Cydatro.AVLS.GHost.CommBase.AVL;
 namespace Cydatro.AVLS.GHost.CommBase
 {
-    public enum ELineCondition { OffLine, Connecting, OnLine }
-
     /// <summary>
     /// Client side of the transfer. The reconnect timer moves the line through OffLine, Connecting
     /// and OnLine.

@@ -82,7 +82,7 @@ namespace Cydatro.AVLS.GHost.CommBase
                     if (I < data.Length)
                         Result[I + 3] = data[I];
                     else
-                        Result[I + 3] = (Byte)ECtrl.SUB;
+                        Result[I + 3] = (Byte)ECtrl.CTRLZ;
                 }
 
                 // The checksum covers only the caller's data bytes, not the SUB padding.

@@ -2,7 +2,7 @@ using System;
 using System.IO;
 using System.Xml.Serialization;
 using Cydatro.AVLS.GHost.Connection;
-using Cydatro.AVLS.GHost.Utility.Log;
+using Cydatro.AVLS.GHost.Utility.ExtreSource;
 
 namespace Cydatro.AVLS.GHost.CommBase.AVL
 {

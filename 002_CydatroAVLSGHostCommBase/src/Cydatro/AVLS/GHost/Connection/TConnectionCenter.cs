@@ -1,6 +1,6 @@
 using System;
 using System.Collections.Generic;
-using Cydatro.AVLS.GHost.Utility.Log;
+using Cydatro.AVLS.GHost.Utility.ExtreSource;
 using Cydatro.AVLS.GHost.Connection;
 using System.Timers;
 
