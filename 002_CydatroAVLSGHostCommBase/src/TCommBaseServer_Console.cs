@@ -15,6 +15,7 @@ namespace Cydatro.AVLS.GHost.CommBase
 		protected THostSetting_Console FHostSetting = null;
 		private SerialPort port = new SerialPort();
 		private string ReceiveBuffer = "";
+		private System.Threading.Thread MonoPoll = null;
 
 		public TCommBaseServer_Console()
 		{
@@ -27,7 +28,7 @@ namespace Cydatro.AVLS.GHost.CommBase
 				port.Close();
 			}
 
-		    port.PortName = "COM" + FHostSetting.ComPort.ToString();
+		    port.PortName = FHostSetting.PortName;
 			port.BaudRate = FHostSetting.BaudRate;
 			port.Parity = FHostSetting.Parity;
 			port.DataBits = FHostSetting.DataBits;
@@ -41,6 +42,8 @@ namespace Cydatro.AVLS.GHost.CommBase
 				if (port.IsOpen) ClosePort();
 				port.Open();
 				port.DataReceived += Port_ReceivedData;
+				//Mono不會觸發DataReceived：改由執行緒輪詢BytesToRead，呼叫同一處理函式
+				if (Type.GetType("Mono.Runtime") != null) (MonoPoll = new System.Threading.Thread(PollPort) { IsBackground = true }).Start();
 				FCommStatus = ECommStatus.Open;
 				return true;
 			}
@@ -90,6 +93,12 @@ namespace Cydatro.AVLS.GHost.CommBase
 			if(HostSetting.ConnectionType == EConnectionType.console){
 				FHostSetting = (THostSetting_Console)HostSetting;
 			}
+		}
+		
+		private void PollPort()
+		{
+			while (port.IsOpen && MonoPoll == System.Threading.Thread.CurrentThread)
+				try { if (port.BytesToRead > 0) Port_ReceivedData(port, null); else System.Threading.Thread.Sleep(20); } catch { System.Threading.Thread.Sleep(20); }
 		}
 		
 		private void Port_ReceivedData(object sender, SerialDataReceivedEventArgs e)

@@ -136,6 +136,7 @@ namespace Cydatro.AVLS.GHost.CommBase
 	public class THostSetting_Console : THostSetting
 	{
 		private int FComPort = 0;
+		private string FPortName = null;
 		private int FBaudRate = 0;
 		private Parity FParity = Parity.None;
 		private int FDataBits = 8;
@@ -170,6 +171,18 @@ namespace Cydatro.AVLS.GHost.CommBase
 			set{
 				FComPort = value;
 			}			
+		}
+		
+		/// <summary>
+		/// 開啟的通訊埠名稱：未設定時為"COM"+ComPort；Mono下可設為SerialPort.GetPortNames()列出的裝置路徑(如/dev/ttyUSB9)
+		/// </summary>
+		public string PortName {
+			get {
+				return FPortName ?? "COM" + FComPort.ToString();
+			}
+			set {
+				FPortName = value;
+			}
 		}
 		
 		public Parity Parity {
