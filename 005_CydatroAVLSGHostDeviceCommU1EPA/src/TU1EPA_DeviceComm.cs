@@ -58,18 +58,18 @@ namespace Cydatro.AVLS.GHost.DeviceComm.U1EPA
 
             switch (CommType)
             {
-                case EConnectionType.Net_TCP:
+                case EConnectionType.tcp:
                       FCommBase = new TCommBaseServer_TCP_AVL();
                     break;
-                case EConnectionType.Net_UDP:
+                case EConnectionType.udp:
                     FCommBase = new TCommBaseServer_UDP_AVL();
                     break;
 
-                case EConnectionType.SMS_AT:
+                case EConnectionType.sms:
                     FCommBase = new TCommBaseServer_SMS_AVL();
                     break;
 
-                case EConnectionType.Console:
+                case EConnectionType.console:
                     FCommBase = new TCommBaseServer_Console_AVL();
                     break;
             }
@@ -110,7 +110,7 @@ namespace Cydatro.AVLS.GHost.DeviceComm.U1EPA
                 if (FDeviceCommLog.Enable)
                 {
                     //記錄封包原始資料
-                    TLogRecordInfo info = new TLogRecordInfo(ECommServerLogType.DEVICE, ECommServerLogLevel.Debug);
+                    TLogRecordInfo info = new TLogRecordInfo(ECommServerLogType.DeviceCommLog, ECommServerLogLevel.ProcessMsg, 0);
                     StringBuilder sb = new StringBuilder(300);
                     sb.Append("DEV |AVL_INPUT |");
                     sb.Append(nodeString);                   
@@ -139,7 +139,7 @@ namespace Cydatro.AVLS.GHost.DeviceComm.U1EPA
                     {
                         if (FDeviceCommLog.Enable)
                         {
-                            TLogRecordInfo info = new TLogRecordInfo(ECommServerLogType.DEVICE, ECommServerLogLevel.Error);
+                            TLogRecordInfo info = new TLogRecordInfo(ECommServerLogType.DeviceCommLog, ECommServerLogLevel.ErrorMsg, 0);
                             FDeviceCommLog.AddLog("DEV |ERROR |" + nodeString + " " + ex.ToString() + " |" + TByteArray.ConverBytesToHex(SourceData), info);
                         }
                     }
@@ -159,15 +159,15 @@ namespace Cydatro.AVLS.GHost.DeviceComm.U1EPA
                     {
                         Monitor.Enter(tLockObj = FConnectionCenter, ref IsLock);
 
-                        switch ((AnalysisMsg.MsgInfo as TU1EPA_MsgInfo).Header.GetMsgType().MsgType)
+                        switch (((TU1EPA_MsgType)(AnalysisMsg.MsgInfo as TU1EPA_MsgInfo).Header.GetMsgType()).MsgType)
                         {
                             #region U1EPA_MsgType.JOIN
-                            case EMsgType.JOIN:
+                            case EMsgType.U1EPA_ResponseMsg:
 
                                 switch (Connection.ConnectType)
                                 {
-                                    case EConnectionType.Net_TCP:
-                                    case EConnectionType.Net_UDP:
+                                    case EConnectionType.tcp:
+                                    case EConnectionType.udp:
                                         TConnectionSearchKey SearchKey = new TConnectionSearchKey_IPAddress(IpAddres, Port);
                                         TConnection_NetWork connection = FConnectionCenter.GetConnection(SearchKey) as TConnection_NetWork;
 
@@ -181,12 +181,12 @@ namespace Cydatro.AVLS.GHost.DeviceComm.U1EPA
                                         }
                                         break;
 
-                                    case EConnectionType.SMS_AT:
+                                    case EConnectionType.sms:
                                         //沒有TransactionID
                                         node = new TDeviceNode_SMS(new TObjectUnit((AnalysisMsg.MsgInfo as TU1EPA_MsgInfo).Header.Tag), null, PhoneNumber, EDeviceType.U1EPA);
                                         break;
 
-                                    case EConnectionType.Console:
+                                    case EConnectionType.console:
                                         //沒有TransactionID
                                         node = new TDeviceNode_Console(new TObjectUnit((AnalysisMsg.MsgInfo as TU1EPA_MsgInfo).Header.Tag), null, Port, EDeviceType.U1EPA);
                                         break;
@@ -196,11 +196,11 @@ namespace Cydatro.AVLS.GHost.DeviceComm.U1EPA
                             #endregion U1EPA_MsgType.JOIN
 
                             #region U1EPA_MsgType.AM 
-                            case EMsgType.AM:
+                            case EMsgType.U1EPA_PositionMsg:
                                 switch (Connection.ConnectType)
                                 {
-                                    case EConnectionType.Net_TCP:
-                                    case EConnectionType.Net_UDP:
+                                    case EConnectionType.tcp:
+                                    case EConnectionType.udp:
                                         //Update connection Transaction ID =====================================
                                         TConnection_NetWork newConnection = new TConnection_NetWork(new TObjectUnit((AnalysisMsg.MsgInfo as TU1EPA_MsgInfo).Header.Tag),
                                                                                     new TObjectUnit((AnalysisMsg as TU1EPA_PositionMsg).ModemID.ToString()),
@@ -245,7 +245,7 @@ namespace Cydatro.AVLS.GHost.DeviceComm.U1EPA
                                         ((TDeviceNode_GPRS)(node)).Port = Port;
                                         ((TDeviceNode_GPRS)(node)).IP = IpAddres;
                                         break;
-                                    case EConnectionType.SMS_AT:
+                                    case EConnectionType.sms:
                                         //沒有TransactionID
                                         MessageID = new TObjectUnit((AnalysisMsg.MsgInfo as TU1EPA_MsgInfo).Header.Tag);
                                         UnitID = new TObjectUnit((AnalysisMsg as TU1EPA_PositionMsg).ModemID.ToString());
@@ -253,7 +253,7 @@ namespace Cydatro.AVLS.GHost.DeviceComm.U1EPA
                                         node = new TDeviceNode_SMS(MessageID, UnitID, PhoneNumber, EDeviceType.U1EPA);
                                         break;
 
-                                    case EConnectionType.Console:
+                                    case EConnectionType.console:
                                         //沒有TransactionID
                                         MessageID = new TObjectUnit((AnalysisMsg.MsgInfo as TU1EPA_MsgInfo).Header.Tag);
                                         UnitID = new TObjectUnit((AnalysisMsg as TU1EPA_PositionMsg).ModemID.ToString());
@@ -266,17 +266,17 @@ namespace Cydatro.AVLS.GHost.DeviceComm.U1EPA
                             #endregion U1EPA_MsgType.AM
 
                             #region U1EPA_MsgType.SYNCH
-                            case EMsgType.SYNCH:
+                            case EMsgType.U1EPA_Acknowledgement:
                                 
                                 if (FAutoAck == true)
                                 {
                                     switch (Connection.ConnectType)
                                     {
-                                        case EConnectionType.Net_TCP:                               
+                                        case EConnectionType.tcp:                               
                                             FCommBase.CommandSend(AnalysisMsg.MsgInfo.msg, ((TConnectionInfo_TCP)(((TConnection_NetWork)Connection).ConnectionInfo)).WorkSocket);                                           
                                             break;
 
-                                        case EConnectionType.Net_UDP:
+                                        case EConnectionType.udp:
                                             FCommBase.CommandSend(AnalysisMsg.MsgInfo.msg, ((TConnectionInfo_UDP)(((TConnection_NetWork)Connection).ConnectionInfo)).ReceivePoint);                                         
                                             break;
                                     }
@@ -284,8 +284,8 @@ namespace Cydatro.AVLS.GHost.DeviceComm.U1EPA
 
                                 switch (Connection.ConnectType)
                                 {
-                                    case EConnectionType.Net_TCP:
-                                    case EConnectionType.Net_UDP:
+                                    case EConnectionType.tcp:
+                                    case EConnectionType.udp:
                                         //Update connection Transaction ID =====================================
                                         TConnection_NetWork newConnection = new TConnection_NetWork(new TObjectUnit("0"),
                                                                                     new TObjectUnit((AnalysisMsg as TU1EPA_Synch).UnitID.ToString()),
@@ -349,7 +349,7 @@ namespace Cydatro.AVLS.GHost.DeviceComm.U1EPA
                         if (FDeviceCommLog.Enable)
                         {
                             //記錄封包原始資料
-                            TLogRecordInfo info = new TLogRecordInfo(ECommServerLogType.DEVICE, ECommServerLogLevel.Debug);
+                            TLogRecordInfo info = new TLogRecordInfo(ECommServerLogType.DeviceCommLog, ECommServerLogLevel.ProcessMsg, 0);
                             StringBuilder sb = new StringBuilder(300);
                             sb.Append("DEV |AVL_OUTPUT |");
                             sb.Append(nodeString);
@@ -374,7 +374,7 @@ namespace Cydatro.AVLS.GHost.DeviceComm.U1EPA
                 {
                     if (FDeviceCommLog.Enable)
                     {
-                        TLogRecordInfo info = new TLogRecordInfo(ECommServerLogType.DEVICE, ECommServerLogLevel.Error);
+                        TLogRecordInfo info = new TLogRecordInfo(ECommServerLogType.DeviceCommLog, ECommServerLogLevel.ErrorMsg, 0);
                         FDeviceCommLog.AddLog("DEV |ERROR |" + ex.ToString(), info);
                     }
                 }
@@ -402,13 +402,13 @@ namespace Cydatro.AVLS.GHost.DeviceComm.U1EPA
                 {
                     switch(node.NodeType)
                     {
-                        case ENodeType.GPRS:
+                        case ENodeType.gprs:
                             nodeString += "ModemID |" + ((TDeviceNode_GPRS)node).UnitID.ToString() + " |";
                             break;
-                        case ENodeType.SMS:
+                        case ENodeType.sms:
                             nodeString += "PhoneNumber |" + ((TDeviceNode_SMS)node).PhoneNumber + " |";
                             break;
-                        case ENodeType.Console:
+                        case ENodeType.console:
                             nodeString += "Concole |" + ((TDeviceNode_Console)node).Port.ToString() + " |";
                             break;                               
                     }
@@ -426,7 +426,7 @@ namespace Cydatro.AVLS.GHost.DeviceComm.U1EPA
                 {
                     if (FDeviceCommLog.Enable)
                     {
-                        TLogRecordInfo info = new TLogRecordInfo(ECommServerLogType.DEVICE, ECommServerLogLevel.Debug);
+                        TLogRecordInfo info = new TLogRecordInfo(ECommServerLogType.DeviceCommLog, ECommServerLogLevel.ProcessMsg, 0);
                         FDeviceCommLog.AddLog("DEV |ERROR |Node is null |" + msg.DataToString(), info);
                     }
                 }
@@ -439,7 +439,7 @@ namespace Cydatro.AVLS.GHost.DeviceComm.U1EPA
                 if (FDeviceCommLog.Enable)
                 {
                     string strToLog = "DEV |SER_INPUT |" + nodeString + msg.DataToString();
-                    TLogRecordInfo info = new TLogRecordInfo(ECommServerLogType.DEVICE, ECommServerLogLevel.Debug);
+                    TLogRecordInfo info = new TLogRecordInfo(ECommServerLogType.DeviceCommLog, ECommServerLogLevel.ProcessMsg, 0);
                     FDeviceCommLog.AddLog(strToLog, info);
                 }
             }
@@ -447,8 +447,8 @@ namespace Cydatro.AVLS.GHost.DeviceComm.U1EPA
             switch (FCommBase.ConnectionType)
             {
                 #region Net_TCP
-                case EConnectionType.Net_TCP:
-                case EConnectionType.Net_UDP:
+                case EConnectionType.tcp:
+                case EConnectionType.udp:
                     
                     SearchKey = new TConnectionSearchKey_UnitID(((TDeviceNode_GPRS)node).UnitID);
                     TConnection_NetWork connection = FConnectionCenter.GetConnection(SearchKey) as TConnection_NetWork;
@@ -459,8 +459,8 @@ namespace Cydatro.AVLS.GHost.DeviceComm.U1EPA
                         switch (connectType)
                         {
                             #region Net_TCP
-                            case EConnectionType.Net_TCP:
-                            case EConnectionType.Net_UDP:
+                            case EConnectionType.tcp:
+                            case EConnectionType.udp:
                                 {
                                     uTransactionID = 0;
                                     if (((TDeviceNode_GPRS)node).TransactionID.GetTypeCode() == TypeCode.UInt16)
@@ -473,18 +473,18 @@ namespace Cydatro.AVLS.GHost.DeviceComm.U1EPA
                                     connectType = connection.ConnectType;
                                     switch (connectType)
                                     {
-                                        case EConnectionType.Net_TCP:
+                                        case EConnectionType.tcp:
                                             nodeString += "IP |" + ((TConnectionInfo_TCP)((TConnection_NetWork)connection).ConnectionInfo).GetIpAddress().ToString() + " |Port |" +
                                                            ((TConnectionInfo_TCP)((TConnection_NetWork)connection).ConnectionInfo).GetPort().ToString() + " |";
 
-                                            DataToSend = ((TU1EPA_ATRequestMsg)msg).Get_RequestMsg(EMsgConnectionType.Net_TCP, FMsgParser.DefaultEncoding);
+                                            DataToSend = ((TU1EPA_ATRequestMsg)msg).Get_RequestMsg(EMsgConnectionType.tcp, FMsgParser.DefaultEncoding);
                                             IsSend = FCommBase.CommandSend(DataToSend, ((TConnectionInfo_TCP)((TConnection_NetWork)connection).ConnectionInfo).WorkSocket);
                                             break;
-                                        case EConnectionType.Net_UDP:
+                                        case EConnectionType.udp:
                                             nodeString += "IP |" + ((TConnectionInfo_UDP)((TConnection_NetWork)connection).ConnectionInfo).GetIpAddress().ToString() + " |Port |" +
                                                           ((TConnectionInfo_UDP)((TConnection_NetWork)connection).ConnectionInfo).GetPort().ToString() + " |";
 
-                                            DataToSend = ((TU1EPA_ATRequestMsg)msg).Get_RequestMsg(EMsgConnectionType.Net_UDP, FMsgParser.DefaultEncoding);
+                                            DataToSend = ((TU1EPA_ATRequestMsg)msg).Get_RequestMsg(EMsgConnectionType.udp, FMsgParser.DefaultEncoding);
                                             IsSend = FCommBase.CommandSend(DataToSend, ((TConnectionInfo_UDP)((TConnection_NetWork)connection).ConnectionInfo).ReceivePoint);
                                             break;
                                     }
@@ -504,7 +504,7 @@ namespace Cydatro.AVLS.GHost.DeviceComm.U1EPA
                         {
                             if (FDeviceCommLog.Enable)
                             {
-                                TLogRecordInfo info = new TLogRecordInfo(ECommServerLogType.DEVICE, ECommServerLogLevel.Debug);
+                                TLogRecordInfo info = new TLogRecordInfo(ECommServerLogType.DeviceCommLog, ECommServerLogLevel.ProcessMsg, 0);
                                 FDeviceCommLog.AddLog("DEV |ERROR |Connection not found |" + msg.DataToString(), info);
                             }
                         }
@@ -515,14 +515,14 @@ namespace Cydatro.AVLS.GHost.DeviceComm.U1EPA
                 #endregion
 
                 #region SMS_AT
-                case EConnectionType.SMS_AT:
+                case EConnectionType.sms:
 
-                    DataToSend = ((TU1EPA_ATRequestMsg)msg).Get_RequestMsg(EMsgConnectionType.SMS_AT, FMsgParser.DefaultEncoding);
+                    DataToSend = ((TU1EPA_ATRequestMsg)msg).Get_RequestMsg(EMsgConnectionType.sms, FMsgParser.DefaultEncoding);
                     
                     return FCommBase.CommandSend(DataToSend, ((TDeviceNode_SMS)node).PhoneNumber);
 
-                case EConnectionType.Console:
-                    DataToSend = ((TU1EPA_ATRequestMsg)msg).Get_RequestMsg(EMsgConnectionType.Console, FMsgParser.DefaultEncoding);
+                case EConnectionType.console:
+                    DataToSend = ((TU1EPA_ATRequestMsg)msg).Get_RequestMsg(EMsgConnectionType.console, FMsgParser.DefaultEncoding);
                     return FCommBase.CommandSend(DataToSend, ((TDeviceNode_Console)node).Port);
                 #endregion
             }
@@ -535,7 +535,7 @@ namespace Cydatro.AVLS.GHost.DeviceComm.U1EPA
                     if (FDeviceCommLog.Enable)
                     {
                         string strToLog = "DEV |SER_OUTPUT |" + nodeString + TByteArray.ConverBytesToHex(DataToSend) + " |Send=" + IsSend.ToString();
-                        TLogRecordInfo info = new TLogRecordInfo(ECommServerLogType.DEVICE, ECommServerLogLevel.Debug);
+                        TLogRecordInfo info = new TLogRecordInfo(ECommServerLogType.DeviceCommLog, ECommServerLogLevel.ProcessMsg, 0);
                         FDeviceCommLog.AddLog(strToLog, info);
                     }
                 }
@@ -557,7 +557,7 @@ namespace Cydatro.AVLS.GHost.DeviceComm.U1EPA
         {
             bool bRet;
 
-            if (FDeviceCommState == EDeviceCommState.OPEN)
+            if (FDeviceCommState == EDeviceCommState.Open)
                 Stop();
 
             if (FCommBase != null)
@@ -565,13 +565,13 @@ namespace Cydatro.AVLS.GHost.DeviceComm.U1EPA
                 bRet = FCommBase.OpenPort();
                 if (bRet)
                 {
-                    FDeviceCommState = EDeviceCommState.OPEN;
+                    FDeviceCommState = EDeviceCommState.Open;
                     FConnectionType = FCommBase.ConnectionType;
                     return true;
                 }
                 else
                 {
-                    FDeviceCommState = EDeviceCommState.CLOSE;
+                    FDeviceCommState = EDeviceCommState.Close;
                     return false;
                 }
             }
@@ -583,14 +583,14 @@ namespace Cydatro.AVLS.GHost.DeviceComm.U1EPA
         /// </summary>
         public override void Stop()
         {
-            if (FDeviceCommState == EDeviceCommState.OPEN)
+            if (FDeviceCommState == EDeviceCommState.Open)
             {
                 if (FCommBase != null)
                 {
                     FCommBase.ClosePort();
                     FConnectionCenter.Clear();
 
-                    FDeviceCommState = EDeviceCommState.CLOSE;
+                    FDeviceCommState = EDeviceCommState.Close;
                 }
             }
 

@@ -89,18 +89,14 @@ namespace Cydatro.AVLS.GHost.DeviceComm
         {
             switch (ConnectionType)
             {
-                case EConnectionType.Console:
-                    return EMsgConnectionType.Console;
-                case EConnectionType.GPRS:
-                    return EMsgConnectionType.GPRS;
-                case EConnectionType.RS232:
-                    return EMsgConnectionType.RS232;
-                case EConnectionType.SMS:
-                    return EMsgConnectionType.SMS;
-                case EConnectionType.TCP:
-                    return EMsgConnectionType.TCP;
-                case EConnectionType.UDP:
-                    return EMsgConnectionType.UDP;
+                case EConnectionType.console:
+                    return EMsgConnectionType.console;
+                case EConnectionType.sms:
+                    return EMsgConnectionType.sms;
+                case EConnectionType.tcp:
+                    return EMsgConnectionType.tcp;
+                case EConnectionType.udp:
+                    return EMsgConnectionType.udp;
                 default:
                     return EMsgConnectionType.none;
             }
@@ -191,7 +187,7 @@ namespace Cydatro.AVLS.GHost.DeviceComm
             {
                 if (conn != null)
                 {
-                    if (conn.ConnectType == EConnectionType.UDP || conn.ConnectType == EConnectionType.TCP)
+                    if (conn.ConnectType == EConnectionType.udp || conn.ConnectType == EConnectionType.tcp)
                     {
                         RemoveConnection((conn as TConnection_NetWork).UnitID);
 
@@ -220,7 +216,7 @@ namespace Cydatro.AVLS.GHost.DeviceComm
         {
             if (NewConnection != null)
             {
-                if (conn.ConnectType == EConnectionType.UDP || conn.ConnectType == EConnectionType.TCP)
+                if (conn.ConnectType == EConnectionType.udp || conn.ConnectType == EConnectionType.tcp)
                 {
                     NewConnection((conn as TConnection_NetWork).UnitID);
                 }
@@ -266,6 +262,31 @@ namespace Cydatro.AVLS.GHost.DeviceComm
             ReceiveMsgHandler(((SSendOutData)aobject).msg, ((SSendOutData)aobject).node);
         }
 
+        /// <summary>
+        /// Gives a connection's address as log text: IP and port of a network connection, the
+        /// phone number of an SMS one, the port of a console one.
+        /// </summary>
+        protected string GetConnectionInfoString(TConnection Connection, out IPAddress IP, out int Port, out string PhoneNumber)
+        {
+            IP = null;
+            Port = 0;
+            PhoneNumber = "";
+            if (Connection == null || Connection.ConnectionInfo == null)
+                return "";
+            IP = Connection.ConnectionInfo.GetIpAddress();
+            Port = Connection.ConnectionInfo.GetPort();
+            switch (Connection.ConnectType)
+            {
+                case EConnectionType.sms:
+                    PhoneNumber = ((TConnectionInfo_SMS)Connection.ConnectionInfo).PhoneNumber;
+                    return "PhoneNumber |" + PhoneNumber;
+                case EConnectionType.console:
+                    return "Console |" + Port.ToString();
+                default:
+                    return "IP |" + IP.ToString() + " |Port |" + Port.ToString();
+            }
+        }
+
         public EDeviceCommState DeviceCommState { get { return FDeviceCommState; } }
 
         public EConnectionType ConnectionType { get { return FConnectionType; } }
@@ -296,7 +317,7 @@ namespace Cydatro.AVLS.GHost.DeviceComm
             TConnection conn = FConnectionCenter.GetConnection(key);
             if (conn != null)
             {
-                if (conn.ConnectType == EConnectionType.UDP || conn.ConnectType == EConnectionType.TCP)
+                if (conn.ConnectType == EConnectionType.udp || conn.ConnectType == EConnectionType.tcp)
                     this.FConnectionCenter.DelConnection(conn);
             }
         }        
@@ -310,7 +331,7 @@ namespace Cydatro.AVLS.GHost.DeviceComm
         {
             if (FDeviceCommLog == null)
                 return;
-            if (Connection != null && (Connection.ConnectType == EConnectionType.UDP || Connection.ConnectType == EConnectionType.TCP))
+            if (Connection != null && (Connection.ConnectType == EConnectionType.udp || Connection.ConnectType == EConnectionType.tcp))
             {
                 TConnectionInfo ConnInfo = ((TConnection_NetWork)Connection).ConnectionInfo;
                 IPAddress uIPaddress = ConnInfo.GetIpAddress();
@@ -330,7 +351,7 @@ namespace Cydatro.AVLS.GHost.DeviceComm
                         // unlike this listening-server path.
                         if (FDeviceCommLog.Enable)
                         {
-                            TLogRecordInfo LogInfo1 = new TLogRecordInfo(ECommServerLogType.DeviceComm, ECommServerLogLevel.Error, 0);
+                            TLogRecordInfo LogInfo1 = new TLogRecordInfo(ECommServerLogType.DeviceCommLog, ECommServerLogLevel.ErrorMsg, 0);
                             FDeviceCommLog.AddLog("DEV |ERROR |CommBase Error |" + ex.Message + " |" + Exmsg + " |", LogInfo1);
                         }
                     }
@@ -343,7 +364,7 @@ namespace Cydatro.AVLS.GHost.DeviceComm
                     if (ErrConn != null)
                     {
                         Message += "ModemID |" + ((TConnection_NetWork)ErrConn).UnitID.Base.ToString();
-                        TLogRecordInfo LogInfo2 = new TLogRecordInfo(ECommServerLogType.DeviceComm, ECommServerLogLevel.Error, 0);
+                        TLogRecordInfo LogInfo2 = new TLogRecordInfo(ECommServerLogType.DeviceCommLog, ECommServerLogLevel.ErrorMsg, 0);
                         FDeviceCommLog.AddLog("DEV |ERROR |CommBase Error |" + Message + " |" + ex.Message + " |" + Exmsg + " |", LogInfo2);
                         FConnectionCenter.DelConnection(ErrConn);
                     }                                        
@@ -351,7 +372,7 @@ namespace Cydatro.AVLS.GHost.DeviceComm
             }
             else
             {
-                TLogRecordInfo LogInfo3 = new TLogRecordInfo(ECommServerLogType.DeviceComm, ECommServerLogLevel.Error, 0);
+                TLogRecordInfo LogInfo3 = new TLogRecordInfo(ECommServerLogType.DeviceCommLog, ECommServerLogLevel.ErrorMsg, 0);
                 FDeviceCommLog.AddLog("DEV |ERROR |CommBase Error |" + ex.Message + " |", LogInfo3);
             }
         }

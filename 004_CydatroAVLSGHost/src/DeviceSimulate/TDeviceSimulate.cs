@@ -68,7 +68,7 @@ namespace Cydatro.AVLS.GHost.DeviceSimulate
         protected abstract void ReceiveMsg(byte[] msg, TConnection Connection);
 
         protected EDeviceCommState FDeviceCommState = EDeviceCommState.Close;
-        protected EConnectionType FConnectionType = EConnectionType.unknow;
+        protected EConnectionType FConnectionType = EConnectionType.none;
 
         public EDeviceType DeviceType
         {
