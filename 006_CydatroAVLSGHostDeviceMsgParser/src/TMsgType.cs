@@ -12,5 +12,10 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser
 		protected TMsgType()
 		{
 		}
+
+		/// <summary>
+		/// Encoding byte of a response frame header (encoding 1, type 1).
+		/// </summary>
+		public const byte Response = 1;
 	}
 }

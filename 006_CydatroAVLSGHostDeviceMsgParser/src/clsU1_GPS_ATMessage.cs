@@ -1,7 +1,6 @@
 using System;
 using System.Collections.Generic;
 using System.Text;
-using Cydatro.AVLS.GHost.DeviceMsgParser.Line;
 using Cydatro.AVLS.GHost.Utility.ByteStr;
 namespace Cydatro.AVLS.GHost.DeviceMsgParser
 {

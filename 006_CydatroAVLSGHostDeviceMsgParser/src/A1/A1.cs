@@ -138,7 +138,42 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.A1
 		none				= 0,
 		GPSMsg				= 1,
 		HeartBeatMsg		= 2,
-		CCDMsg				= 3
+		CCDMsg				= 3,
+		// Report codes that MakePositionMsg sorts by; each is the EMessageID of the same report.
+		PStandardPosition				= EMessageID.GetPosition,
+		PBreadCrumb						= EMessageID.LogPosition,
+		PDeleteMsgBlock					= EMessageID.TrackingPosition,
+		PRFIDMsg						= EMessageID.RFID,
+		PBarCodeMsg						= EMessageID.BarcodeReport,
+		PPowerOn						= EMessageID.PowerUpAlert,
+		PEngineStartAlert				= EMessageID.EngineAlert,
+		PSpeedSetAlert1					= EMessageID.HighSpeedAlert,
+		PSpeedSetAlert2					= EMessageID.HighSpeedReport,
+		PInsideGeofenceAlert			= EMessageID.GeoFenceEntryAlert,
+		POutGeofenceAlert				= EMessageID.GeoFenceExitAlert,
+		PExternalPowerAlert				= EMessageID.MainPowerLowAlert,
+		PBackUpBattteryAlert			= EMessageID.BatteryPowerLowAlert,
+		PHeartBeatMsg					= EMessageID.HeartBeat,
+		PAttenuationGeofenceAlert		= EMessageID.HomeAlert,
+		PExternalPowerRestoredAlert		= EMessageID.MainPowerRestoredAlert,
+		PBackUpBattteryRestoredAlert	= EMessageID.BatteryPowerRestored,
+		PImpactDetectedAlert			= EMessageID.ImpactDetectionAlert,
+		PImpactIgnitionAlert			= EMessageID.PreImpactDataAlert,
+		PImpactMotionAlert				= EMessageID.PostImpactDataAlert,
+		PIdleAlert						= EMessageID.IdleAlert,
+		PExitIdleAlert					= EMessageID.IdleAlertReport,
+		PFUELMsg						= EMessageID.Fuel,
+		PJBusCCD						= EMessageID.CCDCameraData,
+		PJBusCANBox						= EMessageID.CanBox
+	}
+	#endregion
+	#region PositionCommand
+	/// <summary>
+	/// Command code written into an outgoing heartbeat frame; the heartbeat report code.
+	/// </summary>
+	public enum PositionCommand
+	{
+		SetHeartBeat		= EMessageID.HeartBeat
 	}
 	#endregion
 	#region Request Type

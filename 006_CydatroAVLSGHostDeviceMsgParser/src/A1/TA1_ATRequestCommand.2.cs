@@ -1,6 +1,5 @@
 using System;
 using System.Collections.Generic;
-using Cydatro.AVLS.GHost.DataTypes;
 using Cydatro.AVLS.GHost.Utility;
 using Cydatro.AVLS.GHost.Utility.ByteStr;
 

@@ -3,7 +3,6 @@ using System.Collections.Generic;
 using System.IO;
 using System.Linq;
 using System.Text;
-using Cydatro.AVLS.GHost.DataTypes;
 using Cydatro.AVLS.GHost.Utility;
 using Cydatro.AVLS.GHost.Utility.ByteStr;
 

@@ -1,7 +1,6 @@
 using System;
 using System.Collections.Generic;
 using System.Text;
-using Cydatro.AVLS.GHost.DataTypes;
 using Cydatro.AVLS.GHost.Utility;
 using Cydatro.AVLS.GHost.Utility.ByteStr;
 

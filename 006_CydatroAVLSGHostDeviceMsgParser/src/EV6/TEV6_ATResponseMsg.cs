@@ -1,7 +1,6 @@
 using System;
 using System.Collections.Generic;
 using System.Linq;
-using Cydatro.AVLS.GHost.DataTypes;
 using Cydatro.AVLS.GHost.Utility;
 
 namespace Cydatro.AVLS.GHost.DeviceMsgParser.EV6

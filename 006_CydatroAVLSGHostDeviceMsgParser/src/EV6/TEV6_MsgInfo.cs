@@ -1,4 +1,3 @@
-using Cydatro.AVLS.GHost.DataTypes;
 using Cydatro.AVLS.GHost.Utility;
 
 namespace Cydatro.AVLS.GHost.DeviceMsgParser.EV6

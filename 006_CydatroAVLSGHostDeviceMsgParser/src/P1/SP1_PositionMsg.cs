@@ -112,5 +112,30 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.P1
         MandownDetectionAlert = 180
         
     }
+    /// <summary>
+    /// Message IDs that MakePositionMsg sorts into decoders. Where EMessageID (or the U1 code
+    /// table) names the same report, the value is that report code: SOS 13, geofence entry and
+    /// exit 164 and 165, battery low 168, heartbeat 171, GPS failure 172, self geofence 174,
+    /// motion 179, man down 180. The reports with no code there take 190 and up, in list order.
+    /// </summary>
+    public enum EP1_PosMsg
+    {
+        SOS = 13,
+        IN = 164,
+        OUT = 165,
+        BT = 168,
+        HEARTBEAT = 171,
+        GPSLOST = 172,
+        INOUTGEOFENCE = 174,
+        MOTION = 179,
+        DOWN = 180,
+        ALT = 190,
+        GPSRESOTRE = 191,
+        GPSTIMEOUT = 192,
+        HEARTBEATPOS = 193,
+        GEOFENCEINDEX = 194,
+        PORTRECONNECT = 195,
+        PDOP = 196
+    }
 
 }

@@ -1,9 +1,7 @@
 using System;
 using System.Text;
 using Cydatro.AVLS.GHost.Utility.ByteStr;
-using Cydatro.AVLS.GHost.Utility.CommonFunctions;
 using Cydatro.AVLS.GHost.Utility;
-using Cydatro.AVLS.GHost.Utility.MsgStructures;
 using System.Net;
 using System.IO;
 

@@ -1,4 +1,3 @@
-using DeviceMessageParser;
 using System;
 using System.Runtime.InteropServices;
 
@@ -159,6 +158,96 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.U1
 		OBDTFU = 327,
         OBDJAD = 329
         
+    }
+
+    /// <summary>
+    /// Message IDs of U1 position reports as MakePositionMsg reads them (a ushort). The values
+    /// are those of EMessageID where the same report stands there: 0 to 2 plain positions, 0xa1
+    /// to 0xb8 alerts, 0xab heartbeat, 0xc3 fuel, 0x100 camera data. The IButton (0x16) and
+    /// temperature-sensor (0xdd) IDs follow ExtendPosDataType, and the OBD groups use the J1979
+    /// (300, 320), J1939 (301-305, 340-347) and J1708 (308-310, 360-366) ranges of that enum.
+    /// </summary>
+    public enum EMsgID
+    {
+        U1_MsgPos = 0,
+        U1_LongMsgPos = 1,
+        U1_PartialMsgPos = 2,
+        U1_RFID = 0x15,
+        U1_ImmobilizerUnreg = 0x16,
+        U1_ImmobilizerReg = 0x17,
+        U1_BarCodeData = 0x23,
+        U1_FueldChangedAlert = 0xa1,
+        U1_SpeedAlert = 0xa2,
+        U1_GeofenceEntry = 0xa4,
+        U1_GeofenceExit = 0xa5,
+        U1_ReeferBatteryLowAlert = 0xa6,
+        U1_ReeferBatteryLowPowerCorrupt = 0xa7,
+        U1_VehicleBatteryLowAlert = 0xa8,
+        U1_BackupBatteryLowAlert = 0xa9,
+        U1_Heartbeat = 0xab,
+        U1_UnitLowPowerRestore = 0xaf,
+        U1_ImpactDetectedAlert = 0xb4,
+        U1_ImpactDetectedLowMagnitudeAlert = 0xb5,
+        U1_ImpactDetectedHighMagnitudeAlert = 0xb6,
+        U1_IdleStarted = 0xb7,
+        U1_IdleEnded = 0xb8,
+        U1_FUELL = 0xc3,
+        U1_AmbientTemperature = 0xdd,
+        U1_TemperatureSensor1 = 0xde,
+        U1_TemperatureSensor2 = 0xdf,
+        U1_TemperatureSensor3 = 0xe0,
+        U1_GeoCCD_FAKE = 0x100,
+        U1_J1708 = 300,
+        U1_J1939_OBD_Base1 = 301,
+        U1_J1939_OBD_Base2 = 302,
+        U1_J1939_OBD_Base3 = 303,
+        U1_J1939_OBD_Base4 = 304,
+        U1_J1939_OBD_Base5 = 305,
+        U1_J1939_MIL = 308,
+        U1_J1939_LFL = 309,
+        U1_J1939_RPM = 310,
+        U1_J1708_OBDDTC = 320,
+        U1_J1939OBD_DTC = 340,
+        U1_J1939OBD_RPM = 341,
+        U1_J1939OBD_ECT = 342,
+        U1_J1939OBD_PDL = 343,
+        U1_J1939OBD_LFL = 344,
+        U1_J1939OBD_AFE = 345,
+        U1_J1939OBD_TFU = 346,
+        U1_J1939OBD_JAD = 347,
+        U1_J1708OBD_DTC = 360,
+        U1_J1708OBD_RPM = 361,
+        U1_J1708OBD_ECT = 362,
+        U1_J1708OBD_PDL = 363,
+        U1_J1708OBD_LFL = 364,
+        U1_J1708OBD_AFE = 365,
+        U1_J1708OBD_TFU = 366
+    }
+
+    /// <summary>
+    /// Message ID written into the heartbeat reply; the same number as EMessageID.HeartBeat.
+    /// </summary>
+    public enum EMessage_ID
+    {
+        Heartbeat = 0xab
+    }
+
+    /// <summary>
+    /// Kind of the id in a reply header; the heartbeat reply writes fvdt_ModemID + 1, which is 2,
+    /// the message type byte of a position report (TU1_Header_GPRS).
+    /// </summary>
+    public enum EIdType
+    {
+        fvdt_ModemID = 1
+    }
+
+    /// <summary>
+    /// Geofence shape in SU1_Command_GF.Type; 0 is a circle, as in the A1 geofence reply.
+    /// </summary>
+    public enum EGHost_GF_Type
+    {
+        Circle = 0,
+        Polygon = 1
     }
 
     /// <summary>

@@ -4,7 +4,6 @@ using System.Collections.Generic;
 using System.IO;
 
 using Cydatro.AVLS.GHost.Utility.ByteStr;
-using Cydatro.AVLS.GHost.DeviceMsgParser.Utility;
 using Cydatro.AVLS.GHost.Utility;
 
 namespace Cydatro.AVLS.GHost.DeviceMsgParser.U1

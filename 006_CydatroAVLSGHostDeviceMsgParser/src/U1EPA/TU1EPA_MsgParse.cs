@@ -131,6 +131,22 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.U1EPA
         }
 
         /// <summary>
+        /// Text of a message body as its transport hands it on: single-byte text on tcp and udp,
+        /// UTF-16 on sms and console.
+        /// </summary>
+        public static string ConvertToString(byte[] data, EMsgConnectionType ConnectionType)
+        {
+            switch (ConnectionType)
+            {
+                case EMsgConnectionType.sms:
+                case EMsgConnectionType.console:
+                    return Encoding.Unicode.GetString(data);
+                default:
+                    return TByteArray.ConvertToString(data);
+            }
+        }
+
+        /// <summary>
         /// Maps a command keyword to its command type by its position in DU1EPA_CommandList. The
         /// match ignores case because the input is upper-cased and the list entries are upper case.
         /// </summary>

@@ -1,6 +1,5 @@
 using System;
 using System.Runtime.InteropServices;
-using DeviceMessageParser;
 namespace Cydatro.AVLS.GHost.DeviceMsgParser.U1EPA
 {    
     /// <summary>
@@ -171,6 +170,38 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.U1EPA
 		OBDAFE = 16,
 		OBDTFU = 17,
 		OBDJAD = 18
+    }
+
+    /// <summary>
+    /// Field positions in the value list of a $PDSR= request, as TU1EPA_ATRequestCommand_PDSR reads
+    /// them.
+    /// </summary>
+    public enum EU1EPA_PDSR_Postion
+    {
+        Mode = 0,
+        MinimumTime = 1,
+        Distance = 2,
+        HeadingChange = 3,
+        Destination = 4,
+        Reserve = 5,
+        Delay = 6,
+        TimeMultiplier = 7,
+        IgnoreGPS = 8
+    }
+    /// <summary>
+    /// Field positions in the value list of a $HB= request.
+    /// </summary>
+    public enum EU1EPA_HB_Postion
+    {
+        Period = 0
+    }
+    /// <summary>
+    /// Field positions in the value list of a $FUEL= request.
+    /// </summary>
+    public enum EU1EPA_Fuel_Postion
+    {
+        Enable = 0,
+        Time = 1
     }
 
     /// <summary>

@@ -8,7 +8,7 @@ namespace Cydatro.AVLS.GHost.Utility.ByteStr
 {
 	public static class TByteArray
 	{
-		public enum EFilterMode{ All, Head, Tail, HeadAndTail };
+		public enum EFilterMode{ All, Head, Tail, HeadAndTail, Text, Space, Code1, OnlyNumberAndLetter, RemoveCtrlChars, fmNull, FilterOut, normal, TAF_FilterAll, TAF_FilterSALT };
 
 		#region
 
@@ -1331,6 +1331,17 @@ namespace Cydatro.AVLS.GHost.Utility.ByteStr
 			return nstr;
 		}
 		/// <summary>
+		/// 消除非ASCII字符: keeps the printable ASCII text and the space, as mode Text.
+		/// </summary>
+		public static string ASCIIFilter(string str)
+		{
+			return ASCIIFilter(str, EFilterMode.Text);
+		}
+		public static byte[] ASCIIFilter(byte[] bytes)
+		{
+			return ASCIIFilter(bytes, EFilterMode.Text);
+		}
+		/// <summary>
 		/// 傳入有特殊字元的 byte[], 傳回去除特殊字元後的的 byte[]
 		/// </summary>
 		/// <param name="bytes"></param>
@@ -1340,10 +1351,60 @@ namespace Cydatro.AVLS.GHost.Utility.ByteStr
 			// Printable means 33 to 126, so the space character (32) is treated as non-printable
 			// too. All drops every such byte. Head and Tail trim only the leading or trailing run,
 			// and HeadAndTail trims both. Input with no printable byte gives an empty array.
+			// Text, Code1, FilterOut and normal keep the text with its spaces (32 to 126) and drop
+			// the rest, such as CR, LF and the zero bytes of UTF-16; Space turns each such byte
+			// into a space instead. OnlyNumberAndLetter keeps 0-9, A-Z and a-z, RemoveCtrlChars
+			// drops only the control bytes (below 32 and 127), fmNull drops only zero bytes.
+			// TAF_FilterAll is All and TAF_FilterSALT trims start and last as HeadAndTail.
 			byte[] result = null;
 
 			switch (mode)
 			{
+				case EFilterMode.Text:
+				case EFilterMode.Code1:
+				case EFilterMode.FilterOut:
+				case EFilterMode.normal:
+					List<byte> ts = new List<byte>();
+					foreach (byte b in bytes)
+					{
+						if (b >= 32 && b < 127)
+							ts.Add(b);
+					}
+					result = ts.ToArray();
+					break;
+				case EFilterMode.Space:
+					result = new byte[bytes.Length];
+					for (int i = 0; i < bytes.Length; i++)
+						result[i] = (bytes[i] >= 32 && bytes[i] < 127) ? bytes[i] : (byte)32;
+					break;
+				case EFilterMode.OnlyNumberAndLetter:
+					List<byte> ns = new List<byte>();
+					foreach (byte b in bytes)
+					{
+						if ((b >= '0' && b <= '9') || (b >= 'A' && b <= 'Z') || (b >= 'a' && b <= 'z'))
+							ns.Add(b);
+					}
+					result = ns.ToArray();
+					break;
+				case EFilterMode.RemoveCtrlChars:
+					List<byte> cs = new List<byte>();
+					foreach (byte b in bytes)
+					{
+						if (b >= 32 && b != 127)
+							cs.Add(b);
+					}
+					result = cs.ToArray();
+					break;
+				case EFilterMode.fmNull:
+					List<byte> zs = new List<byte>();
+					foreach (byte b in bytes)
+					{
+						if (b != 0)
+							zs.Add(b);
+					}
+					result = zs.ToArray();
+					break;
+				case EFilterMode.TAF_FilterAll:
 				case EFilterMode.All:
 					List<byte> bs = new List<byte>();
 					foreach (byte b in bytes)
@@ -1383,6 +1444,7 @@ namespace Cydatro.AVLS.GHost.Utility.ByteStr
 					else
 						result = new byte[0];
 					break;
+				case EFilterMode.TAF_FilterSALT:
 				case EFilterMode.HeadAndTail:
 					int iCutU = -1;
 					int iCutD = -1;
