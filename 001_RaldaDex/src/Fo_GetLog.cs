@@ -126,12 +126,14 @@ namespace RaldaDex
                         Device.Stop();
 
                     
-                    // Port names are expected as "COMn". Example: "COM3" gives 3. Any other form
-                    // makes int.Parse throw.
-                    FPort = int.Parse(((string)comb_device.SelectedItem).Replace("COM", ""));
+                    // The port number is the one the name ends with: "COM3" gives 3, and a device
+                    // path that Mono lists, such as /dev/ttyUSB9, gives 9 and is opened by its name.
+                    // A name without a number makes int.Parse throw.
+                    string PortName = (string)comb_device.SelectedItem;
+                    FPort = int.Parse(System.Text.RegularExpressions.Regex.Match(PortName, @"\d+$").Value);
 
-                    Device = new TU1EPA_DeviceComm(EConnectionType.ConsoleType);
-                    Device.HostSet(new THostSetting_Console(115200, FPort));
+                    Device = new TU1EPA_DeviceComm(EConnectionType.console);
+                    Device.HostSet(new THostSetting_Console(115200, FPort) { PortName = PortName });
 
                     Device.ReceiveMsgHandler += new TDeviceComm.ReceiveMsgEventHandler(Device_ReceiveMsgHandler);
 
@@ -183,7 +185,7 @@ namespace RaldaDex
         /// </summary>
         private SARTCData[] GetSARTCData(SU1EPA_PositionMsg PositionMsg) {
 
-            if (PositionMsg.ExtendPosData.type == ExtendPosDataType.Standard)
+            if (PositionMsg.ExtendPosData.type == ExtendPosDataType.Statndard)
             {
             
                 SU1EPA_ExtPositionMsg_Standard ExtendData =    ((TU1EPA_ExtendPosData_Statnard)PositionMsg.ExtendPosData).DataToStruct();            
@@ -268,6 +270,32 @@ namespace RaldaDex
                 return new SARTCData[0];
         }
 
+        /// <summary>
+        /// Runs on the device's thread. Each position line adds its 30 seconds to the list and
+        /// restarts the wait's timeout. The device's GETPDS result ends the read: OK as done, and
+        /// ERROR as a day without records (or a failed read once records have come).
+        /// </summary>
+        private void Device_ReceiveMsgHandler(TBaseMsg msg, TDeviceNode node)
+        {
+            if (msg is TU1EPA_PositionMsg_GPS)
+            {
+                this.Invoke(new MethodInvoker(delegate { if (Iswaiting) { WaitingTime.Stop(); WaitingTime.Start(); } }));
+                AddNewPosData(GetSARTCData(((TU1EPA_PositionMsg_GPS)msg).DataToStruct()));
+            }
+            else if (msg is TU1EPA_ATResponseMsg_CommandResult && ((TU1EPA_ATResponseMsg_CommandResult)msg).ResultCommand == ECommandType.U1EPA_Getpds)
+            {
+                if (((TU1EPA_ATResponseMsg_CommandResult)msg).CommandResult == TU1EPA_ATResponseMsg_CommandResult.EResult.OK)
+                {
+                    this.Invoke(new DeChangeWaiting(ChangWaiting), false);
+                }
+                else
+                {
+                    this.Invoke(new DeChangeWaiting(ChangWaiting), true);
+                    ChangeStateStr(LanguageMgr.ResourceMgr.GetString(PosList.Count == 0 ? "NoData" : "GetError"));
+                }
+            }
+        }
+
         private void ChangeStateStr(string state)
         {
             // Invoke marshals to the UI thread and blocks the caller until the update is done.
@@ -304,7 +332,7 @@ namespace RaldaDex
         {
             TDeviceNode epaConsoleDevice = null;
 
-            epaConsoleDevice = new TDeviceNode_Console(FPort, EDeviceType.EPA);
+            epaConsoleDevice = new TDeviceNode_Console(FPort, EDeviceType.U1EPA);
 
             TU1EPA_ATRequestMsg atMsg = null;                       
             atMsg = new TU1EPA_ATRequestMsg_FreeCommand(command);     

@@ -62,7 +62,7 @@ namespace RaldaDex
 
                 try
                 {
-                    Msgs = MsgParse.AnalysisMsg(buf, EMsgConnectionType.ConnGPRS);
+                    Msgs = MsgParse.AnalysisMsg(buf, EMsgConnectionType.tcp);
                 }
                 catch
                 {
@@ -93,7 +93,7 @@ namespace RaldaDex
             TU1EPA_MsgType T = (TU1EPA_MsgType)H.GetMsgType();
             try
             {
-                if (T.MsgType == EMsgType.PositionMsg)
+                if (T.MsgType == EMsgType.U1EPA_PositionMsg)
                 {
 
 
@@ -147,7 +147,7 @@ namespace RaldaDex
         /// <returns></returns>
         private SARTCData[] GetSARTCData(SU1EPA_PositionMsg PositionMsg)
         {
-            if (PositionMsg.ExtendPosData.type == ExtendPosDataType.Standard )
+            if (PositionMsg.ExtendPosData.type == ExtendPosDataType.Statndard )
             { 
                  SU1EPA_ExtPositionMsg_Standard StandardData = ((TU1EPA_ExtendPosData_Statnard)PositionMsg.ExtendPosData).DataToStruct();
                  string sMITATO = StandardData.MITATOExtend;
