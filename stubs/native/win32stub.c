@@ -1,7 +1,8 @@
 /*
  * Stand-in for the Windows DLLs that 008 Utility calls through DllImport (kernel32, user32,
- * advapi32), built with gcc into libkernel32.so; win32stub.targets links libKernel32.so,
- * libuser32.so and libadvapi32.so to the same file, so Mono finds each name and all share one copy.
+ * advapi32), built with gcc into libkernel32.so; win32stub.targets links libuser32.so and
+ * libadvapi32.so to the same file, so Mono finds each name and all share one copy, and maps
+ * "kernel32.dll" to it for 008's assembly (Mono's own config sends that name into the runtime).
  *  - INI: GetPrivateProfileStringA / WritePrivateProfileStringA work on the real file as Windows
  *    does (section and key match ignoring case, default when missing, length returned).
  *  - GetShortPathNameA: this file system has no short names; an existing path comes back as given.
@@ -343,7 +344,7 @@ HANDLE GetCurrentProcess(void)
 	return CURRENT_PROCESS;
 }
 
-/* The handle Mono gives for this process, or the pseudo handle, names this process. */
+/* The pseudo handle, or the handle Mono gives for Process.GetCurrentProcess(): this process. */
 static int is_self(HANDLE h)
 {
 	return h == CURRENT_PROCESS || h != NULL;
