@@ -101,14 +101,14 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.EV6
         {
             List<TBaseMsg> lstResult = new List<TBaseMsg>();
             TEV6_MsgInfo msginfo = new TEV6_MsgInfo(data, ConnectionType);
-            // The cast assumes the EV6 header always returns a TEV6_MsgType.
-            TEV6_MsgType msgtype = (TEV6_MsgType)msginfo.Header.GetMsgType();
             TBaseMsg tmp = null;
             // SMS and console input produces no message, so the result is an empty array.
             switch (ConnectionType)
             {
                 case EMsgConnectionType.tcp:
                 case EMsgConnectionType.udp:
+                    // The cast assumes the EV6 header always returns a TEV6_MsgType.
+                    TEV6_MsgType msgtype = (TEV6_MsgType)msginfo.Header.GetMsgType();
                     switch (msgtype.EV6MsgType)
                     {
                         case EMsgType.EV6_PositionMsg:
