@@ -51,9 +51,8 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.P1
         {
             type = ExtendPosDataType.GeoFence;
                 
-            // Only the first extension byte is used on binary links. On SMS the geofence index is
-            // the 16th text field. Console input, and SMS text with fewer fields, leave the index
-            // at 0.
+            // Only the first extension byte is used on binary links. On SMS and console the
+            // geofence index is the 16th text field; text with fewer fields leaves the index at 0.
             switch(msginfo.ConnectionType)
             {
                 case EMsgConnectionType.tcp:
@@ -67,6 +66,7 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.P1
                         BaseData.GeoFenceIndex = 0;
                     break;
                 case EMsgConnectionType.sms:
+                case EMsgConnectionType.console:
                     string rawData = Encoding.Unicode.GetString(bodyData);
                     List<string> d = TByteArray.divideSring(rawData, ",");
 

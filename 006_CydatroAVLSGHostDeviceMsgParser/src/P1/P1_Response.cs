@@ -121,7 +121,7 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.P1
                         break;
                 }
 
-                FCommandKey = TP1_MsgParse.GetCommandType(ParsedString[1]);
+                FCommandKey = TP1_MsgParse.GetCommandType(ParsedString[1].Trim());
             }
         }
         #endregion

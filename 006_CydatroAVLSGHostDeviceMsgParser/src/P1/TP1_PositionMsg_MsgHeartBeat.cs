@@ -62,9 +62,9 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.P1
                     MsgInfo = msginfo;
                     FModemID = TByteArray.UInt64ConvertSequela(ref bodyData);
                     FMessageID = TByteArray.UInt16ConvertSequela(ref bodyData);
-                    // Unlike the position parser, the length is read here with the Sequela
-                    // converter.
-                    FDataLength = TByteArray.UInt16ConvertSequela(ref bodyData);
+                    // The length is read low byte first, as in the position parser and as
+                    // Get_Heartbeat writes it.
+                    FDataLength = TByteArray.UInt16Convert(ref bodyData);
                     BaseData.RTCHour = TByteArray.ByteConvert(ref bodyData);
                     BaseData.RTCMinute = TByteArray.ByteConvert(ref bodyData);
                     BaseData.RTCSeconds = TByteArray.ByteConvert(ref bodyData);
