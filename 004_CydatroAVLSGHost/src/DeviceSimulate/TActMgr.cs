@@ -67,6 +67,7 @@ namespace Cydatro.AVLS.GHost.DeviceSimulate
         {
             ActTimer.Enabled = false;        
             FisLoop = false;    
+            ActTimer.Elapsed += DoWork;
         }
 
         public void AddAct(TGPSData GPSData)

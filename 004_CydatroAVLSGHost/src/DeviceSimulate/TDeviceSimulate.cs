@@ -30,6 +30,11 @@ namespace Cydatro.AVLS.GHost.DeviceSimulate
         private ReceiveMsgEventHandler FReceiveEvent;
         //设备心跳时间
         protected System.Timers.Timer AVLCheckTime = new System.Timers.Timer();
+
+        public TDeviceSimulate()
+        {
+            AVLCheckTime.Elapsed += AVLCheck;
+        }
         
         public event ReceiveMsgEventHandler ReceiveMsgHandler
         {

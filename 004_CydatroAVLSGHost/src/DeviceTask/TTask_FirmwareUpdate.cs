@@ -41,6 +41,7 @@ namespace Cydatro.AVLS.GHost.DeviceTask
         /// </summary>
         public TTask_FirmwareUpdate()
         {
+            FTaskType = ETaskType.UpdateFirmware;
             Ftimer = new System.Timers.Timer();
             Ftimer.Interval = CTimeout;
             Ftimer.AutoReset = false;
