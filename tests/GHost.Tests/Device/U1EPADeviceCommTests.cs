@@ -5,6 +5,7 @@ using System.Net;
 using System.Net.Sockets;
 using System.Text;
 using Cydatro.AVLS.GHost.CommBase;
+using Cydatro.AVLS.GHost.Common;
 using Cydatro.AVLS.GHost.Connection;
 using Cydatro.AVLS.GHost.DeviceComm;
 using Cydatro.AVLS.GHost.DeviceComm.U1EPA;
@@ -90,6 +91,11 @@ namespace GHost.Tests.Device
                     Assert.Equal(synch, device.Receive());
                     Assert.True(received.TryTake(out got, 5000));
                     Assert.IsType<TU1EPA_Synch>(got.Item1);
+                    // The monitor counts the two packets under 003's key and starts again.
+                    var item = comm.CollectItems()[0];
+                    Assert.Equal(TMonitorDefinition.DeviceCommPackageInput, item.ItemName);
+                    Assert.Equal(2, item.Value);
+                    Assert.Equal(0, comm.CollectItems()[0].Value);
 
                     string line;
                     bool sawIn = false, sawOut = false;
