@@ -220,8 +220,10 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.A1
                 case EMsgConnectionType.tcp:
                 case EMsgConnectionType.udp:
                     // Reads the 2-byte length and removes it from data, so the response
-                    // constructors get the body without it.
+                    // constructors get the body without it; the body ends at that length, and
+                    // what follows in the packet is the next message.
                     FDataLength = TByteArray.UInt16ConvertSequela(ref data);
+                    data = TByteArray.GetBytes(data, 0, FDataLength);
                     string bodyData = Encoding.ASCII.GetString(data);
                     FCommandType = GetCommandtype(bodyData);
                     break;
@@ -234,6 +236,14 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.A1
                     break;
             }
 
+            // TA1_MsgParse splits a tcp packet by DataLength.
+            TA1_ATResponseMsg msg = MakeResponseMsg(msginfo, data, FCommandType, FDataLength);
+            msg.DataLength = FDataLength;
+            return msg;
+        }
+
+        private static TA1_ATResponseMsg MakeResponseMsg(TA1_MsgInfo msginfo, byte[] data, ECommandType FCommandType, ushort FDataLength)
+        {
             switch (FCommandType)
             {
                 case ECommandType.A1_ModemID:
