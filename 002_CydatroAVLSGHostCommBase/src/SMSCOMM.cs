@@ -1000,7 +1000,7 @@ namespace Cydatro.AVLS.GHost.CommBase
                             if (bStart)
                                 ReceiveDateEvent(cutinvalid(IncomingMsg), InputPhone);
                         }
-                        else
+                        else if (InComePhone != "") // a line before any +CMT, such as the echo of ate0, is no message
                         {
                             string InputPhone = InComePhone;
                             ReceiveDateEvent(m_RespondMsg, InputPhone);
