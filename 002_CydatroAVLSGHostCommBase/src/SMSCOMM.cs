@@ -711,6 +711,7 @@ namespace Cydatro.AVLS.GHost.CommBase
 
                 strncpy(CallerNumber,0,msgs,i,TPDLen); // get the sender phone number
                 SwapPhoneNumber(CallerNumber);          // swap the number
+                if (!m_bLocalNum) { Array.Copy(CallerNumber, 0, CallerNumber, 1, CallerNumber.Length - 1); CallerNumber[0] = '+'; } // type 91: international, given with its "+"
                 i=i+TPDLen;
 
                 //***** skip flags
@@ -1609,8 +1610,7 @@ namespace Cydatro.AVLS.GHost.CommBase
         {
             if (phoneNumber.Length > 0)
             {
-                if (phoneNumber[0].Equals('+'))
-                    phoneNumber = phoneNumber.Substring(1, phoneNumber.Length - 1);
+                // A leading "+" stays: it makes the address international (0x91 in PDU mode).
             }
             else
             {

@@ -18,7 +18,7 @@ namespace GHost.Tests.Device
     {
         // A 20-field position line short enough for one SMS (160 GSM characters).
         const string Position = "3001234567,20261215103045,121.512,25.062,60,270,35,9,2,0,0,0,0,20261215103046,123456,60,67890,0,126,000306090C0F1215181B1E2124272A2D303336393C3F4245484B4E515457";
-        const string Phone = "0912345678";
+        const string Phone = "+886912345678";
 
         static string Repo()
         {
@@ -30,11 +30,12 @@ namespace GHost.Tests.Device
 
         // Job 4: the modem stand-in (stubs/gsmmodem) hands SMSCOMM an SMS with a position line;
         // it reaches ReceiveMsgHandler with the sender's SMS node, and a command sent to that node
-        // leaves the modem as an SMS to that number. The modem's echo of ate0 is no message.
+        // leaves the modem as an SMS to that number, international with its "+" in both modes. The
+        // modem's echo of ate0 is no message.
         // SMSCOMM opens COMn in the working directory.
         [Theory]
-        [InlineData(ESMSCommunicationMode.TEXT, 7)]
-        [InlineData(ESMSCommunicationMode.PDU, 8)]
+        [InlineData(ESMSCommunicationMode.TEXT, 5)]
+        [InlineData(ESMSCommunicationMode.PDU, 6)]
         public void TrackerIsServedOverSms(ESMSCommunicationMode mode, int com)
         {
             string link = Path.Combine(Environment.CurrentDirectory, "COM" + com);
