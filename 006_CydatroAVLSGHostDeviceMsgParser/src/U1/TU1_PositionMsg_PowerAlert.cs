@@ -439,10 +439,7 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.U1
         {
             base.paser(msginfo, ref bodyData);
             int datalen = FDataLength - PositionBodySize;
-            // Unlike the sibling classes, this also requires at least one extension byte. A report
-            // whose declared length equals the position body, for example 32 and 32, leaves
-            // BaseData null, and its text and record carry no extension.
-            if (bodyData.Length >= datalen && datalen > 0)
+            if (bodyData.Length >= datalen)
             {
                 BaseData = new Cydatro.AVLS.GHost.DeviceMsgParser.U1.TU1_ExtendPosData_J1939_301(msginfo, bodyData, datalen);
             }
