@@ -953,9 +953,9 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser
                 SU1_Command_OBDGDTC[] Data = new SU1_Command_OBDGDTC[0];
 
                 // The code list is read only from the second non-empty line, so the first line is
-                // skipped. Lines are split on Environment.NewLine, which is "\r\n" on .NET
-                // Framework. Input with a lone "\n" stays one line and yields an empty array.
-                string[] lines=ATCommand.Split(new string[1]{System.Environment.NewLine}, StringSplitOptions.RemoveEmptyEntries);
+                // skipped. Lines are split on "\r\n", as the unit ends them, whatever the
+                // platform's newline. Input with a lone "\n" stays one line and yields an empty array.
+                string[] lines=ATCommand.Split(new string[1]{"\r\n"}, StringSplitOptions.RemoveEmptyEntries);
                 if (lines.Length >= 2)
                 {
                     string cmd_value = GetCommandValue(lines[1]);
@@ -1015,13 +1015,13 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser
                     //bit 5 4
                     TroubleCode += TByteArray.GetBitFromValue(byteDTC[0], 4, 2).ToString();
                     //bit 3 2 1 0
-                    TroubleCode += TByteArray.GetBitFromValue(byteDTC[0], 0, 4).ToString();
+                    TroubleCode += TByteArray.GetBitFromValue(byteDTC[0], 0, 4).ToString("X");
 
 
                     //bit 7 6 5 4
-                    TroubleCode += TByteArray.GetBitFromValue(byteDTC[1], 4, 4).ToString();
+                    TroubleCode += TByteArray.GetBitFromValue(byteDTC[1], 4, 4).ToString("X");
                     //bit 3 2 1 0
-                    TroubleCode += TByteArray.GetBitFromValue(byteDTC[1], 0, 4).ToString();
+                    TroubleCode += TByteArray.GetBitFromValue(byteDTC[1], 0, 4).ToString("X");
 
                 }
                 else

@@ -73,7 +73,7 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.U1
         public static ECommandType GetCommandtype(byte[] bodyData)
         {
             string strbodyData = TByteArray.ConvertToString(bodyData);
-            string[] parts = strbodyData.Split(new string[] { Environment.NewLine }, StringSplitOptions.RemoveEmptyEntries);
+            string[] parts = strbodyData.Split(new string[] { "\r\n" }, StringSplitOptions.RemoveEmptyEntries);
             if (parts.Length == 1 && parts[0].Length >= 5)
             {
                 if (strbodyData.Substring(0, 2).CompareTo("OK") == 0 || strbodyData.Substring(0, 5).CompareTo("ERROR") == 0)
@@ -117,7 +117,9 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.U1
                     switch (cmd_type)
                     {
                         case ECommandType.U1_OBDGDTC:
-                            return new TU1_ATResponseMsg_OBDGDTC(msginfo, data);
+                            TU1_ATResponseMsg_OBDGDTC dtc = new TU1_ATResponseMsg_OBDGDTC(msginfo, btBodyData);
+                            dtc.DataLength = MsgLength;
+                            return dtc;
 
                     }
                     return new TU1_ATResponseMsg_None(msginfo, data, MsgLength);

@@ -168,9 +168,9 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.U1
 			List<string> Result = TByteArray.divideSring( FMsg, "," );
 			if ( Result.Count > 0 )
 			{
-				// A first comma field of exactly 10 characters marks a position report; anything
-				// else, including an empty message, is treated as a response.
-				if ( Result[0].Length == 10 )
+				// A first comma field of exactly 10 digits, the modem id, marks a position report;
+				// anything else, such as "$OBDGDTC=2", or an empty message, is treated as a response.
+				if ( ( Result[0].Length == 10 ) && TByteArray.IsNumber( Result[0] ) )
 					return new TU1_MsgType( EMsgType.U1_PositionMsg );
 				else
 					return new TU1_MsgType( EMsgType.U1_ResponseMsg );
