@@ -47,9 +47,8 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.U1
 						// Checksum is the XOR of every payload byte, e.g. 0x12 ^ 0x34 = 0x26.
 						crc = (byte)(bodyData[i] ^ crc);			
 					}
-					// Checksum is taken from the final byte, not the one right after the payload,
-					// so extra trailing bytes move it.
-					BaseData.CheckSum = bodyData[bodyData.Length-1];
+					// Checksum is the byte right after the payload.
+					BaseData.CheckSum = bodyData[BaseData.PackageDataLength];
 
 					if(BaseData.CheckSum != crc)
 					{
