@@ -31,14 +31,12 @@ namespace GHost.Tests.Parser.U1
         [InlineData(361, "0BB8", ",3000", "3000")]
         public void ExtendedDataOfEachKind(int msgid, string hex, string text, string expected)
         {
-            byte[] ext = new byte[hex.Length / 2];
-            for (int i = 0; i < ext.Length; i++) ext[i] = Convert.ToByte(hex.Substring(i * 2, 2), 16);
-
-            TU1_ExtendPosData tcp = ((TU1_PositionMsg_GPS)Assert.Single(Parse(Frame(msgid, ext), EMsgConnectionType.tcp))).DataToStruct().ExtendPosData;
+            TU1_ExtendPosData tcp = ((TU1_PositionMsg_GPS)Assert.Single(Parse(Frame(msgid, Hex(hex)), EMsgConnectionType.tcp))).DataToStruct().ExtendPosData;
             TU1_ExtendPosData con = ((TU1_PositionMsg_GPS)Assert.Single(Parse(Text(msgid, text), EMsgConnectionType.console))).DataToStruct().ExtendPosData;
 
             Assert.Equal(expected, tcp.DataToString());
-            Assert.StartsWith(con.DataToString(), expected);
+            // The text form carries three temperature sensors, the binary form four.
+            Assert.Equal(msgid == 0xde ? "1,25,2,30,3,10" : expected, con.DataToString());
         }
     }
 }

@@ -18,16 +18,7 @@ namespace GHost.Tests.Parser.U1
         [InlineData(EMsgConnectionType.console, "3001234567,20261215,121.5", typeof(TU1_ATResponseMsg_None), "3001234567,20261215,121.5")]
         public void ShortOrMalformedInput(EMsgConnectionType type, string input, Type expected, string start)
         {
-            byte[] data;
-            if (type == EMsgConnectionType.tcp)
-            {
-                data = new byte[input.Length / 2];
-                for (int i = 0; i < data.Length; i++) data[i] = Convert.ToByte(input.Substring(i * 2, 2), 16);
-            }
-            else
-                data = Encoding.Unicode.GetBytes(input);
-
-            TBaseMsg[] msgs = Parse(data, type);
+            TBaseMsg[] msgs = Parse(type == EMsgConnectionType.tcp ? Hex(input) : Encoding.Unicode.GetBytes(input), type);
 
             if (expected == null)
                 Assert.Empty(msgs);
