@@ -28,7 +28,7 @@ namespace GHost.Tests.Parser.U1
             Assert.Equal("P2727", dtc[1].TroubleCode);
             Assert.Contains("$MODID=3001234567", Assert.IsType<TU1_ATResponseMsg_None>(msgs[1]).DataToString());
         }
-    
+
         [Theory]
         [InlineData("$MODID=3001234567\r\n", typeof(TU1_ATResponseMsg_ModemID), "$MODID=3001234567\r\n")]
         [InlineData("$HOSTS=1,0,127.0.0.1,8080\r\n", typeof(TU1_ATResponseMsg_Hosts), "U1_Hosts,1,0,127.0.0.1,8080")]
