@@ -112,9 +112,12 @@ Friend Module Fixture
                 Next
             End Sub
         timer.Start()
-        button.PerformClick()
-        Application.DoEvents()
-        timer.Stop()
+        Try
+            button.PerformClick()
+            Application.DoEvents()
+        Finally
+            timer.Dispose()
+        End Try
         Return messages
     End Function
 
@@ -138,5 +141,23 @@ Friend Module Fixture
             Next
         Next
         Return count
+    End Function
+End Module
+
+Friend Module Stored
+    ''' <summary>
+    ''' A day as an import leaves it: the .sdd in Storage_Path\Backup\yyyy-MM and its trips in the
+    ''' database, through Decoder, Analyze and save.
+    ''' </summary>
+    Friend Function Store(vehicle As String, day As Date) As String
+        Dim path = IO.Path.Combine(BRARAREL.My.MySettings.Default.Storage_Path, "Backup", day.ToString("yyyy-MM"), day.ToString("yyyy-MM-dd") & " " & vehicle & ".SDD")
+        Directory.CreateDirectory(IO.Path.GetDirectoryName(path))
+        File.WriteAllBytes(path, Sdd(vehicle, day.AddHours(8), "D001", Trip))
+        Dim decoder As New BRARAREL.Decoder(path)
+        decoder.decode()
+        Dim analyzer As New BRARAREL.Analyze(decoder.records, decoder.vehicleNumber)
+        Assert.True(analyzer.process())
+        analyzer.save()
+        Return path
     End Function
 End Module

@@ -1,0 +1,180 @@
+Imports System.Drawing
+Imports System.Drawing.Printing
+
+''' <summary>
+''' Each job of the program, run from its form on .sdd files made for it.
+''' </summary>
+Public Class JobTests
+    Public Sub New()
+        Assert.NotNull(Folder)
+    End Sub
+
+    <Fact>
+    Public Sub TransportImportsEachFileAndReportsTheOneThatFails()
+        Dim first = WriteSdd("t/a.sdd", "TF-1", #4/1/2016 8:00:00 AM#)
+        Dim second = WriteSdd("t/b.sdd", "TF-1", #4/2/2016 8:00:00 AM#)
+        Dim bad = WriteSdd("t/bad.sdd", "TF-1", #4/3/2016 8:00:00 AM#)
+        Dim bytes = File.ReadAllBytes(bad)
+        bytes(15) = AscW("x"c)
+        File.WriteAllBytes(bad, bytes)
+        Using form As New BRARAREL.TransportForm()
+            form.Show()
+            Assert.Equal({"部分檔案無法正確傳輸"}, Click(form.Button2, form.OpenFileDialog1, {first, bad, second}))
+            Assert.Equal("3 / 3", form.Label1.Text)
+        End Using
+        Dim backup = Path.Combine(BRARAREL.My.MySettings.Default.Storage_Path, "Backup", "2016-04")
+        Assert.True(File.Exists(Path.Combine(backup, "2016-04-01 TF-1.SDD")))
+        Assert.True(File.Exists(Path.Combine(backup, "2016-04-02 TF-1.BMP")))
+        Assert.False(File.Exists(first))
+        Assert.True(File.Exists(bad))
+        Assert.Equal(2, Query("select * from trips where vehicle_number = ?", "TF-1").Rows.Count)
+    End Sub
+
+    <Fact>
+    Public Sub TripCurveDrawsTheDayAndFollowsZoomScrollWheelAndCursor()
+        Store("TC-1", #3/1/2016#)
+        Using form As New BRARAREL.TripCurve()
+            form.Show()
+            form.ListBox1.SelectedValue = "TC-1"
+            form.DateTimePicker1.Value = #3/1/2016#
+            Assert.Empty(Click(form.Button1))
+            Assert.Equal({"08:00:00", "08:00:49", "00:00:50", "0.486 KM", "TC-1"}, {form.Label18.Text, form.Label19.Text, form.Label20.Text, form.Label21.Text, form.Label44.Text})
+            Dim dayInk = CountPixels(form.Curve_Box.Image, Color.Blue)
+            Assert.True(dayInk > 0)
+
+            form.TrackBar1.Value = 8
+            Raise(form, "TrackBar1_Scroll", EventArgs.Empty)
+            form.HScrollBar1.Value = 28800
+            Raise(form, "HScrollBar1_Scroll", New ScrollEventArgs(ScrollEventType.ThumbPosition, 28800))
+            Assert.Equal(1800, form.HScrollBar1.LargeChange)
+            Assert.True(CountPixels(form.Curve_Box.Image, Color.Blue) > dayInk)
+
+            form.Draw_Line(New MouseEventArgs(MouseButtons.Right, 1, 30 + (form.Curve_Box.Width - 60) * 25 \ 1800, 100, 0))
+            Assert.InRange(CInt(Field(form, "Current_Second")), 28824, 28826)
+            Assert.True(CBool(Field(form, "Has_Show_Line")))
+
+            Raise(form, "Curve_Box_MouseWheel", New MouseEventArgs(MouseButtons.None, 0, 0, 0, -120))
+            Assert.Equal(30600, form.HScrollBar1.Value)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TripCurveSaysWhenTheDayHasNoFile()
+        Store("TC-2", #3/1/2016#)
+        Using form As New BRARAREL.TripCurve()
+            form.Show()
+            form.ListBox1.SelectedValue = "TC-2"
+            form.DateTimePicker1.Value = #3/2/2016#
+            Assert.Equal({"檔案不存在"}, Click(form.Button1))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub PrintPreviewShowsTheChartPage()
+        Store("PR-1", #3/1/2016#)
+        Using form As New BRARAREL.TripCurve()
+            form.Show()
+            form.ListBox1.SelectedValue = "PR-1"
+            form.DateTimePicker1.Value = #3/1/2016#
+            Click(form.Button1)
+            Click(form.Button2)
+            Assert.True(form.PrintPreviewDialog1.Visible)
+            Dim controller As New PreviewPrintController()
+            form.PrintDocument1.PrintController = controller
+            form.PrintDocument1.Print()
+            Dim pages = controller.GetPreviewPageInfo()
+            Assert.Single(pages)
+            Assert.True(CountPixels(pages(0).Image, Color.Blue) > 0)
+            form.PrintPreviewDialog1.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DetailTableListsTripsAndEventsOfTheVehicles()
+        Store("DT-1", #5/1/2016#)
+        Store("DT-2", #5/2/2016#)
+        Using form As New BRARAREL.Form2()
+            form.Show()
+            form.ListBox1.SelectedValue = "DT-1"
+            form.DateTimePicker1.Value = #5/1/2016#
+            form.DateTimePicker2.Value = #5/2/2016#
+            Click(form.Button1)
+            Dim trips = form.DataGridView1.Rows.Cast(Of DataGridViewRow)().Select(Function(r) String.Join("|", r.Cells.Cast(Of DataGridViewCell)().Select(Function(c) c.Value))).ToList()
+            Assert.Equal({"DT-1||||", "|2016-05-01|08:00:00 ~ 08:00:50|[D001]|3"}, trips.Take(2))
+            Assert.Equal(3, form.DataGridView2.Rows.Cast(Of DataGridViewRow)().Count(Function(r) Not r.IsNewRow))
+            Assert.Equal("超速", form.DataGridView2.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells(2).Value) = "2016-05-01 08:00:25").Cells(3).Value)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub StatisticsTableSumsWorkTimeTripsAndEvents()
+        Store("ST-1", #6/1/2016#)
+        Store("ST-1", #6/2/2016#)
+        Using form As New BRARAREL.Form3()
+            form.Show()
+            form.ListBox1.SelectedValue = "ST-1"
+            form.DateTimePicker1.Value = #6/1/2016#
+            form.DateTimePicker2.Value = #6/2/2016#
+            Click(form.Button1)
+            Dim row = form.DataGridView1.Rows(0)
+            Assert.Equal({"ST-1", "0 day 00:02", "2", "6"}, row.Cells.Cast(Of DataGridViewCell)().Select(Function(c) CStr(c.Value)))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub VehicleFormSavesAddedAndEditedVehicles()
+        Using form As New BRARAREL.VehicleForm()
+            form.Show()
+            form._BRARARELDataSet.vehicles.AddvehiclesRow("VF-1", "80")
+            form.Button2.PerformClick()
+        End Using
+        Using form As New BRARAREL.VehicleForm()
+            form.Show()
+            Dim row = form._BRARARELDataSet.vehicles.FindBynumber("VF-1")
+            Assert.Equal("80", row.speed_limit)
+            row.speed_limit = "70"
+            form.Button2.PerformClick()
+        End Using
+        Assert.Equal("70", Query("select speed_limit from vehicles where number = ?", "VF-1").Rows(0)(0))
+    End Sub
+
+    <Fact>
+    Public Sub SettingsAreSavedAndReadBackOnTheNextStart()
+        Dim settings = BRARAREL.My.MySettings.Default
+        Dim storage = settings.Storage_Path
+        Try
+            Using form As New BRARAREL.SettingForm()
+                form.Show()
+                form.TextBox1.Text = Path.Combine(Folder, "Elsewhere")
+                form.TextBox2.Text = "80"
+                form.TextBox3.Text = "3500"
+                form.TextBox4.Text = "50"
+                form.TextBox5.Text = "70"
+                form.Button2.PerformClick()
+            End Using
+            settings.Reload()
+            Using form As New BRARAREL.SettingForm()
+                form.Show()
+                Assert.Equal({Path.Combine(Folder, "Elsewhere"), "80", "3500", "50", "70"}, {form.TextBox1.Text, form.TextBox2.Text, form.TextBox3.Text, form.TextBox4.Text, form.TextBox5.Text})
+            End Using
+        Finally
+            settings.Reset()
+            settings.Storage_Path = storage
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub LogReportShowsThirtyMinutesOfSamplesWithTheTitle()
+        Dim file = WriteSdd("lr.sdd", "LR-1", #7/1/2016 8:00:00 AM#)
+        Using form As New BRARAREL.LogReport()
+            form.Show()
+            Click(form.Button1, form.OpenFileDialog1, {file})
+            form.DateTimePicker1.Value = #7/1/2016 7:59:00 AM#
+            Click(form.Button2)
+            Assert.Equal("[LR-1] 2016-07-01", form.ReportViewer1.Controls.OfType(Of Label)().Single().Text)
+            Dim table = form.ReportViewer1.Controls.OfType(Of DataGridView)().Single()
+            Assert.Equal(51, table.Rows.Count)
+            Assert.Equal({"08:00:25", "95", "3500", "v", ""}, table.Rows(25).Cells.Cast(Of DataGridViewCell)().Take(5).Select(Function(c) CStr(c.Value)))
+        End Using
+    End Sub
+End Class
