@@ -23,7 +23,7 @@ Public Class Analyze
             Dim vehicles As _BRARARELDataSet.vehiclesRow() = VehiclesTableAdapter.GetData.Select("number='" & Replace(VehicleNumber, "'", "''") & "'")
             If vehicles.Length > 0 Then
                 Dim vehicle = vehicles.First
-                If Val(vehicle.speed_limit) > 0 Then
+                If Not vehicle.Isspeed_limitNull AndAlso Val(vehicle.speed_limit) > 0 Then
                     SpeedLimit = Val(vehicle.speed_limit)
                 End If
             End If

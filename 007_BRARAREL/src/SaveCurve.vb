@@ -5,7 +5,7 @@ Imports System.Drawing.Drawing2D
 Imports System.Math
 Public Class SaveCurve
     Private decoder As Decoder
-    Private IO_mf, Speed_mf, RPM_mf, AVGSpeed_mf, AVGRPM_mf As Metafile
+    Private IO_mf, Speed_mf, RPM_mf, AVGSpeed_mf, AVGRPM_mf As CurveImage
     Private Speed_Limit As Integer = 150
     Private RPM_Limit As Integer = 15000
     Private All_Data_Range As Integer = 86400
@@ -48,17 +48,17 @@ Public Class SaveCurve
 
         ' Each metafile's frame is one unit per second of the day wide and one unit per km/h or
         ' RPM tall. Curves are drawn in raw values and scaled only when placed on the bitmap.
-        Speed_mf = New Metafile(st, hdc, New Rectangle(0, 0, All_Data_Range, Speed_Limit + 1), MetafileFrameUnit.Pixel)
-        RPM_mf = New Metafile(st, hdc, New Rectangle(0, 0, All_Data_Range, RPM_Limit + 1), MetafileFrameUnit.Pixel)
-        AVGSpeed_mf = New Metafile(st, hdc, New Rectangle(0, 0, All_Data_Range, Speed_Limit + 1), MetafileFrameUnit.Pixel)
-        AVGRPM_mf = New Metafile(st, hdc, New Rectangle(0, 0, All_Data_Range, RPM_Limit + 1), MetafileFrameUnit.Pixel)
+        Speed_mf = New CurveImage(st, hdc, New Rectangle(0, 0, All_Data_Range, Speed_Limit + 1), MetafileFrameUnit.Pixel)
+        RPM_mf = New CurveImage(st, hdc, New Rectangle(0, 0, All_Data_Range, RPM_Limit + 1), MetafileFrameUnit.Pixel)
+        AVGSpeed_mf = New CurveImage(st, hdc, New Rectangle(0, 0, All_Data_Range, Speed_Limit + 1), MetafileFrameUnit.Pixel)
+        AVGRPM_mf = New CurveImage(st, hdc, New Rectangle(0, 0, All_Data_Range, RPM_Limit + 1), MetafileFrameUnit.Pixel)
         g.ReleaseHdc(hdc)
         g.Dispose()
 
-        Dim x_g As Graphics = Graphics.FromImage(Speed_mf)
-        Dim x_g_RPM As Graphics = Graphics.FromImage(RPM_mf)
-        Dim x_g_avg As Graphics = Graphics.FromImage(AVGSpeed_mf)
-        Dim x_g_RPM_avg As Graphics = Graphics.FromImage(AVGRPM_mf)
+        Dim x_g As CurveImage = Speed_mf
+        Dim x_g_RPM As CurveImage = RPM_mf
+        Dim x_g_avg As CurveImage = AVGSpeed_mf
+        Dim x_g_RPM_avg As CurveImage = AVGRPM_mf
 
         Dim iCount As Integer = 0
         Dim p As New Point, p_r As New Point, p_avg As New Point, p_r_avg As New Point

@@ -15,10 +15,10 @@ Public Class TripCurve
     ''' PrintPage only read them.
     ''' </summary>
     Private IO_mf As System.Drawing.Imaging.Metafile
-    Private Speed_mf As System.Drawing.Imaging.Metafile
-    Private RPM_mf As System.Drawing.Imaging.Metafile
-    Private AVGSpeed_mf As System.Drawing.Imaging.Metafile
-    Private AVGRPM_mf As System.Drawing.Imaging.Metafile
+    Private Speed_mf As CurveImage
+    Private RPM_mf As CurveImage
+    Private AVGSpeed_mf As CurveImage
+    Private AVGRPM_mf As CurveImage
     ''' <summary>
     ''' This sets the speed metafile height to Speed_Limit + 1 rows. A speed v is plotted at y =
     ''' Speed_Limit - v, so 0 km/h is the bottom row and 150 is row 0.
@@ -133,21 +133,21 @@ Public Class TripCurve
         Dim Ws_M As New System.IO.MemoryStream()
 
         ' The frame is 86400 wide by Speed_Limit + 1 high. For example, 60 km/h lands at y = 90.
-        Speed_mf = New System.Drawing.Imaging.Metafile(Ws_M, hDC, New Rectangle(0, 0, All_Data_Range, Speed_Limit + 1), System.Drawing.Imaging.MetafileFrameUnit.Pixel)
+        Speed_mf = New CurveImage(Ws_M, hDC, New Rectangle(0, 0, All_Data_Range, Speed_Limit + 1), System.Drawing.Imaging.MetafileFrameUnit.Pixel)
         ' The RPM frame is 15001 high. For example, 3000 RPM lands at y = 12000.
-        RPM_mf = New System.Drawing.Imaging.Metafile(Ws_M, hDC, New Rectangle(0, 0, All_Data_Range, 15000 + 1), System.Drawing.Imaging.MetafileFrameUnit.Pixel)
+        RPM_mf = New CurveImage(Ws_M, hDC, New Rectangle(0, 0, All_Data_Range, 15000 + 1), System.Drawing.Imaging.MetafileFrameUnit.Pixel)
 
-        AVGSpeed_mf = New System.Drawing.Imaging.Metafile(Ws_M, hDC, New Rectangle(0, 0, All_Data_Range, Speed_Limit + 1), System.Drawing.Imaging.MetafileFrameUnit.Pixel)
-        AVGRPM_mf = New System.Drawing.Imaging.Metafile(Ws_M, hDC, New Rectangle(0, 0, All_Data_Range, 15000 + 1), System.Drawing.Imaging.MetafileFrameUnit.Pixel)
+        AVGSpeed_mf = New CurveImage(Ws_M, hDC, New Rectangle(0, 0, All_Data_Range, Speed_Limit + 1), System.Drawing.Imaging.MetafileFrameUnit.Pixel)
+        AVGRPM_mf = New CurveImage(Ws_M, hDC, New Rectangle(0, 0, All_Data_Range, 15000 + 1), System.Drawing.Imaging.MetafileFrameUnit.Pixel)
 
         g.ReleaseHdc(hDC)
         g.Dispose()
 
-        Dim SpeedG As System.Drawing.Graphics = System.Drawing.Graphics.FromImage(Speed_mf)
-        Dim RPMG As System.Drawing.Graphics = System.Drawing.Graphics.FromImage(RPM_mf)
+        Dim SpeedG As CurveImage = Speed_mf
+        Dim RPMG As CurveImage = RPM_mf
 
-        Dim AVGSpeedG As System.Drawing.Graphics = System.Drawing.Graphics.FromImage(AVGSpeed_mf)
-        Dim AVGRPMG As System.Drawing.Graphics = System.Drawing.Graphics.FromImage(AVGRPM_mf)
+        Dim AVGSpeedG As CurveImage = AVGSpeed_mf
+        Dim AVGRPMG As CurveImage = AVGRPM_mf
 
 
         ' DrawThreshold is never changed, so the Mod 8 test always passes and every record gets a
