@@ -277,7 +277,12 @@ Public Class SaveCurve
         '畫上 車號 與日期 時間
         x_g.DrawString("車號 : " & decoder.vehicleNumber & "　　日期 : " & Format(decoder.DataDate, "yyyy年MM月dd日"), FontA, Brushes.Black, 385, Curve_Box.Height + 10, StringFormatA)
 
-        BMPB.Save(dest)
+        ' Saved through a FileStream, as libgdiplus takes a file name as it stands and a path
+        ' written with backslashes only resolves under Mono through the framework (MONO_IOMAP).
+        ' Save(String) wrote this in-memory bitmap as PNG.
+        Using file As New IO.FileStream(dest, IO.FileMode.Create)
+            BMPB.Save(file, ImageFormat.Png)
+        End Using
 
         x_g.Dispose()
     End Sub
