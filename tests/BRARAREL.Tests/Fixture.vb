@@ -15,7 +15,7 @@ Friend Module Fixture
     Private Function MakeFolder() As String
         Dim path = IO.Path.Combine(IO.Path.GetTempPath(), "brararel-tests-" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(path)
-        AddHandler AppDomain.CurrentDomain.ProcessExit, Sub() Directory.Delete(path, True)
+        AddHandler AppDomain.CurrentDomain.DomainUnload, Sub() Directory.Delete(path, True)
         AppDomain.CurrentDomain.SetData("DataDirectory", path)
         Dim settings = BRARAREL.My.MySettings.Default
         settings.Storage_Path = IO.Path.Combine(path, "Storage")
