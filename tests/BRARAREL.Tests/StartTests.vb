@@ -28,6 +28,11 @@ Public Class StartTests
     End Sub
 
     <Fact>
+    Public Sub StorageFolderIsAFullPath()
+        Assert.True(Path.IsPathRooted(New BRARAREL.My.MySettings().Storage_Path))
+    End Sub
+
+    <Fact>
     Public Sub ReplacementRunsInsertSelectDeleteAndAlter()
         Using connection = Db()
             Dim command As Object = connection.CreateCommand()
