@@ -71,11 +71,11 @@ namespace RaldaDex
             InitializeComponent();
         }
 
-        protected override void OnClosing(System.ComponentModel.CancelEventArgs e)
+        protected override void OnFormClosing(FormClosingEventArgs e)
         {
-            // Closing only hides the form, so the same instance and its device connection are kept
-            // for the next show.
-            e.Cancel = true;
+            // Closing by the user only hides the form, so the same instance and its device
+            // connection are kept for the next show. It closes for real when the main window closes.
+            e.Cancel = e.CloseReason == CloseReason.UserClosing;
             this.Hide();
         }
 
@@ -502,6 +502,7 @@ namespace RaldaDex
             // The default name is <ModemID>_<yyyyMMdd>.Bin in the Export folder, taken from the
             // first record and the requested date.
             saveFileDialog1.FileName = Application.StartupPath + "\\Export\\" + SARTCData[0].ModemID.ToString() + "_" + FPickDate.ToString("yyyyMMdd") + ".Bin";
+            Directory.CreateDirectory(Application.StartupPath + "\\Export");
 
             if (saveFileDialog1.ShowDialog() == System.Windows.Forms.DialogResult.OK)
             {

@@ -90,11 +90,11 @@ namespace RaldaDex
 
         }
 
-        protected override void OnClosing(CancelEventArgs e)
+        protected override void OnFormClosing(FormClosingEventArgs e)
         {
-            // Closing only hides the form, so loaded data and the chart survive reopening it.
-            // Closing it for real needs Dispose or application exit.
-            e.Cancel = true;
+            // Closing by the user only hides the form, so loaded data and the chart survive
+            // reopening it. It closes for real when the main window closes.
+            e.Cancel = e.CloseReason == CloseReason.UserClosing;
             this.Hide();
         }
 
@@ -379,8 +379,7 @@ namespace RaldaDex
             Ser1.YValueType = ChartValueType.Int32;
             Ser1.ChartType = SeriesChartType.Line;
             Ser1.IsValueShownAsLabel = false;
-            // The loop starts at 1, so the first record is never plotted.
-            for (int i = 1; i < FARTCDatas.Length; i++)
+            for (int i = 0; i < FARTCDatas.Length; i++)
             {
                 if ((FARTCDatas[i].RTCTime >= FromDate) && (FARTCDatas[i].RTCTime <= ToDate))
                 {

@@ -44,8 +44,6 @@ namespace RaldaDex
 		#region Events
 		void StripMenuItem_DeviceLog_Click(object sender, EventArgs e)
 		{
-			// Show on a child form that was closed earlier throws because the form is disposed;
-			// the exception is swallowed, so the click does nothing.
 			try{
 				FGetLog.Show();
 			}catch{}
@@ -58,6 +56,9 @@ namespace RaldaDex
 		}
 		void MenuItem_TextFile_Click(object sender, EventArgs e)
 		{
+			// This child is disposed when its window is closed, so the next click makes a new one.
+			if(FTextTransfer.IsDisposed)
+				FTextTransfer = new fo_TextTransfer() { MdiParent = this };
 			try{
 				FTextTransfer.Show();
 			}catch{}
