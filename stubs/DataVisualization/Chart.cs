@@ -51,6 +51,9 @@ namespace System.Windows.Forms.DataVisualization.Charting
 		{
 			item.Owner = Owner;
 			base.InsertItem(index, item);
+			// A new area is redrawn, as the real control redraws on every change.
+			if (Owner != null)
+				Owner.Invalidate();
 		}
 	}
 	public class SeriesCollection : NamedCollection<Series> { }
