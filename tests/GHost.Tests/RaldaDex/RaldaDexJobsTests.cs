@@ -135,6 +135,8 @@ namespace GHost.Tests.RaldaDex
                     calendar.SetDate(new DateTime(2023, 5, 7));
                     Ui.Click(form, "bu_getLog_Click");
                     Assert.True(Ui.WaitFor(() => modals.Texts.Contains("讀取完成"), 10000), string.Join("|", modals.Texts));
+                    Assert.Equal(new[] { "序號", "車機編號", "時間", "車速", "累計里程", "報告類型", "經度", "緯度", "衛星數", "電壓" },
+                        list.Columns.Cast<ColumnHeader>().Select(c => c.Text));
                     Assert.Equal(90, list.Items.Count);
                     Assert.Equal("筆數: 90", count.Text);
                     Assert.Equal(new[] { "1", "357000000000001", "2023/05/07 08:00:00", "70", "100.0", null, null, null, null, null },
