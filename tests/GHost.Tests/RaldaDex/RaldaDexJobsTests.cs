@@ -181,6 +181,7 @@ namespace GHost.Tests.RaldaDex
             {
                 form.Dispose();
                 tracker.Kill();
+                File.Delete(link);
             }
         }
 
