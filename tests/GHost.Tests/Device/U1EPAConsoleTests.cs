@@ -65,6 +65,7 @@ namespace GHost.Tests.Device
             {
                 comm.Stop();
                 tracker.Kill();
+                File.Delete(link);
             }
         }
     }
