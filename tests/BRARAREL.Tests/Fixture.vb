@@ -112,6 +112,8 @@ Friend Module Fixture
                     End If
                 Next
             End Sub
+        ' Mono's dialog hangs opening typed paths from a last folder that is gone: start it in theirs.
+        If dialog IsNot Nothing Then dialog.InitialDirectory = Path.GetDirectoryName(files(0))
         timer.Start()
         Try
             button.PerformClick()
