@@ -392,14 +392,16 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.U1EPA
 			string cmdstr = "";
 			switch (conntype)
 			{
-				// MakePositionMsg hands on the single-byte text that AnalysisMsgSingle re-encodes
-				// for every transport, so sms and console lines are read as ASCII too.
 				case EMsgConnectionType.tcp:
 				case EMsgConnectionType.udp:
+				{
+					cmdstr=System.Text.Encoding.ASCII.GetString(data);
+					break;
+				}
 				case EMsgConnectionType.sms:
 				case EMsgConnectionType.console:
 				{
-					cmdstr=System.Text.Encoding.ASCII.GetString(data);
+					cmdstr=System.Text.Encoding.Unicode.GetString(data);
 					break;
 				}
 			}

@@ -109,8 +109,8 @@ namespace GHost.Tests.RaldaDex
             Assert.True(main.IsDisposed);
         }
 
-        // Job 2: 讀取行車記錄 against the tracker stand-in: open its port, read a day (a row a second
-        // and the count), 存檔 the encrypted .Bin into the Export folder, a day without records, 關閉.
+        // Job 2: 讀取行車記錄 against the tracker stand-in: open its port, read a day of records with
+        // an event report id (a row a second and the count), 存檔 the encrypted .Bin into the Export folder, a day without records, 關閉.
         [Fact]
         public void GetLogReadsSavesAndCloses()
         {
@@ -118,7 +118,7 @@ namespace GHost.Tests.RaldaDex
             TInitSetting.ReportIDTable.Clear();
             TInitSetting.GetINI(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "RaldaDex.INI"));
             string link = Path.Combine(Path.GetTempPath(), "ttyRaldaDex" + Process.GetCurrentProcess().Id);
-            Process tracker = U1EPAConsoleTests.StartTracker(link, "--day 2023-05-07 --records 3");
+            Process tracker = U1EPAConsoleTests.StartTracker(link, "--day 2023-05-07 --records 3 --report 164");
             Fo_GetLog form = new Fo_GetLog();
             try
             {
@@ -141,7 +141,7 @@ namespace GHost.Tests.RaldaDex
                     Assert.Equal("筆數: 90", count.Text);
                     Assert.Equal(new[] { "1", "357000000000001", "2023/05/07 08:00:00", "70", "100.0", null, null, null, null, null },
                         Cells(list.Items[0]).Select(s => s == "" ? null : s).ToArray());
-                    Assert.Equal(new[] { "30", "357000000000001", "2023/05/07 08:00:29", "55", "100.5", "1:記錄位置", "121.5654", "25.033", "8", "12600" },
+                    Assert.Equal(new[] { "30", "357000000000001", "2023/05/07 08:00:29", "55", "100.5", "164:進入電子圍籬", "121.5654", "25.033", "8", "12600" },
                         Cells(list.Items[29]));
 
                     // The default name is in the Export folder beside the program (here the test

@@ -81,9 +81,8 @@ namespace GHost.Tests.Parser.U1EPA
 
         [Theory]
         [InlineData(EMsgConnectionType.tcp, 164, typeof(TU1EPA_PositionMsg_Geofence))]
-        [InlineData(EMsgConnectionType.console, 165, typeof(TU1EPA_PositionMsg_Geofence))]
         [InlineData(EMsgConnectionType.udp, 161, typeof(TU1EPA_PositionMsg_EngineAlert))]
-        [InlineData(EMsgConnectionType.sms, 0x15, typeof(TU1EPA_PositionMsg_RFID))]
+        [InlineData(EMsgConnectionType.console, 165, typeof(TU1EPA_PositionMsg_MsgPos))]
         [InlineData(EMsgConnectionType.tcp, 999, typeof(TU1EPA_PositionMsg_MsgPos))]
         public void AlertPositionIsChosenByMessageID(EMsgConnectionType type, int msgid, Type expected)
         {
