@@ -409,7 +409,12 @@ namespace Cydatro.AVLS.GHost.CommBase
             {
                 port.Open();
                 // Mono never raises DataReceived: a thread polls BytesToRead and calls the same handler.
-                if (Type.GetType("Mono.Runtime") != null) (MonoPoll = new Thread(PollPort) { IsBackground = true }).Start();
+                if (Type.GetType("Mono.Runtime") != null)
+                {
+                    MonoPoll = new Thread(PollPort);
+                    MonoPoll.IsBackground = true;
+                    MonoPoll.Start();
+                }
                 byte[] tmp = new byte[1];
                 // A Ctrl-Z is sent first to end any message prompt the modem may still be waiting
                 // on.
@@ -1056,7 +1061,19 @@ namespace Cydatro.AVLS.GHost.CommBase
         private void PollPort()
         {
             while (port.IsOpen && MonoPoll == Thread.CurrentThread)
-                try { if (port.BytesToRead > 0) Port_ReceivedData(port, null); else Thread.Sleep(20); } catch { Thread.Sleep(20); }
+            {
+                try
+                {
+                    if (port.BytesToRead > 0)
+                        Port_ReceivedData(port, null);
+                    else
+                        Thread.Sleep(20);
+                }
+                catch
+                {
+                    Thread.Sleep(20);
+                }
+            }
         }
         private void Port_ReceivedData(object sender, SerialDataReceivedEventArgs e)
         {

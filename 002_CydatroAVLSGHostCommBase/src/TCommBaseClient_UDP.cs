@@ -19,8 +19,8 @@ namespace Cydatro.AVLS.GHost.CommBase
 		public override void Disconnect()
 		{
 			if(FCommStatus == ECommStatus.Open) {
-				if(Fclient != null)Fclient.Close();
 				FCommStatus = ECommStatus.Close;
+				if(Fclient != null)Fclient.Close();
 			}
 		}
 		

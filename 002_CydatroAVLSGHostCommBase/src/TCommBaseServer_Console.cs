@@ -43,7 +43,12 @@ namespace Cydatro.AVLS.GHost.CommBase
 				port.Open();
 				port.DataReceived += Port_ReceivedData;
 				//Mono不會觸發DataReceived：改由執行緒輪詢BytesToRead，呼叫同一處理函式
-				if (Type.GetType("Mono.Runtime") != null) (MonoPoll = new System.Threading.Thread(PollPort) { IsBackground = true }).Start();
+				if (Type.GetType("Mono.Runtime") != null)
+				{
+					MonoPoll = new System.Threading.Thread(PollPort);
+					MonoPoll.IsBackground = true;
+					MonoPoll.Start();
+				}
 				FCommStatus = ECommStatus.Open;
 				return true;
 			}
@@ -98,7 +103,19 @@ namespace Cydatro.AVLS.GHost.CommBase
 		private void PollPort()
 		{
 			while (port.IsOpen && MonoPoll == System.Threading.Thread.CurrentThread)
-				try { if (port.BytesToRead > 0) Port_ReceivedData(port, null); else System.Threading.Thread.Sleep(20); } catch { System.Threading.Thread.Sleep(20); }
+			{
+				try
+				{
+					if (port.BytesToRead > 0)
+						Port_ReceivedData(port, null);
+					else
+						System.Threading.Thread.Sleep(20);
+				}
+				catch
+				{
+					System.Threading.Thread.Sleep(20);
+				}
+			}
 		}
 		
 		private void Port_ReceivedData(object sender, SerialDataReceivedEventArgs e)

@@ -72,9 +72,8 @@ namespace Cydatro.AVLS.GHost.CommBase
 			sms.HandshakeMode = FHostSetting.HandshakeMode;
 
 			try {
-				sms.OpenPort();			
-				FCommStatus = ECommStatus.Open;
-				return true;
+				FCommStatus = sms.OpenPort() ? ECommStatus.Open : ECommStatus.Close;
+				return FCommStatus == ECommStatus.Open;
 
 			} catch (System.Exception) {
 				FCommStatus = ECommStatus.Close;

@@ -55,7 +55,8 @@ namespace Cydatro.AVLS.GHost.CommBase
 		{
 			ClosePort();
 			try {
-				Fserver = new UdpClient(new IPEndPoint(FLocalHost, FPort));
+				Fserver = new UdpClient(FLocalHost.AddressFamily) { ExclusiveAddressUse = true };
+				Fserver.Client.Bind(new IPEndPoint(FLocalHost, FPort));
 				Fserver.Client.ReceiveBufferSize = FBufferSize;
 			} catch (Exception e) {
 				if(OnError != null) OnError(null, new TCommBaseException(e, ECommBaseErrorCode.ListenError));

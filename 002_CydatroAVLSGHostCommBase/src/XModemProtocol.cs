@@ -85,8 +85,10 @@ namespace Cydatro.AVLS.GHost.CommBase
                         Result[I + 3] = (Byte)ECtrl.CTRLZ;
                 }
 
-                // The checksum covers only the caller's data bytes, not the SUB padding.
-                Result[1027] = GetCheckSum(data);
+                // The checksum covers the 1024 bytes sent, SUB padding included.
+                Byte[] Block = new Byte[1024];
+                Array.Copy(Result, 3, Block, 0, 1024);
+                Result[1027] = GetCheckSum(Block);
 
                 return Result;
             }

@@ -39,7 +39,7 @@ namespace Cydatro.AVLS.GHost.CommBase.AVL
         /// Constructor for TCommBaseServer_Console_AVL() 
         /// </summary>
         public TCommBaseServer_Console_AVL(THostSetting_Console HostSetting)
-            : base()
+            : this()
         {
             FConnectionType = EConnectionType.console;            
             this.FHostSetting = HostSetting;

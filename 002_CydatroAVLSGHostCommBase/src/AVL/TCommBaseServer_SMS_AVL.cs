@@ -42,7 +42,7 @@ namespace Cydatro.AVLS.GHost.CommBase.AVL
         /// Constructor for TCommBaseServer_SMS_AVL() 
         /// </summary>
         public TCommBaseServer_SMS_AVL(THostSetting_SMS HostSetting)
-            : base()
+            : this()
         {
             FConnectionType = EConnectionType.sms;  
             this.FHostSetting = HostSetting;

@@ -40,7 +40,7 @@ namespace Cydatro.AVLS.GHost.CommBase.AVL
         }
 
         public TCommBaseServer_TCP_AVL(THostSetting_TCP HostSetting)
-            : base()
+            : this()
         {
             FConnectionType = EConnectionType.tcp;
             this.LocalHost = HostSetting.LocalHost;

@@ -40,7 +40,7 @@ namespace Cydatro.AVLS.GHost.CommBase.AVL
         }
 
         public TCommBaseServer_UDP_AVL(THostSetting_UDP HostSetting)   
-            : base ()
+            : this()
         {
             FConnectionType = EConnectionType.udp;
             this.LocalHost = HostSetting.LocalHost;

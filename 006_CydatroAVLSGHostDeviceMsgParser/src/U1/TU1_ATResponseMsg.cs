@@ -144,6 +144,8 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.U1
                             return new TU1_ATResponseMsg_SMSDST(msginfo, data);
                         case ECommandType.U1_PDSR:
                             return new TU1_ATResponseMsg_PDSR(msginfo, data);
+                        case ECommandType.U1_HeartBeat:
+                            return new TU1_ATResponseMsg_HeartBeat(msginfo, data);
                         case ECommandType.U1_GPRSEN:
                             return new TU1_ATResponseMsg_GPRSEN(msginfo, data);
                         case ECommandType.U1_APN:

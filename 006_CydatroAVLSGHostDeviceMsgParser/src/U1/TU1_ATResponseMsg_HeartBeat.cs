@@ -50,8 +50,7 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.U1
 		}
 
 		/// <summary>
-		/// Unlike the other replies, this splits the whole string without GetCommandValue, so the
-		/// fields are read from the raw text after "$".
+		/// The fields are read from the value after "=", as the other replies do.
 		/// </summary>
 		public static SU1_Command_HeartBeat Parser(string ATCommand)
 		{
@@ -62,7 +61,7 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.U1
 					TByteArray.CutString(ref ATCommand, 1);
 
          
-			List<string> CommandArray = TByteArray.divideSring(ATCommand,",");
+			List<string> CommandArray = TByteArray.divideSring(TU1_ATResponseMsg.GetCommandValue(ATCommand),",");
 			// All three fields are needed before any is set; fewer leave every field at zero.
 			if (CommandArray.Count >= 3)
 			{

@@ -88,6 +88,8 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.U1EPA
                     return new TU1EPA_ATResponseMsg_SMSDST(msginfo, data);
                case ECommandType.U1EPA_PDSR:
                    return new TU1EPA_ATResponseMsg_PDSR(msginfo, data);
+               case ECommandType.U1EPA_HeartBeat:
+                   return new TU1EPA_ATResponseMsg_HeartBeat(msginfo, data);
                case ECommandType.U1EPA_GPRSEN:
                    return new TU1EPA_ATResponseMsg_GPRSEN(msginfo, data);
                 case ECommandType.U1EPA_APN:

@@ -257,18 +257,15 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.U1EPA
             CommandType = ECommandType.U1EPA_HeartBeat;
             string str = "";
 
-            // TCP and UDP bodies are decoded as ASCII, while SMS and console bodies are UTF-16
-            // (Encoding.Unicode). Any other connection type leaves str empty, and every field
-            // becomes 0.
+            // The parser hands every transport's body on as single-byte text, so it is decoded as
+            // ASCII. Any other connection type leaves str empty, and every field becomes 0.
             switch (msginfo.ConnectionType)
             {
                 case EMsgConnectionType.tcp:
                 case EMsgConnectionType.udp:
-                    str = System.Text.Encoding.ASCII.GetString(data);
-                    break;
                 case EMsgConnectionType.sms:
                 case EMsgConnectionType.console:
-                    str = System.Text.Encoding.Unicode.GetString(data);
+                    str = System.Text.Encoding.ASCII.GetString(data);
                     break;
             }
             BaseData = Parser(str);
@@ -311,9 +308,8 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.U1EPA
             if (ATCommand.Length > 1 && ATCommand[0] == '$')
                 ATCommand = ATCommand.Substring(1);
 
-            // The whole text is split here without GetCommandValue, so the first field is read as
-            // Period only if the body contains just the values.
-            List<string> commands = TByteArray.divideSring(ATCommand, ",");
+            string value = GetCommandValue(ATCommand);
+            List<string> commands = TByteArray.divideSring(value, ",");
             if (commands.Count >= 3)
             {
                 msg.Period = Int32.Parse(commands[0]);

@@ -1,10 +1,16 @@
 using System;
 using System.Collections.Concurrent;
+using System.Diagnostics;
+using System.IO;
+using System.IO.Ports;
 using System.Net;
 using System.Net.Sockets;
+using System.Text;
+using System.Threading;
 using Cydatro.AVLS.GHost.CommBase;
 using Cydatro.AVLS.GHost.CommBase.AVL;
 using Cydatro.AVLS.GHost.Connection;
+using GHost.Tests.Device;
 using Xunit;
 
 namespace GHost.Tests.CommBase
@@ -20,8 +26,9 @@ namespace GHost.Tests.CommBase
             return port;
         }
 
-        // Jobs 1 and 2: an AVL server hands the client's bytes up with the connection, the
-        // connection center finds it, and the reply sent to it reaches the client.
+        // Jobs 1 and 2: an AVL server (built with its host setting) hands the client's bytes up
+        // with the connection, the connection center finds it, and the reply sent to it reaches
+        // the client.
         [Theory]
         [InlineData(EConnectionType.tcp)]
         [InlineData(EConnectionType.udp)]
@@ -32,14 +39,12 @@ namespace GHost.Tests.CommBase
             TCommBaseClient client;
             if (type == EConnectionType.tcp)
             {
-                server = new TCommBaseServer_TCP_AVL();
-                server.HostSet(new THostSetting_TCP(IPAddress.Loopback, port));
+                server = new TCommBaseServer_TCP_AVL(new THostSetting_TCP(IPAddress.Loopback, port));
                 client = new TCommBaseClient_TCP_AVL();
             }
             else
             {
-                server = new TCommBaseServer_UDP_AVL();
-                server.HostSet(new THostSetting_UDP(IPAddress.Loopback, port));
+                server = new TCommBaseServer_UDP_AVL(new THostSetting_UDP(IPAddress.Loopback, port));
                 client = new TCommBaseClient_UDP_AVL();
             }
             TConnectionCenter center = new TConnectionCenter();
@@ -76,6 +81,91 @@ namespace GHost.Tests.CommBase
                 client.Disconnect();
                 server.ClosePort();
             }
+        }
+
+        // The SMS and console servers built with their host setting hand data up too: an SMS from
+        // the modem stand-in, a line from the tracker stand-in (both open COM8 here).
+        [Theory]
+        [InlineData(EConnectionType.sms)]
+        [InlineData(EConnectionType.console)]
+        public void SerialServerBuiltWithItsSettingHandsUpData(EConnectionType type)
+        {
+            string link = Path.Combine(Environment.CurrentDirectory, "COM8");
+            Process stand = type == EConnectionType.sms
+                ? U1EPASmsTests.StartModem(link, "--sms +886912345678 hello", new BlockingCollection<string>())
+                : U1EPAConsoleTests.StartTracker(link, "--day 2023-05-07 --records 1");
+            TCommBaseServer server = type == EConnectionType.sms
+                ? (TCommBaseServer)new TCommBaseServer_SMS_AVL(new THostSetting_SMS(115200, 8, "", ESMSCommunicationMode.TEXT, Handshake.None))
+                : new TCommBaseServer_Console_AVL(new THostSetting_Console(115200, 8) { PortName = link });
+            BlockingCollection<string> got = new BlockingCollection<string>();
+            ((ICommBase_AVL)server).DataReceiveHandler = (msg, conn) => got.Add(Encoding.Unicode.GetString(msg));
+            ((ICommBase_AVL)server).DataErrorHandler = (ex, conn) => { };
+            try
+            {
+                Assert.True(server.OpenPort());
+                if (type == EConnectionType.console)
+                    server.CommandSend(Encoding.ASCII.GetBytes("AT$GETPDS=2000,23,5,7,8,0\r\n"), null);
+                string text;
+                Assert.True(got.TryTake(out text, 10000), "nothing handed up");
+                Assert.Contains(type == EConnectionType.sms ? "hello" : "357000000000001", text);
+            }
+            finally
+            {
+                server.ClosePort();
+                stand.Kill();
+                File.Delete(link);
+            }
+        }
+
+        // A UDP port in use is refused as a TCP one is.
+        [Fact]
+        public void UdpServerRefusesAPortInUse()
+        {
+            int port = FreePort();
+            TCommBaseServer_UDP first = new TCommBaseServer_UDP(), second = new TCommBaseServer_UDP();
+            first.HostSet(new THostSetting_UDP(IPAddress.Loopback, port));
+            second.HostSet(new THostSetting_UDP(IPAddress.Loopback, port));
+            try
+            {
+                Assert.True(first.OpenPort());
+                Assert.False(second.OpenPort());
+            }
+            finally
+            {
+                second.ClosePort();
+                first.ClosePort();
+            }
+        }
+
+        // Disconnecting a UDP client that has received a reply ends its pending receive, not the
+        // process. The caller runs in a process of its own (Mono's C# shell): the test host
+        // swallows an exception on a pool thread.
+        [Fact]
+        public void UdpClientDisconnectLeavesTheProcessRunning()
+        {
+            string bin = AppDomain.CurrentDomain.BaseDirectory;
+            Process caller = Process.Start(new ProcessStartInfo("csharp",
+                "-r:" + Path.Combine(bin, "CydatroAVLSGHostUtility.dll") + " -r:" + Path.Combine(bin, "CydatroAVLSGHostCommBase.dll"))
+                { UseShellExecute = false, RedirectStandardInput = true, RedirectStandardOutput = true, RedirectStandardError = true });
+            caller.StandardInput.Write(@"using System.Net; using System.Net.Sockets; using System.Threading; using Cydatro.AVLS.GHost.CommBase;
+var peer = new UdpClient(new IPEndPoint(IPAddress.Loopback, 0));
+for (int i = 0; i < 10; i++) {
+    var client = new TCommBaseClient_UDP();
+    client.Connect(IPAddress.Loopback, ((IPEndPoint)peer.Client.LocalEndPoint).Port);
+    client.CommandSend(new byte[] { 1 });
+    IPEndPoint from = null;
+    peer.Receive(ref from);
+    peer.Send(new byte[] { 2 }, 1, from);
+    Thread.Sleep(50);
+    client.Disconnect();
+}
+Thread.Sleep(500);
+Console.WriteLine(""running"");
+");
+            caller.StandardInput.Close();
+            string output = caller.StandardOutput.ReadToEnd() + caller.StandardError.ReadToEnd();
+            caller.WaitForExit();
+            Assert.Equal("running", output.Trim());
         }
     }
 }

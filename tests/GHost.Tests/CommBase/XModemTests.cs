@@ -5,7 +5,8 @@ namespace GHost.Tests.CommBase
 {
     public class XModemTests
     {
-        // Job 4: a 1K frame from data (block number, its complement, SUB padding, checksum), and EOT last.
+        // Job 4: a 1K frame from data (block number, its complement, SUB padding, checksum of the
+        // 1024 bytes sent), and EOT last.
         [Fact]
         public void MakePackageBuildsFrame()
         {
@@ -15,7 +16,7 @@ namespace GHost.Tests.CommBase
             Assert.Equal(1028, frame.Length);
             Assert.Equal(new byte[] { 0x02, 1, 0xFE, 200, 100, 7, 0x1A }, new byte[] { frame[0], frame[1], frame[2], frame[3], frame[4], frame[5], frame[6] });
             Assert.Equal(0x1A, frame[1026]);
-            Assert.Equal(51, frame[1027]);
+            Assert.Equal(229, frame[1027]);
             Assert.Equal(new byte[] { 0x04 }, x.MakePackage(new byte[] { 1 }, 2, true));
         }
 

@@ -28,6 +28,30 @@ namespace GHost.Tests.Device
             return dir;
         }
 
+        // The modem stand-in on a pseudo-terminal linked at link; what it prints goes to says.
+        internal static Process StartModem(string link, string args, BlockingCollection<string> says)
+        {
+            File.Delete(link);
+            var modem = new Process();
+            modem.StartInfo = new ProcessStartInfo("/usr/bin/python3", "-u \"" + Path.Combine(Repo(), "stubs/gsmmodem/gsm_modem.py") + "\" --link \"" + link + "\" " + args)
+                { UseShellExecute = false, RedirectStandardOutput = true };
+            modem.OutputDataReceived += (s, e) => { if (e.Data != null) says.Add(e.Data); };
+            modem.Start();
+            modem.BeginOutputReadLine();
+            for (int i = 0; i < 50 && !File.Exists(link); i++) Thread.Sleep(100);
+            return modem;
+        }
+
+        // Start fails when no modem is on the port.
+        [Fact]
+        public void StartFailsWithoutAModem()
+        {
+            File.Delete(Path.Combine(Environment.CurrentDirectory, "COM7"));
+            TU1EPA_DeviceComm comm = new TU1EPA_DeviceComm(EConnectionType.sms);
+            comm.HostSet(new THostSetting_SMS(115200, 7, "", ESMSCommunicationMode.TEXT, Handshake.None));
+            Assert.False(comm.Start());
+        }
+
         // Job 4: the modem stand-in (stubs/gsmmodem) hands SMSCOMM an SMS with a position line;
         // it reaches ReceiveMsgHandler with the sender's SMS node, and a command sent to that node
         // leaves the modem as an SMS to that number, international with its "+" in both modes. The
@@ -39,20 +63,13 @@ namespace GHost.Tests.Device
         public void TrackerIsServedOverSms(ESMSCommunicationMode mode, int com)
         {
             string link = Path.Combine(Environment.CurrentDirectory, "COM" + com);
-            File.Delete(link);
             var modemSays = new BlockingCollection<string>();
-            var modem = new Process();
-            modem.StartInfo = new ProcessStartInfo("/usr/bin/python3", "-u \"" + Path.Combine(Repo(), "stubs/gsmmodem/gsm_modem.py") + "\" --link \"" + link + "\" --sms " + Phone + " " + Position)
-                { UseShellExecute = false, RedirectStandardOutput = true };
-            modem.OutputDataReceived += (s, e) => { if (e.Data != null) modemSays.Add(e.Data); };
+            var modem = StartModem(link, "--sms " + Phone + " " + Position, modemSays);
             TU1EPA_DeviceComm comm = new TU1EPA_DeviceComm(EConnectionType.sms);
             var received = new BlockingCollection<Tuple<TBaseMsg, TDeviceNode>>();
             comm.ReceiveMsgHandler += (m, n) => received.Add(Tuple.Create(m, n));
             try
             {
-                modem.Start();
-                modem.BeginOutputReadLine();
-                for (int i = 0; i < 50 && !File.Exists(link); i++) Thread.Sleep(100);
                 comm.HostSet(new THostSetting_SMS(115200, com, "", mode, Handshake.None));
                 Assert.True(comm.Start());
 

@@ -34,6 +34,7 @@ namespace GHost.Tests.Parser.U1
         [InlineData("$HOSTS=1,0,127.0.0.1,8080\r\n", typeof(TU1_ATResponseMsg_Hosts), "U1_Hosts,1,0,127.0.0.1,8080")]
         [InlineData("$PDSR=1,30,100,45,0,0,5,3,1\r\n", typeof(TU1_ATResponseMsg_PDSR), "U1_PDSR,1,30,100,45,0,0,5,3,1")]
         [InlineData("$GPRSEN=1\r\n", typeof(TU1_ATResponseMsg_GPRSEN), "$GPRSEN=1\r\n")]
+        [InlineData("$HB=60,1,90\r\n", typeof(TU1_ATResponseMsg_HeartBeat), "U1_HeartBeat,60,1,90")]
         [InlineData("$GFEN=1,2,3,4,1\r\n", typeof(TU1_ATResponseMsg_GFEN), "U1_GFEN, 1,2,3,4,1")]
         [InlineData("$GF=1,0,0,10,50,200,300\r\n", typeof(TU1_ATResponseMsg_GF), "U1_GF, 1,0,0,10,50,200,300")]
         [InlineData("$FORMAT=1\r\n", typeof(TU1_ATResponseMsg_FormatType), "1")]

@@ -122,6 +122,9 @@ namespace GHost.Tests.Parser.U1EPA
 
             TU1EPA_ATResponseMsg_ModemID modid = Assert.IsType<TU1EPA_ATResponseMsg_ModemID>(ParseOne(Wire("$MODID=3001234567", type), type));
             Assert.Equal(3001234567UL, modid.DataToStruct().ModemID);
+
+            SU1EPA_Command_HeartBeat hb = Assert.IsType<TU1EPA_ATResponseMsg_HeartBeat>(ParseOne(Wire("$HB=60,1,90", type), type)).DataToStruct();
+            Assert.Equal(new[] { 60, 1, 90 }, new[] { hb.Period, hb.SendGPS, hb.AcquisitionTimeout });
         }
 
         [Theory]
