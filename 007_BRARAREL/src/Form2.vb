@@ -172,6 +172,9 @@ order by
 
     Private Sub Form2_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Me.VehiclesTableAdapter.Fill(Me._BRARARELDataSet.vehicles)
+        ' Mono builds a grid's columns again when its window is made, for the events tab when it is
+        ' first shown, after 查詢 has named them: the window is made here.
+        Dim eventsGrid = DataGridView2.Handle
 
     End Sub
 End Class

@@ -24,7 +24,7 @@ Partial Class VehicleForm
     Private Sub InitializeComponent()
         Me.components = New System.ComponentModel.Container()
         Me.SplitContainer1 = New System.Windows.Forms.SplitContainer()
-        Me.DataGridView1 = New System.Windows.Forms.DataGridView()
+        Me.DataGridView1 = New BoundDataGridView()
         Me.VehiclesBindingSource = New System.Windows.Forms.BindingSource(Me.components)
         Me.BRARARELDataSetBindingSource = New System.Windows.Forms.BindingSource(Me.components)
         Me._BRARARELDataSet = New BRARAREL._BRARARELDataSet()
@@ -78,7 +78,7 @@ Partial Class VehicleForm
         'VehiclesBindingSource
         '
         Me.VehiclesBindingSource.DataMember = "vehicles"
-        Me.VehiclesBindingSource.DataSource = Me.BRARARELDataSetBindingSource
+        Me.VehiclesBindingSource.DataSource = Me._BRARARELDataSet
         '
         'BRARARELDataSetBindingSource
         '
@@ -148,7 +148,7 @@ Partial Class VehicleForm
     Friend WithEvents SplitContainer1 As System.Windows.Forms.SplitContainer
     Friend WithEvents Button2 As System.Windows.Forms.Button
     Friend WithEvents Button1 As System.Windows.Forms.Button
-    Friend WithEvents DataGridView1 As System.Windows.Forms.DataGridView
+    Friend WithEvents DataGridView1 As BoundDataGridView
     Friend WithEvents BRARARELDataSetBindingSource As System.Windows.Forms.BindingSource
     Friend WithEvents _BRARARELDataSet As BRARAREL._BRARARELDataSet
     Friend WithEvents VehiclesBindingSource As System.Windows.Forms.BindingSource

@@ -2,6 +2,8 @@ Imports System.Data.OleDb
 
 Public Class VehicleForm
     Private Sub VehicleForm_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+        ' Mono's grid loses the rows of a fill into an empty table: it is bound after the fills.
+        DataGridView1.DataSource = Nothing
         Me.VehiclesTableAdapter.Fill(Me._BRARARELDataSet.vehicles)
         '檢查是否有speed_Limit欄位
         Dim conn As OleDbConnection
@@ -24,6 +26,7 @@ Public Class VehicleForm
         conn.Close()
         ' Refill so rows reflect the table after any added column.
         Me.VehiclesTableAdapter.Fill(Me._BRARARELDataSet.vehicles)
+        DataGridView1.DataSource = VehiclesBindingSource
     End Sub
 
     Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button2.Click

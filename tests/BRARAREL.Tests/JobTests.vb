@@ -103,6 +103,9 @@ Public Class JobTests
             Assert.Equal({"DT-1||||", "|2016-05-01|08:00:00 ~ 08:00:50|[D001]|3"}, trips.Take(2))
             Assert.Equal(3, form.DataGridView2.Rows.Cast(Of DataGridViewRow)().Count(Function(r) Not r.IsNewRow))
             Assert.Equal("超速", form.DataGridView2.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells(2).Value) = "2016-05-01 08:00:25").Cells(3).Value)
+            form.TabControl1.SelectedIndex = 1
+            Application.DoEvents()
+            Assert.Equal({"車號", "駕駛", "日期時間", "類型", "參考值", "異常數值"}, form.DataGridView2.Columns.Cast(Of DataGridViewColumn)().Select(Function(c) c.HeaderText))
         End Using
     End Sub
 
@@ -122,46 +125,63 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub VehicleFormSavesAddedAndEditedVehicles()
+    Public Sub VehicleFormListsAddsEditsAndDeletesVehicles()
+        Query("insert into vehicles (number, speed_limit) values (?, ?)", "VF-1", "60")
+        Query("insert into vehicles (number, speed_limit) values (?, ?)", "VF-2", "50")
         Using form As New BRARAREL.VehicleForm()
             form.Show()
-            form._BRARARELDataSet.vehicles.AddvehiclesRow("VF-1", "80")
+            Dim grid = form.DataGridView1
+            Dim shown = grid.Rows.Cast(Of DataGridViewRow)().Where(Function(r) Not r.IsNewRow).Select(Function(r) r.Cells(0).Value & "|" & r.Cells(1).Value).ToList()
+            Assert.Contains("VF-1|60", shown)
+            Assert.Contains("VF-2|50", shown)
+            Dim added = grid.NewRowIndex
+            TypeIn(grid, added, 0, "NEW-001")
+            TypeIn(grid, added, 1, "70")
+            Dim edited = shown.IndexOf("VF-1|60")
+            TypeIn(grid, edited, 1, "65")
+            grid.CurrentCell = grid.Rows(shown.IndexOf("VF-2|50")).Cells(0)
+            grid.Rows(grid.CurrentCell.RowIndex).Selected = True
+            GetType(DataGridView).GetMethod("ProcessDataGridViewKey", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(grid, {New KeyEventArgs(Keys.Delete)})
             form.Button2.PerformClick()
         End Using
-        Using form As New BRARAREL.VehicleForm()
-            form.Show()
-            Dim row = form._BRARARELDataSet.vehicles.FindBynumber("VF-1")
-            Assert.Equal("80", row.speed_limit)
-            row.speed_limit = "70"
-            form.Button2.PerformClick()
-        End Using
-        Assert.Equal("70", Query("select speed_limit from vehicles where number = ?", "VF-1").Rows(0)(0))
+        Dim saved = Query("select number, speed_limit from vehicles where number in ('VF-1', 'VF-2', 'NEW-001') order by number").Rows.Cast(Of DataRow)().Select(Function(r) r(0) & "|" & r(1)).ToList()
+        Assert.Equal({"NEW-001|70", "VF-1|65"}, saved)
+    End Sub
+
+    ''' <summary>
+    ''' Types text into a cell of the grid and leaves it, as a user does.
+    ''' </summary>
+    Private Sub TypeIn(grid As DataGridView, row As Integer, column As Integer, text As String)
+        grid.CurrentCell = grid.Rows(row).Cells(column)
+        grid.BeginEdit(True)
+        grid.EditingControl.Text = text
+        grid.EndEdit()
     End Sub
 
     <Fact>
     Public Sub SettingsAreSavedAndReadBackOnTheNextStart()
-        Dim settings = BRARAREL.My.MySettings.Default
-        Dim storage = settings.Storage_Path
-        Try
-            Using form As New BRARAREL.SettingForm()
-                form.Show()
-                form.TextBox1.Text = Path.Combine(Folder, "Elsewhere")
-                form.TextBox2.Text = "80"
-                form.TextBox3.Text = "3500"
-                form.TextBox4.Text = "50"
-                form.TextBox5.Text = "70"
-                form.Button2.PerformClick()
-            End Using
-            settings.Reload()
-            Using form As New BRARAREL.SettingForm()
-                form.Show()
-                Assert.Equal({Path.Combine(Folder, "Elsewhere"), "80", "3500", "50", "70"}, {form.TextBox1.Text, form.TextBox2.Text, form.TextBox3.Text, form.TextBox4.Text, form.TextBox5.Text})
-            End Using
-        Finally
-            settings.Reset()
-            settings.Storage_Path = storage
-        End Try
+        Dim entered = {Path.Combine(Folder, "Elsewhere"), "80", "3500", "50", "70"}
+        Assert.Equal(entered, Start(entered))
+        Assert.Equal(entered, Start(Nothing))
     End Sub
+
+    ''' <summary>
+    ''' Starts the program in an application domain of its own, where SettingsRun saves the texts
+    ''' in 參數設定 (or, given none, reads and resets them) and closes it; returns what it showed.
+    ''' </summary>
+    Private Function Start(texts As String()) As String()
+        Dim here = AppDomain.CurrentDomain.BaseDirectory
+        Dim domain = AppDomain.CreateDomain("BRARAREL", Nothing, New AppDomainSetup With {.ApplicationBase = here, .ConfigurationFile = Path.Combine(here, "BRARAREL.exe.config")})
+        Try
+            domain.SetData("in", texts)
+            domain.DoCallBack(AddressOf SettingsRun.Drive)
+            domain.ExecuteAssembly(Path.Combine(here, "BRARAREL.exe"))
+            Assert.Null(domain.GetData("error"))
+            Return CType(domain.GetData("out"), String())
+        Finally
+            AppDomain.Unload(domain)
+        End Try
+    End Function
 
     <Fact>
     Public Sub LogReportShowsThirtyMinutesOfSamplesWithTheTitle()
@@ -178,3 +198,41 @@ Public Class JobTests
         End Using
     End Sub
 End Class
+
+Friend Module SettingsRun
+    Private ReadOnly Ticks As New Timer() With {.Interval = 200}
+
+    ''' <summary>
+    ''' Once the main window is up: opens 參數設定 from it, types the texts "in" and saves them
+    ''' with 儲存, or without texts resets the settings after reading; leaves what the form showed
+    ''' as "out" and closes the program.
+    ''' </summary>
+    Friend Sub Drive()
+        AddHandler Ticks.Tick,
+            Sub()
+                Ticks.Stop()
+                Try
+                    Dim main = CType(Application.OpenForms("Form1"), BRARAREL.Form1)
+                    main.Button6.PerformClick()
+                    Dim form = CType(Application.OpenForms("SettingForm"), BRARAREL.SettingForm)
+                    Dim boxes = {form.TextBox1, form.TextBox2, form.TextBox3, form.TextBox4, form.TextBox5}
+                    AppDomain.CurrentDomain.SetData("out", boxes.Select(Function(b) b.Text).ToArray())
+                    Dim texts = CType(AppDomain.CurrentDomain.GetData("in"), String())
+                    If texts Is Nothing Then
+                        BRARAREL.My.MySettings.Default.Reset()
+                    Else
+                        For i = 0 To 4
+                            boxes(i).Text = texts(i)
+                        Next
+                        form.Button2.PerformClick()
+                        AppDomain.CurrentDomain.SetData("out", texts)
+                    End If
+                    main.Close()
+                Catch ex As Exception
+                    AppDomain.CurrentDomain.SetData("error", ex.ToString())
+                    Application.Exit()
+                End Try
+            End Sub
+        Ticks.Start()
+    End Sub
+End Module
