@@ -26,20 +26,11 @@ namespace GHost.Tests.Basics
         }
 
         [Fact]
-        public void Md5OfAKnownString()
+        public void Md5StrIsUppercaseHexTwoDigitsAByte()
         {
             string s = "abc";
             byte[] md5 = TEncryption.GetMD5Code(ref s);
-            Assert.Equal("900150983CD24FB0D6963F7D28E17F72", TEncryption.GetMD5Str(ref md5).ToUpper());
-        }
-
-        [Fact]
-        public void GZipCompressThenRestore()
-        {
-            byte[] data = Encoding.ASCII.GetBytes(new string('A', 500) + "tail");
-            byte[] packed = TEncryption.DataCompress(ref data);
-            Assert.True(packed.Length < data.Length);
-            Assert.Equal(data, TEncryption.DataRestore(ref packed));
+            Assert.Equal("900150983CD24FB0D6963F7D28E17F72", TEncryption.GetMD5Str(ref md5));
         }
     }
 

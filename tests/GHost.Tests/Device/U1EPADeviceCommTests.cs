@@ -46,8 +46,9 @@ namespace GHost.Tests.Device
         }
 
         // Jobs 1, 2 and 5: a device's position reaches ReceiveMsgHandler with its GPRS node, a
-        // command goes back to it, a synch is echoed, the log records the traffic, and a device
-        // that leaves is removed.
+        // command goes back to it in the text encoding set (an unknown code page gives
+        // Encoding.Default), a synch is echoed, the log records the traffic, and a device that
+        // leaves is removed.
         [Theory]
         [InlineData(EConnectionType.tcp)]
         [InlineData(EConnectionType.udp)]
@@ -85,6 +86,12 @@ namespace GHost.Tests.Device
 
                     Assert.True(comm.SendMsg(new TU1EPA_ATRequestMsg_FreeCommand("AT$GETPDS=0"), node));
                     Assert.Equal("AT$GETPDS=0", Encoding.ASCII.GetString(device.Receive()));
+                    comm.SetTextEncoding("big5");
+                    Assert.True(comm.SendMsg(new TU1EPA_ATRequestMsg_FreeCommand("AT$MSG=車輛"), node));
+                    Assert.Equal(Encoding.GetEncoding("big5").GetBytes("AT$MSG=車輛"), device.Receive());
+                    comm.SetTextEncoding("no-such-code-page");
+                    Assert.True(comm.SendMsg(new TU1EPA_ATRequestMsg_FreeCommand("AT$MSG=車輛"), node));
+                    Assert.Equal(Encoding.Default.GetBytes("AT$MSG=車輛"), device.Receive());
 
                     byte[] synch = { 0xFA, 0xF8, 0x34, 0x12, 0x78, 0x56, 0x34, 0x12 };
                     device.Send(synch);
@@ -119,23 +126,6 @@ namespace GHost.Tests.Device
             }
             Assert.Equal(EDeviceCommState.Close, comm.DeviceCommState);
             Assert.Equal(EConnectionType.none, comm.ConnectionType);
-        }
-
-        [Fact]
-        public void SupportInfoAndTextEncoding()
-        {
-            TU1EPA_DeviceComm comm = new TU1EPA_DeviceComm(EConnectionType.tcp);
-            Assert.StartsWith("DeviceType |U1EPA |HardWare |", comm.SupportInfo.DataToString());
-            comm.SetTextEncoding("big5");
-            Assert.Equal(Encoding.GetEncoding("big5").WebName, TMsgParseEncoding(comm).WebName);
-            comm.SetTextEncoding("no-such-code-page");
-            Assert.Equal(Encoding.Default.WebName, TMsgParseEncoding(comm).WebName);
-        }
-
-        static Encoding TMsgParseEncoding(TDeviceComm comm)
-        {
-            var field = typeof(TDeviceComm).GetField("FMsgParser", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance);
-            return ((TMsgParse)field.GetValue(comm)).DefaultEncoding;
         }
     }
 }

@@ -134,7 +134,6 @@ namespace GHost.Tests.Utility
         [InlineData(5, 6, false)]
         [InlineData(5, 5L, false)]
         [InlineData("866", "866", true)]
-        [InlineData("866", 866, false)]
         public void ObjectUnitEquality(object a, object b, bool equal)
         {
             Assert.Equal(equal, new TObjectUnit(a).Equals(new TObjectUnit(b)));

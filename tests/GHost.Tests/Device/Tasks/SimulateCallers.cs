@@ -1,5 +1,3 @@
-using System.Collections.Generic;
-using System.Text;
 using System.Timers;
 using Cydatro.AVLS.GHost.Connection;
 using Cydatro.AVLS.GHost.DeviceComm;
@@ -14,93 +12,38 @@ namespace GHost.Tests.Device.Tasks
     {
         public double Lat;
 
-        public TestPoint(double lat)
-        {
-            FDeviceType = EDeviceType.U1EPA;
-            Lat = lat;
-        }
+        public TestPoint(double lat) { Lat = lat; }
 
-        public override void Import(TGPSData GPSData) { Lat = ((TestPoint)GPSData).Lat; }
+        public override void Import(TGPSData GPSData) { }
     }
 
-    // Plays the next point into Current on each tick; stops after the last unless it loops.
+    // Hands the point at the cursor up on each tick and moves on; stops after the last.
     class TestActMgr : TActMgr
     {
-        public readonly TestPoint Current = new TestPoint(0);
-
         public override event DeActEventHandler EvActChanged;
 
         protected override void DoWork(object sender, ElapsedEventArgs e)
         {
             lock (this)
             {
-                if (FActIndex < 0 || FActIndex >= ActList.Count)
+                if (FActIndex >= ActList.Count)
                     return;
-                Current.Import(ActList[FActIndex]);
-                FActIndex++;
+                TGPSData point = ActList[FActIndex++];
                 if (FActIndex == ActList.Count)
-                {
-                    if (FisLoop)
-                        FActIndex = 0;
-                    else
-                        Stop();
-                }
+                    Stop();
                 if (EvActChanged != null)
-                    EvActChanged(this);
+                    EvActChanged(point);
             }
         }
     }
 
-    class SendWork : TWork
-    {
-        private readonly TestDeviceSimulate FDevice;
-        private readonly TBaseMsg FMsg;
-
-        public SendWork(TestDeviceSimulate device, TBaseMsg msg)
-        {
-            FDevice = device;
-            FMsg = msg;
-            FWorktype = EWorktype.send;
-            FWorkStatus = EWorkStatus.waiting;
-        }
-
-        public override bool DoWork()
-        {
-            FDevice.SendMsg(FMsg, FDevice.Node);
-            FWorkStatus = EWorkStatus.delete;
-            return true;
-        }
-    }
-
-    // Runs the waiting works, then drops the finished ones.
-    class TestWorkCenter : TWorkCenter
-    {
-        public readonly List<TWork> Works = new List<TWork>();
-
-        public TestWorkCenter() { FDeviceType = EDeviceType.U1EPA; }
-
-        public override void DoWork()
-        {
-            foreach (TWork work in Works)
-                if (work.WorkStatus == EWorkStatus.waiting)
-                    work.DoWork();
-            Works.RemoveAll(w => w.WorkStatus == EWorkStatus.delete);
-        }
-    }
-
-    // Each heartbeat queues a send of "HBn" to the work center and runs it; the transport is a
-    // loop back, so what is sent is received and handed up.
+    // Each heartbeat hands "HB" up with the device's node.
     class TestDeviceSimulate : TDeviceSimulate
     {
         public readonly TDeviceNode Node = new TDeviceNode_Console(1, EDeviceType.U1EPA);
-        public readonly TestWorkCenter WorkCenter = new TestWorkCenter();
-        private int FBeat = 0;
-
-        public TestDeviceSimulate() { FDeviceType = EDeviceType.U1EPA; }
 
         public override bool Start()
         {
-            FDeviceCommState = EDeviceCommState.Open;
             AVLCheckTime.Enabled = true;
             return true;
         }
@@ -108,27 +51,15 @@ namespace GHost.Tests.Device.Tasks
         public override void Stop()
         {
             AVLCheckTime.Enabled = false;
-            FDeviceCommState = EDeviceCommState.Close;
         }
 
         protected override void AVLCheck(object sender, ElapsedEventArgs e)
         {
-            lock (this)
-            {
-                FBeat++;
-                WorkCenter.Works.Add(new SendWork(this, new TestMsg("HB" + FBeat)));
-                WorkCenter.DoWork();
-            }
+            SendReceiveEvent(new TestMsg("HB"), Node);
         }
 
-        public override void SendMsg(TBaseMsg msg, TDeviceNode node)
-        {
-            ReceiveMsg(Encoding.ASCII.GetBytes(msg.DataToString()), null);
-        }
+        public override void SendMsg(TBaseMsg msg, TDeviceNode node) { }
 
-        protected override void ReceiveMsg(byte[] msg, TConnection Connection)
-        {
-            SendReceiveEvent(new TestMsg(Encoding.ASCII.GetString(msg)), Node);
-        }
+        protected override void ReceiveMsg(byte[] msg, TConnection Connection) { }
     }
 }

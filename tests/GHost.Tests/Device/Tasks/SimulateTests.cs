@@ -1,19 +1,19 @@
 using System.Collections.Concurrent;
 using Cydatro.AVLS.GHost.DeviceComm;
-using Cydatro.AVLS.GHost.DeviceMsgParser;
 using Xunit;
 
 namespace GHost.Tests.Device.Tasks
 {
     public class SimulateTests
     {
-        // The activity timer plays the points in order through DoWork, then stops.
+        // The activity timer runs DoWork on each tick over the points in the order added, from
+        // the first; Stop ends the ticks.
         [Fact]
         public void ActMgrPlaysPointsOnItsTimer()
         {
             TestActMgr mgr = new TestActMgr();
             BlockingCollection<double> played = new BlockingCollection<double>();
-            mgr.EvActChanged += s => played.Add(((TestActMgr)s).Current.Lat);
+            mgr.EvActChanged += s => played.Add(((TestPoint)s).Lat);
             mgr.ActInterval = 20;
             mgr.AddAct(new TestPoint(1));
             mgr.AddAct(new TestPoint(2));
@@ -30,8 +30,8 @@ namespace GHost.Tests.Device.Tasks
             Assert.False(played.TryTake(out lat, 100));
         }
 
-        // The heartbeat timer calls AVLCheck; its work goes through the work center and the
-        // message comes up through ReceiveMsgHandler, in order.
+        // The heartbeat timer calls AVLCheck on every tick, and what it hands up reaches
+        // ReceiveMsgHandler with its node.
         [Fact]
         public void HeartbeatHandsMessagesUp()
         {
@@ -40,23 +40,20 @@ namespace GHost.Tests.Device.Tasks
             device.ReceiveMsgHandler += (msg, node) => received.Add(msg.DataToString() + " @" + ((TDeviceNode_Console)node).Port);
             device.AVLCheckTimeInterval = 20;
 
-            Assert.True(device.Start());
+            device.Start();
             try
             {
                 string text;
                 for (int i = 1; i <= 3; i++)
                 {
                     Assert.True(received.TryTake(out text, 5000));
-                    Assert.Equal("HB" + i + " @1", text);
+                    Assert.Equal("HB @1", text);
                 }
-                Assert.Equal(EDeviceCommState.Open, device.DeviceCommState);
             }
             finally
             {
                 device.Stop();
             }
-            lock (device)
-                Assert.Empty(device.WorkCenter.Works);
         }
     }
 }

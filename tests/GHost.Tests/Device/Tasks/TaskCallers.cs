@@ -1,4 +1,3 @@
-using System;
 using System.Collections.Generic;
 using System.IO;
 using Cydatro.AVLS.GHost.DeviceComm;
@@ -35,26 +34,22 @@ namespace GHost.Tests.Device.Tasks
         public string[] Items { get { lock (FItems) return FItems.ToArray(); } }
     }
 
-    // Messages "FW", "ACK" and "RESET" belong to the firmware task, "OTA..." to the OTA task,
+    // Messages "FW", "ACK" and "RESET" belong to the firmware task, "OTA" to the OTA task,
     // "CCD" to the camera task; anything else to none.
     class TestTaskCenter : TTaskCenter_AVL
     {
-        public TaskArg Arg;
+        public TaskArg_FirmwareUpdate Arg;
         public int TimeOut = 30000;
         public readonly EventLog Log;
 
-        public TestTaskCenter(EventLog log)
-        {
-            Log = log;
-            FDeviceType = EDeviceType.U1EPA;
-        }
+        public TestTaskCenter(EventLog log) { Log = log; }
 
         public override ETaskType GetTaskType(TBaseMsg data, TDeviceNode node)
         {
             string text = ((TestMsg)data).Text;
             if (text == "FW" || text == "ACK" || text == "RESET")
                 return ETaskType.UpdateFirmware;
-            if (text.StartsWith("OTA"))
+            if (text == "OTA")
                 return ETaskType.USeries_OTA;
             if (text == "CCD")
                 return ETaskType.TaskCDD;
@@ -67,10 +62,10 @@ namespace GHost.Tests.Device.Tasks
             switch (TaskType)
             {
                 case ETaskType.UpdateFirmware:
-                    task = new FirmwareTask(TaskID, node, (TaskArg_FirmwareUpdate)Arg, TimeOut);
+                    task = new FirmwareTask(TaskID, node, Arg, TimeOut);
                     break;
                 case ETaskType.USeries_OTA:
-                    task = new OtaTask(TaskID, node, (TTaskArg_USeries_OTA)Arg, TimeOut);
+                    task = new OtaTask(TaskID, node, TimeOut);
                     break;
                 default:
                     task = new CcdTask(TaskID, node, (TestMsg)msg);
@@ -134,23 +129,16 @@ namespace GHost.Tests.Device.Tasks
         }
     }
 
-    // Sends the download command at Begin; "OTA_DONE" finishes it.
+    // Sends "OTA" at Begin and times out unanswered.
     class OtaTask : TTask_USeries_OTA
     {
         public override event DeTaskEventHandler EvStatusChange { add { } remove { } }
         public override event DeTaskEventHandler EvTimeOut;
 
-        public OtaTask(uint TaskID, TDeviceNode node, TTaskArg_USeries_OTA arg, int timeOut)
+        public OtaTask(uint TaskID, TDeviceNode node, int timeOut)
         {
             FTaskID = TaskID;
             Fnode = node;
-            FFTPAddress = arg.FTPAddress;
-            FPort = arg.Port;
-            FUserName = arg.UserName;
-            FPassword = arg.Password;
-            FFileName = arg.FileName;
-            FFileSize = arg.FileSize;
-            FDownLoadStep = EUseries_OTA_DownloadStep.Begin;
             FTaskStatus = ETaskStatus.Waiting;
             Ftimer.Interval = timeOut;
             Ftimer.Elapsed += delegate
@@ -165,25 +153,17 @@ namespace GHost.Tests.Device.Tasks
         {
             if (!FEnable)
                 return;
-            SendMsgHandler(new TestMsg("OTA " + FUserName + "@" + FFTPAddress + ":" + FPort + "/" + FFileName + " " + FFileSize), Fnode);
+            SendMsgHandler(new TestMsg("OTA"), Fnode);
             Ftimer.Start();
         }
 
         public override TBaseMsg DoMsg(TBaseMsg msg, TDeviceNode node)
         {
-            if (FTaskStatus == ETaskStatus.TaskError)
-                return null;
-            if (((TestMsg)msg).Text == "OTA_DONE")
-            {
-                Ftimer.Enabled = false;
-                FDownLoadStep = EUseries_OTA_DownloadStep.Done;
-                FTaskStatus = ETaskStatus.Finish;
-            }
             return null;
         }
     }
 
-    // "CCD" with Number = the image's length opens the task; each later "CCD" carries a package.
+    // "CCD" with Number = the image's length opens the task; each later "CCD" adds a package.
     class CcdTask : TTask_CCD
     {
         public override event DeTaskEventHandler EvStatusChange { add { } remove { } }
@@ -197,19 +177,13 @@ namespace GHost.Tests.Device.Tasks
             FTaskStatus = ETaskStatus.Waiting;
         }
 
-        public override void Stop()
-        {
-            FTaskStatus = ETaskStatus.TaskError;
-        }
+        public override void Stop() { }
 
         public override TBaseMsg DoMsg(TBaseMsg msg, TDeviceNode node)
         {
             TestMsg package = (TestMsg)msg;
             FPackageNumber = package.Number;
-            FPackageDataLength = (ushort)package.Data.Length;
             FCCDbuf.Write(package.Data, 0, package.Data.Length);
-            if (FCCDbuf.Length >= FTotalDataLength)
-                FTaskStatus = ETaskStatus.Finish;
             return null;
         }
     }

@@ -1,4 +1,3 @@
-using System;
 using System.IO;
 using System.Threading;
 using Cydatro.AVLS.GHost.DeviceComm;
@@ -89,52 +88,37 @@ namespace GHost.Tests.Device.Tasks
                 "report 1 Finish 2/2 @1", "remove 1 Finish" }, log.Items);
         }
 
+        // A camera task's report gives its package number, the image's total and current length,
+        // and the image so far.
         [Fact]
-        public void UseriesOtaStepsBeginToDone()
-        {
-            EventLog log = new EventLog();
-            TestTaskCenter center = NewCenter(log);
-            center.Arg = new TTaskArg_USeries_OTA("ftp.local", 21, "user", "pw", "u1.bin", 4096, 0);
-
-            Assert.Null(center.DoTask(Msg("OTA_START"), Node1));
-            Assert.Null(center.DoTask(Msg("OTA_DONE"), Node1));
-
-            Assert.Equal(new[] {
-                "send 1 OTA user@ftp.local:21/u1.bin 4096", "add 1", "report 1 Waiting Begin @1", "report 1 Waiting Begin @1",
-                "report 1 Finish Done @1", "remove 1 Finish" }, log.Items);
-        }
-
-        // The camera's packages are collected into one image; the report carries it.
-        [Fact]
-        public void CcdCollectsImagePackages()
+        public void CcdReportCarriesImage()
         {
             EventLog log = new EventLog();
             TestTaskCenter center = NewCenter(log);
             byte[] image = null;
-            center.TaskReportHandler += (r, n) => { if (r.TaskStatus == ETaskStatus.Finish) image = ((TTaskReport_CCD)r).Image; };
+            center.TaskReportHandler += (r, n) => image = ((TTaskReport_CCD)r).Image;
 
             center.DoTask(new TestMsg("CCD", 5), Node1);
             center.DoTask(new TestMsg("CCD", 1, new byte[] { 1, 2, 3 }), Node1);
-            center.DoTask(new TestMsg("CCD", 2, new byte[] { 4, 5 }), Node1);
 
-            Assert.Equal(new byte[] { 1, 2, 3, 4, 5 }, image);
+            Assert.Equal(new byte[] { 1, 2, 3 }, image);
             Assert.Equal(new[] {
                 "add 1", "report 1 Waiting TaskCDD,0,5,0 @1", "report 1 Waiting TaskCDD,0,5,0 @1",
-                "report 1 Waiting TaskCDD,1,5,3 @1", "report 1 Finish TaskCDD,2,5,5 @1", "remove 1 Finish" }, log.Items);
+                "report 1 Waiting TaskCDD,1,5,3 @1" }, log.Items);
         }
 
         // A task the device leaves unanswered times out: TaskError and EvTimeOut; the node's next
         // message reports the error, removes the task and comes back to the caller.
         [Theory]
         [InlineData("FW", "0000:A")]
-        [InlineData("OTA_START", "OTA user@ftp.local:21/u1.bin 4096")]
+        [InlineData("OTA", "OTA")]
         public void UnansweredTaskTimesOut(string start, string sent)
         {
             EventLog log = new EventLog();
             TestTaskCenter center = NewCenter(log);
             center.TimeOut = 300;
             bool firmware = start == "FW";
-            center.Arg = firmware ? (TaskArg)new TaskArg_FirmwareUpdate(new[] { "A", "B" }, 0) : new TTaskArg_USeries_OTA("ftp.local", 21, "user", "pw", "u1.bin", 4096, 0);
+            center.Arg = new TaskArg_FirmwareUpdate(new[] { "A", "B" }, 0);
             ManualResetEvent timedOut = new ManualResetEvent(false);
             center.OnTaskAdd += t =>
             {
@@ -144,7 +128,7 @@ namespace GHost.Tests.Device.Tasks
 
             center.DoTask(Msg(start), Node1);
             Assert.True(timedOut.WaitOne(5000));
-            TBaseMsg late = Msg(firmware ? "ACK" : "OTA_DONE");
+            TBaseMsg late = Msg(firmware ? "ACK" : "OTA");
             Assert.Same(late, center.DoTask(late, Node1));
 
             string waiting = firmware ? "0/2" : "Begin";

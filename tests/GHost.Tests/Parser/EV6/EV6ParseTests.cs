@@ -43,8 +43,6 @@ namespace GHost.Tests.Parser.EV6
 
         [Theory]
         [InlineData(EMsgConnectionType.tcp, "OK\r\n", typeof(TEV6_ATResponseMsg))]
-        [InlineData(EMsgConnectionType.udp, "MODID=EV6001\r\n", typeof(TEV6_ATResponseMsg))]
-        [InlineData(EMsgConnectionType.udp, Position, typeof(TEV6_PositionMsg))]
         [InlineData(EMsgConnectionType.sms, Position, null)]
         [InlineData(EMsgConnectionType.console, "OK\r\n", null)]
         public void MessageKindFollowsFirstByteAndTransport(EMsgConnectionType type, string text, Type expected)

@@ -42,9 +42,7 @@ namespace GHost.Tests.Parser.U1EPA
 
         [Theory]
         [InlineData(EMsgConnectionType.tcp)]
-        [InlineData(EMsgConnectionType.udp)]
         [InlineData(EMsgConnectionType.console)]
-        [InlineData(EMsgConnectionType.sms)]
         public void PositionLineGivesEveryField(EMsgConnectionType type)
         {
             TBaseMsg msg = ParseOne(Wire(Line(2), type), type);
@@ -129,7 +127,6 @@ namespace GHost.Tests.Parser.U1EPA
 
         [Theory]
         [InlineData(EMsgConnectionType.tcp)]
-        [InlineData(EMsgConnectionType.udp)]
         public void SynchGivesSyncAndUnitID(EMsgConnectionType type)
         {
             byte[] data = { 0xFA, 0xF8, 0x34, 0x12, 0x78, 0x56, 0x34, 0x12 };

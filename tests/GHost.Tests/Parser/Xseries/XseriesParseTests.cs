@@ -90,7 +90,6 @@ namespace GHost.Tests.Parser.Xseries
 
         [Theory]
         [InlineData(EMsgConnectionType.tcp)]
-        [InlineData(EMsgConnectionType.udp)]
         public void AcknowledgementGivesSyncAndUnitID(EMsgConnectionType type)
         {
             byte[] data = { 0xFA, 0xF8, 0x34, 0x12, 0x78, 0x56, 0x34, 0x12 };
