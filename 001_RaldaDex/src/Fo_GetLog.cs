@@ -121,6 +121,11 @@ namespace RaldaDex
             {
                 case "Open":
                 case "開啟":
+                    if (comb_device.SelectedItem == null)
+                    {
+                        UIFirstLogTime(LanguageMgr.ResourceMgr.GetString("COMPortError"));
+                        break;
+                    }
                     
                     if(Device != null)
                         Device.Stop();
