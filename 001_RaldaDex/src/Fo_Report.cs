@@ -39,18 +39,21 @@ namespace RaldaDex
         private void Fo_Report_MouseWheel(object sender, MouseEventArgs e)
         {
             int Value=0;
+            int Current;
+            if (!int.TryParse(te_Range.Text, out Current))
+                return;
             if (e.Delta >0)
             {
                 // The mouse wheel steps the range by 5 minutes, capped at 1440 (one day). A delta
                 // of exactly 0 leaves Value at 0, which is then written back to te_Range.
-                Value = int.Parse(te_Range.Text) + 5;
+                Value = Current + 5;
                     if (Value > 1440)
                         Value = 1440;
             }
             
             else if (e.Delta < 0)
             {
-                Value = int.Parse(te_Range.Text) - 5;
+                Value = Current - 5;
                 // 5 minutes is the lower bound, so ValueRange is never below 3.
                 if (Value < 5) Value = 5;
             }
@@ -460,6 +463,9 @@ namespace RaldaDex
         {
             if (li_PosList.SelectedItems.Count > 0)
             {
+                int Range;
+                if (!int.TryParse(te_Range.Text, out Range))
+                    return;
                 DateTime tmp = DateTime.Parse(li_PosList.SelectedItems[0].SubItems[2].Text);
                 // Same window as the mouse-wheel path. The cursor is then placed on the selected
                 // record's time.
