@@ -345,7 +345,7 @@ namespace Cydatro.AVLS.GHost.Connection
         {
             // Only tcp owns a socket here. Calling Free twice makes Shutdown throw on the already
             // closed socket.
-            switch (FConnectionType)
+            switch (FConnectionInfo.ConnectionType)
             {
                 case EConnectionType.tcp:
                     ((TConnectionInfo_TCP)FConnectionInfo).WorkSocket.Shutdown(SocketShutdown.Both);
@@ -362,6 +362,7 @@ namespace Cydatro.AVLS.GHost.Connection
             {
                 case EConnectionKeyType.UnitID:
                     // The type codes must be equal, so a numeric 5 never matches the string "5".
+                    if (FUnitID == null) return false;
                     if (FUnitID.GetTypeCode() != ((TConnectionSearchKey_UnitID)Key).UnitID.GetTypeCode()) return false;
                     switch (FUnitID.GetTypeCode())
                     {
@@ -518,6 +519,7 @@ namespace Cydatro.AVLS.GHost.Connection
             FConnectionInfo = ConnectionInfo;
             // The cast throws InvalidCastException when the info is not console info.
             FConnectionInfo = (TConnectionInfo_Console)ConnectionInfo;
+            FComPort = FConnectionInfo.GetPort();
         }
         public override EConnectionType GetConnectType()
         {
