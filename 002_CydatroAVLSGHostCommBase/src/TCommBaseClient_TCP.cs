@@ -85,6 +85,7 @@ namespace Cydatro.AVLS.GHost.CommBase
 
 				if(read == 0){
 					if(OnError != null)OnError(SocketTo, new SocketException(10058));
+					return; //跳離ReadCallback流程
 				}
 			}
 
