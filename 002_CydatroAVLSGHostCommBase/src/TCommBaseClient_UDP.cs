@@ -79,6 +79,7 @@ namespace Cydatro.AVLS.GHost.CommBase
 					catch(SocketException exp) {
 						//10054:向遠端主機發送封包時，產生錯誤。
 						if(OnError != null) OnError(FreceivePoint, exp);
+						Listen();
 						return;
 					}
 					
