@@ -106,12 +106,14 @@ namespace Cydatro.AVLS.GHost.CommBase
 			//執行緒呼叫者為Callback一方
 			I.CallBackThread = Thread.CurrentThread;
 			
-			SendingList.Add(I);
+			lock (SendingList) SendingList.Add(I);
 			
 			Thread WaitThread = new Thread(WaitForDoSend);
 			WaitThread.Start(I);
 			
-			if (!SendTimer.Enabled)SendNow();
+			lock (SendingList) {
+				if (!SendTimer.Enabled)SendNow();
+			}
 			
 			//執行緒等待工作完成
 			WaitThread.Join(FSendTimeOut);
@@ -150,38 +152,42 @@ namespace Cydatro.AVLS.GHost.CommBase
 				//錯誤訊息代碼轉換
 				SMSException exp = new SMSException(ErrorCode);
 				
-				if(OnError != null) {
-					if (SendRecordNow != null) OnError(SendRecordNow.FPhoneNumber, exp);
-					else OnError("", exp);
+				lock (SendingList) {
+					if(OnError != null) {
+						if (SendRecordNow != null) OnError(SendRecordNow.FPhoneNumber, exp);
+						else OnError("", exp);
+					}
 				}
 			}
 		}
 		
 		private void ShowMessageSendEvent(short SendID, short ErrorCode)
 		{
-			if(SendRecordNow == null)return;
+			lock (SendingList) {
+				if(SendRecordNow == null)return;
 
-			if(SendID == SendRecordNow.FSending_id) {
-				if (ErrorCode == 0) {
-					SendRecordNow.IsSuccess = true;
-					SendRecordNow.EndProc();
-
-				} else {
-					if(SendRecordNow.FRetry < FRetry) {
-						SendingList.Add(SendRecordNow);
-					} else {
-						SendRecordNow.IsSuccess = false;
+				if(SendID == SendRecordNow.FSending_id) {
+					if (ErrorCode == 0) {
+						SendRecordNow.IsSuccess = true;
 						SendRecordNow.EndProc();
-						
-						//錯誤訊息代碼轉換
-						SMSException exp = new SMSException(ErrorCode);
-						
-						if(OnError != null) OnError(SendRecordNow.FPhoneNumber, exp);
-					}
-				}
 
-	   			SendRecordNow = null;
-	   			SendNow();
+					} else {
+						if(SendRecordNow.FRetry < FRetry) {
+							SendingList.Add(SendRecordNow);
+						} else {
+							SendRecordNow.IsSuccess = false;
+							SendRecordNow.EndProc();
+							
+							//錯誤訊息代碼轉換
+							SMSException exp = new SMSException(ErrorCode);
+							
+							if(OnError != null) OnError(SendRecordNow.FPhoneNumber, exp);
+						}
+					}
+
+		   			SendRecordNow = null;
+		   			SendNow();
+				}
 			}
 		}
 		
@@ -203,36 +209,41 @@ namespace Cydatro.AVLS.GHost.CommBase
 
 		private void SendTimeOut(object sender, ElapsedEventArgs e)
 		{
-			if(SendRecordNow.FRetry < FRetry) {
-				SendingList.Add(SendRecordNow);
-			} else {
-				SendRecordNow.IsSuccess = false;
-				SendRecordNow.EndProc();
+			lock (SendingList) {
+				if(SendRecordNow == null)return;
+				if(SendRecordNow.FRetry < FRetry) {
+					SendingList.Add(SendRecordNow);
+				} else {
+					SendRecordNow.IsSuccess = false;
+					SendRecordNow.EndProc();
+					
+					//錯誤訊息代碼轉換
+					SMSException exp = new SMSException(99);
+					if(OnError != null) OnError(SendRecordNow.FPhoneNumber, exp);
+					SendRecordNow = null;
+				}
 				
-				//錯誤訊息代碼轉換
-				SMSException exp = new SMSException(99);
-				if(OnError != null) OnError(SendRecordNow.FPhoneNumber, exp);
-				SendRecordNow = null;
+				SendNow();
 			}
-			
-			SendNow();
 		}
 		
 		private void SendNow()
 		{
-			if(SendingList.Count > 0 && FModemSatatus == 0) {
-				SendRecordNow = SendingList[0];
-				SendRecordNow.FSending_id = sms.SendData(SendRecordNow.FSendData, SendRecordNow.FPhoneNumber);
-				SendRecordNow.FSendTime = DateTime.Now;
-				SendRecordNow.FRetry ++;
-				SendingList.RemoveAt(0);
-				
-				SendTimer.Enabled = true;
-				SendTimer.Stop();
-				SendTimer.Start();
-			} else {
-				SendTimer.Stop();
-				SendTimer.Enabled = false;
+			lock (SendingList) {
+				if(SendingList.Count > 0 && FModemSatatus == 0) {
+					SendRecordNow = SendingList[0];
+					SendRecordNow.FSending_id = sms.SendData(SendRecordNow.FSendData, SendRecordNow.FPhoneNumber);
+					SendRecordNow.FSendTime = DateTime.Now;
+					SendRecordNow.FRetry ++;
+					SendingList.RemoveAt(0);
+					
+					SendTimer.Enabled = true;
+					SendTimer.Stop();
+					SendTimer.Start();
+				} else {
+					SendTimer.Stop();
+					SendTimer.Enabled = false;
+				}
 			}
 		}
 	}
