@@ -216,6 +216,10 @@ namespace Cydatro.AVLS.GHost.CommBase
                 
                 FTargetHost = value;
                 TempCommBase.Disconnect();
+                if (FLineCondition == ELineCondition.OnLine)
+                    if (OffLineEvent != null)
+                        OffLineEvent(this);
+                FLineCondition = ELineCondition.OffLine;
             }
         }
         public THostSetting LocalHost
@@ -229,6 +233,10 @@ namespace Cydatro.AVLS.GHost.CommBase
 
                 FLocalHost = value;
                 TempCommBase.Disconnect();
+                if (FLineCondition == ELineCondition.OnLine)
+                    if (OffLineEvent != null)
+                        OffLineEvent(this);
+                FLineCondition = ELineCondition.OffLine;
 
                 switch (FLocalHost.ConnectionType)
                 {
