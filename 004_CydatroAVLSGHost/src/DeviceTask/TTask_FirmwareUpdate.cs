@@ -127,16 +127,19 @@ namespace Cydatro.AVLS.GHost.DeviceTask
         }
 
         /// <summary>
-        /// After Stop, Ftimer is null, so calling Stop a second time throws on Ftimer.Enabled. The
+        /// After Stop, Ftimer is null, so a second call to Stop skips the timer. The
         /// task is marked TaskError even when it is stopped from outside, and EvTimeOut is raised
         /// either way.
         /// </summary>
         public override void Stop()
         {
             FEnable = false;
-            Ftimer.Enabled = false;
-            Ftimer.Close();
-            Ftimer = null;
+            if (Ftimer != null)
+            {
+                Ftimer.Enabled = false;
+                Ftimer.Close();
+                Ftimer = null;
+            }
 
             FFirmwareData.Clear();
             //設定任務為停止
