@@ -201,8 +201,8 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.A1
                     string SMSTxt = Encoding.Unicode.GetString(bodyData);
                     List<string> FieldArray = TByteArray.divideSring(SMSTxt, ",");
                     // Fewer than 14 fields leaves every field at its previous value, and no error
-                    // is raised. The odometer read below uses index 14, so the check lets a
-                    // 14-field report through to that read.
+                    // is raised. The odometer at index 14 is read only when a 15th field is
+                    // present.
                     if (FieldArray.Count >= 14)
                     {
                         FModemID = UInt64.Parse(FieldArray[0]);
@@ -243,7 +243,10 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.A1
                             FRTCMinute = Byte.Parse(FieldArray[13].Substring(10, 2));
                             FRTCSeconds = Byte.Parse(FieldArray[13].Substring(12, 2));    
                         }
-                        FOdometer = UInt32.Parse(FieldArray[14]);
+                        if (FieldArray.Count > 14)
+                        {
+                            FOdometer = UInt32.Parse(FieldArray[14]);
+                        }
                     }
                     break;
             }
@@ -454,10 +457,9 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.A1
             _BinaryWriter.Write(FSatellites);
             _BinaryWriter.Write(TByteArray.GetBytesSequela(FIOStatus));
             _BinaryWriter.Write(FVehicleStatus);
-            // These two are written with the raw BinaryWriter byte order, not GetBytesSequela,
-            // unlike the other multi-byte fields.
-            _BinaryWriter.Write(FAnalogInput1);
-            _BinaryWriter.Write(FAnalogInput2);
+            // These two are written with GetBytesSequela, like the other multi-byte fields.
+            _BinaryWriter.Write(TByteArray.GetBytesSequela(FAnalogInput1));
+            _BinaryWriter.Write(TByteArray.GetBytesSequela(FAnalogInput2));
             _BinaryWriter.Write(FRTCHour);
             _BinaryWriter.Write(FRTCMinute);
             _BinaryWriter.Write(FRTCSeconds);
