@@ -111,10 +111,14 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.A1
             _BinaryWriter.Write(BaseData.FTPL);
             _BinaryWriter.Write(TByteArray.GetBytesSequela(BaseData.FAxleWeight));
             _BinaryWriter.Write(TByteArray.GetBytesSequela(BaseData.FTotalDistance));
-            // FBreakPriPress is always written, so the output is 21 bytes even when only 19 were
-            // parsed.
+            // FBreakPriPress is written here; the output is then fitted to the parsed body length.
             _BinaryWriter.Write(TByteArray.GetBytesSequela(BaseData.FBreakPriPress));
-            return _MemoryStream.ToArray();
+            Byte[] _Result = _MemoryStream.ToArray();
+            if (FDataLength > 0 && _Result.Length != FDataLength)
+            {
+                Array.Resize(ref _Result, FDataLength);
+            }
+            return _Result;
         }
                
     }
