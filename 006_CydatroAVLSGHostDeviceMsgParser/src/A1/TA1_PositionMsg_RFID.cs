@@ -16,7 +16,7 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.A1
         public static ERFIDDecorder RFIDDecorder = ERFIDDecorder.Original;
 
         /// <summary>
-        /// Null until paser finds enough bytes or Import supplies data. GetBinary requires it to be
+        /// Null until paser finds enough bytes or Import supplies data. GetBinary writes it only when
         /// set.
         /// </summary>
         private TA1_ExtendPosData_RFID BaseData;
@@ -92,8 +92,11 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.A1
             MemoryStream _MemoryStream = new MemoryStream();
             BinaryWriter _BinaryWriter = new BinaryWriter(_MemoryStream);
             _BinaryWriter.Write(base.GetBinary());
-            // Throws if BaseData was never set, because no null check is made here.
-            _BinaryWriter.Write(BaseData.GetBinary());
+            // The RFID part is written only when BaseData was set.
+            if (BaseData != null)
+            {
+                _BinaryWriter.Write(BaseData.GetBinary());
+            }
             return _MemoryStream.ToArray();
         }
     }
