@@ -482,15 +482,15 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.P1
             }
         }
         /// <summary>
-        /// A body starting with OK or ERROR is a command result. Bodies shorter than 5 characters
-        /// skip this check even if they begin with OK.
+        /// A body starting with OK or ERROR is a command result. Bodies shorter than 2 characters
+        /// skip this check.
         /// </summary>
         public static ECommandType GetCommandtype(string Bodystr)
         {
-            if (Bodystr.Length >= 5)
+            if (Bodystr.Length >= 2)
             {
                 if (Bodystr.Substring(0, 2).CompareTo("OK") == 0 ||
-                    Bodystr.Substring(0, 5).CompareTo("ERROR") == 0)
+                    (Bodystr.Length >= 5 && Bodystr.Substring(0, 5).CompareTo("ERROR") == 0))
                 {
                     return ECommandType.CommandResult;
                 }
