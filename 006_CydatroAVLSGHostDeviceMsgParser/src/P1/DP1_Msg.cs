@@ -66,12 +66,12 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.P1
                 }
                 catch { msg.GPSTime = new DateTime(); }
 
-                // Culture-dependent float parsing. Numeric fields other than the two times throw
+                // Float fields are parsed with the invariant culture. Numeric fields other than the two times throw
                 // on bad text.
-                msg.Longitude = float.Parse(bodystrlist[3]);
-                msg.Latitude = float.Parse(bodystrlist[4]);
-                msg.Speed = float.Parse(bodystrlist[5]);
-                msg.Direction = float.Parse(bodystrlist[6]);
+                msg.Longitude = float.Parse(bodystrlist[3], System.Globalization.CultureInfo.InvariantCulture);
+                msg.Latitude = float.Parse(bodystrlist[4], System.Globalization.CultureInfo.InvariantCulture);
+                msg.Speed = float.Parse(bodystrlist[5], System.Globalization.CultureInfo.InvariantCulture);
+                msg.Direction = float.Parse(bodystrlist[6], System.Globalization.CultureInfo.InvariantCulture);
                 msg.Altitude = int.Parse(bodystrlist[7]);
                 msg.Satellites = byte.Parse(bodystrlist[8]);
 
