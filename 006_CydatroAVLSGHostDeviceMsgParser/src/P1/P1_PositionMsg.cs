@@ -574,8 +574,11 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.P1
             {
                 bw.Write(base.GetBinary());
                 // BaseData stays null when the parse was skipped or Import received no extension.
-                // In that case this call throws.
-                bw.Write(BaseData.GetBinary());
+                // In that case only the base body is written.
+                if (BaseData != null)
+                {
+                    bw.Write(BaseData.GetBinary());
+                }
             }
             return ms.ToArray();
         }
