@@ -98,8 +98,8 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.P1
 
         /// <summary>
         /// Splits on ':' and drops empty parts, e.g. "$OK:SET_AGPS=1\n" gives "$OK" and
-        /// "SET_AGPS=1\n". The leading '$' is not stripped here, so the first part only matches
-        /// "OK" or "ERROR" when the text arrives without it. Otherwise Result keeps its incoming
+        /// "SET_AGPS=1\n". A leading '$' is stripped from the first part before it is matched
+        /// against "OK" or "ERROR". Otherwise Result keeps its incoming
         /// value.
         /// </summary>
         static public void Parser(string ATCommand, ref EResult Result, ref ECommandType FCommandKey)
@@ -111,7 +111,7 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.P1
             // A command text that itself contains ':' gives more than two parts and is not parsed.
             if (ParsedString.Length == 2)
             {
-                switch (ParsedString[0])
+                switch (ParsedString[0].TrimStart('$'))
                 {
                     case "OK":
                         Result = EResult.OK;
