@@ -37,9 +37,9 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.P1
             this.BaseData.RTCHour = (byte)RTCTime.Hour;
             this.BaseData.RTCMinute =(byte) RTCTime.Minute;
             this.BaseData.RTCSeconds =(byte) RTCTime.Second;
-            // The full year is cast to a byte, so for example 2023 becomes 231, not 23. The
+            // Only the last two digits of the year are kept, so for example 2023 becomes 23. The
             // parsing constructor below also passes this byte straight to DateTime as the year.
-            this.BaseData.RTCYear = (byte)RTCTime.Year;
+            this.BaseData.RTCYear = (byte)(RTCTime.Year % 100);
             this.BaseData.RTCMonth = (byte)RTCTime.Month;
             this.BaseData.RTCDay = (byte)RTCTime.Day;
         }
