@@ -1052,7 +1052,7 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.TTIA
         /// <returns></returns>
         protected int GetDataLength()
         {
-            int length = 4;
+            int length = 6;
             return length;
         }
     }
