@@ -489,7 +489,7 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.U1
             MemoryStream MemStrt = new MemoryStream();
             BinaryWriter BinWriter = new BinaryWriter(MemStrt);
             //一開始寫入BarCode
-            BinWriter.Write(BaseData.BarCode);
+            BinWriter.Write(System.Text.Encoding.ASCII.GetBytes(BaseData.BarCode));
             return MemStrt.ToArray();
         }
     }
@@ -673,20 +673,20 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.U1
             BinWriter.Write(BaseData.ECT);
             BinWriter.Write(BaseData.FP);
             BinWriter.Write(BaseData.IMAP);
-            BinWriter.Write(BaseData.ERPM);
+            BinWriter.Write(TByteArray.GetBytesSequela(BaseData.ERPM));
             BinWriter.Write(BaseData.VS);
             BinWriter.Write(BaseData.IAT);
-            BinWriter.Write(BaseData.MAFAFR);
+            BinWriter.Write(TByteArray.GetBytesSequela(BaseData.MAFAFR));
             BinWriter.Write(BaseData.TP);
-            BinWriter.Write(BaseData.RTSES);
-            BinWriter.Write(BaseData.DTWMILO);
+            BinWriter.Write(TByteArray.GetBytesSequela(BaseData.RTSES));
+            BinWriter.Write(TByteArray.GetBytesSequela(BaseData.DTWMILO));
             BinWriter.Write(BaseData.FLI);
             BinWriter.Write(BaseData.BP);
-            BinWriter.Write(BaseData.CMV);
+            BinWriter.Write(TByteArray.GetBytesSequela(BaseData.CMV));
             BinWriter.Write(BaseData.AAT);
             BinWriter.Write(BaseData.APP);
-            BinWriter.Write(BaseData.TFU);
-            BinWriter.Write(BaseData.OBDO);
+            BinWriter.Write(TByteArray.GetBytesSequela(BaseData.TFU));
+            BinWriter.Write(TByteArray.GetBytesSequela(BaseData.OBDO));
             return MemStrt.ToArray();
         }
     }
@@ -803,7 +803,7 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.U1
             BinWriter.Write(Convert.ToByte(BaseData.Length));
             for (int i = 0; i < BaseData.Length; i++)
             {
-                BinWriter.Write(BaseData[i].DTC);
+                BinWriter.Write(TByteArray.GetBytesSequela(BaseData[i].DTC));
             }
             return MemStrt.ToArray();
         }
