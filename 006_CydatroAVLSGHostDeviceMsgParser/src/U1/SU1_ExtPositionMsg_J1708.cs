@@ -83,6 +83,7 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.U1
         {
             string strMsgInfo = "";
             strMsgInfo = strMsgInfo + VIN + ",";
+            strMsgInfo = strMsgInfo + PECS.ToString() + ",";
             strMsgInfo = strMsgInfo + AFE.ToString() + ",";
             strMsgInfo = strMsgInfo + MAF.ToString() + ",";
             strMsgInfo += TVD.ToString();
