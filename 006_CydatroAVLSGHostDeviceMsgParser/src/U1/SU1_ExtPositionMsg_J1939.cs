@@ -38,7 +38,6 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.U1
             strMsgInfo = strMsgInfo + FL.ToString() + ",";
             strMsgInfo = strMsgInfo + ETBP.ToString() + ",";
             strMsgInfo = strMsgInfo + EIM1T.ToString() + ",";
-            strMsgInfo = strMsgInfo + PBS.ToString() + ",";
             strMsgInfo = strMsgInfo + EFR.ToString() + ",";
             strMsgInfo = strMsgInfo + EIFE.ToString() + ",";
             strMsgInfo = strMsgInfo + PS.ToString() + ",";
