@@ -90,9 +90,9 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.U1
         //当回复的数据文本的时候，需要先将对象转换为字符串。
         public static ECommandType GetCommandtype(string bodyData)
         {
-            if (bodyData.Length >= 5)
+            if (bodyData.Length >= 2)
             {
-                if (bodyData.Substring(0, 2).CompareTo("OK") == 0 || bodyData.Substring(0, 5).CompareTo("ERROR") == 0)
+                if (bodyData.Substring(0, 2).CompareTo("OK") == 0 || (bodyData.Length >= 5 && bodyData.Substring(0, 5).CompareTo("ERROR") == 0))
                     return ECommandType.CommandResult;
             }
             string cmdkey = TU1_ATResponseMsg.GetCommandkey(bodyData);
