@@ -27,7 +27,7 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.U1
          
             FDataLength = DataLength;
 
-            // If data is shorter than DataLength, Fmsg is not assigned and BodyMsg may be null.
+            // If data is shorter than DataLength, the received bytes are kept as they are.
             if (data.Length >= DataLength)
             {
                 // A zero length keeps the whole array instead of copying an empty slice.
@@ -36,6 +36,8 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.U1
                 else
                     Fmsg = data;
             }
+            else
+                Fmsg = data;
             CommandType = ECommandType.none;
             BodyMsg = Fmsg;
         }
