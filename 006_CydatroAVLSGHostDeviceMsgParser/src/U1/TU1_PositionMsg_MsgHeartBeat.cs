@@ -21,14 +21,14 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.U1
 		
 
 		/// <summary>
-		/// Each field is cast to one byte, so the year keeps only its low 8 bits; 2024 becomes 232.
+		/// Each field is cast to one byte; the year is sent as two digits, so 2024 becomes 24.
 		/// </summary>
 		public TU1_PositionMsg_MsgHeartBeat(DateTime RTCTime)
 		{
 			BaseData.RTCHour = (byte)RTCTime.Hour;
 			BaseData.RTCMinute = (byte)RTCTime.Minute;
 			BaseData.RTCSeconds = (byte)RTCTime.Second;
-			BaseData.RTCYear = (byte)RTCTime.Year;
+			BaseData.RTCYear = (byte)(RTCTime.Year % 100);
 			BaseData.RTCMonth = (byte)RTCTime.Month;
 			BaseData.RTCDay = (byte)RTCTime.Day;			
 		}
