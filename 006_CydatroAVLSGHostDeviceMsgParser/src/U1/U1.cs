@@ -196,7 +196,7 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.U1
 		{
 			string Values = GetCommandValue( data );
 			string Result = "";
-			if ( data[0] == '$' )
+			if ( ( data.Length > 0 ) && ( data[0] == '$' ) )
 			{
 				int Pos	= data.IndexOf( "=" );
 				if ( Pos > 1 )
