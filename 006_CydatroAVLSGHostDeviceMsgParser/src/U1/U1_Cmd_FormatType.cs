@@ -281,8 +281,9 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.U1
                     else
                         return false;
                 }
-                // Throws a NullReferenceException if either GF_Vertices array is null.
-                if (GF_Vertices.Length == U1_Command_GF.GF_Vertices.Length)
+                // Vertices are skipped if either GF_Vertices array is null.
+                if (GF_Vertices != null && U1_Command_GF.GF_Vertices != null &&
+                    GF_Vertices.Length == U1_Command_GF.GF_Vertices.Length)
                 {
                     for (int i = 0; i < GF_Vertices.Length; i++)
                     {
