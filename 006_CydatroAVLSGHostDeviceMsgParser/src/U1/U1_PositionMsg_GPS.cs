@@ -486,8 +486,8 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.U1
             bw.Write(FSatellites);
             bw.Write(TByteArray.GetBytesSequela(FIOStatus));
             bw.Write(FVehicleStatus);
-            bw.Write(FAnalogInput1);
-            bw.Write(FAnalogInput2);
+            bw.Write(TByteArray.GetBytesSequela(FAnalogInput1));
+            bw.Write(TByteArray.GetBytesSequela(FAnalogInput2));
 
             bw.Write(FRTCHour);
             bw.Write(FRTCMinute);
@@ -584,8 +584,11 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.U1
         {
             StringBuilder strb = new StringBuilder(256);
             strb.Append(base.DataToString());
-            strb.Append(",");
-            strb.Append(BaseData.DataToString());
+            if (BaseData != null)
+            {
+                strb.Append(",");
+                strb.Append(BaseData.DataToString());
+            }
             return strb.ToString();
         }
 
@@ -711,8 +714,11 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.U1
 
             bw.Write(base.GetBinary());
 
-            // The extension bytes always follow the 46-byte body.
-            bw.Write(this.BaseData.GetBinary());
+            // The extension bytes, when present, follow the 46-byte body.
+            if (this.BaseData != null)
+            {
+                bw.Write(this.BaseData.GetBinary());
+            }
 
             return ms.ToArray();
         }
