@@ -514,13 +514,13 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.U1EPA
 		}
 
 		/// <summary>
-		/// Throws if either IPAddress is null; addresses are compared by their text form.
+		/// A null IPAddress matches only another null one; addresses are compared by their text form.
 		/// </summary>
 		public bool CompareTo(SU1EPA_Command_Hosts U1EPA_Command_Hosts)
 		{
 			if (U1EPA_Command_Hosts.Index == Index &&
 				U1EPA_Command_Hosts.FQDN == FQDN &&
-				U1EPA_Command_Hosts.IPAddress.ToString().CompareTo(IPAddress.ToString()) == 0 &&
+				Convert.ToString(U1EPA_Command_Hosts.IPAddress).CompareTo(Convert.ToString(IPAddress)) == 0 &&
 				U1EPA_Command_Hosts.Port == Port)
 				return true;
 			return false;
