@@ -816,6 +816,7 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.U1EPA
         {
 
             base.paser(msginfo, ref bodyData);
+            BaseData = new TU1EPA_ExtendPosData_J1939_305(msginfo, bodyData);
         }
 
         public override string DataToString()
@@ -877,6 +878,7 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.U1EPA
         {
 
             base.paser(msginfo, ref bodyData);
+            BaseData = new TU1EPA_ExtendPosData_OBDRPM(msginfo, bodyData);
         }
 
         public override string DataToString()
@@ -937,6 +939,7 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.U1EPA
         {
 
             base.paser(msginfo, ref bodyData);
+            BaseData = new TU1EPA_ExtendPosData_OBDECT(msginfo, bodyData);
         }
 
         public override string DataToString()
