@@ -45,8 +45,10 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.U1EPA
             List<string> commands;
             commands = TU1EPA_ATRequestCommand.GetCommandValue(TU1EPA_MsgParse.ConvertToString(data, msginfo.ConnectionType));
 
-            // The first value is taken as the modem ID. An empty or non-numeric value throws.
-            BaseData.ModemID = UInt64.Parse(commands[0]);
+            // The first value is taken as the modem ID. A non-numeric value, as in the query form, leaves it unset.
+            UInt64 modemId;
+            if (UInt64.TryParse(commands[0], out modemId))
+                BaseData.ModemID = modemId;
 
         }
         /// <summary>
