@@ -53,9 +53,9 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.U1EPA
         }
         public static ECommandType GetCommandtype(string bodyData)
         {
-            if (bodyData.Length >= 5)
+            if (bodyData.Length >= 2)
             {
-                if (bodyData.Substring(0, 2).CompareTo("OK") == 0 || bodyData.Substring(0, 5).CompareTo("ERROR") == 0)
+                if (bodyData.StartsWith("OK", StringComparison.Ordinal) || bodyData.StartsWith("ERROR", StringComparison.Ordinal))
                 {
                     return ECommandType.CommandResult;
                 }
