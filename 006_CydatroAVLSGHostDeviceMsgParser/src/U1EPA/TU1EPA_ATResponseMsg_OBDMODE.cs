@@ -15,7 +15,7 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.U1EPA
             CommandType = ECommandType.U1EPA_OBDMODE;
 
             string strConv = "";
-                    strConv = System.Text.Encoding.ASCII.GetString(data);
+                    strConv = System.Text.Encoding.ASCII.GetString(data).Replace("\0", "");
             BaseData = Parser(strConv);
         }
 
