@@ -541,6 +541,7 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.U1EPA
         public TU1EPA_ExtendPosData_OBDDTC(TU1EPA_MsgInfo msginfo, byte[] bodyData)
         {
             type = ExtendPosDataType.OBDDTC;
+            BaseData = new SU1EPA_ExtPositionMsg_OBDDTC[0];
 
             string strData = System.Text.Encoding.ASCII.GetString(bodyData);
             List<string> divs = TByteArray.divideSring(strData, ",");
@@ -551,8 +552,7 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.U1EPA
                 // A count above 255 or a non-numeric field makes byte.Parse throw.
                 byte Count = byte.Parse(divs[15]);
                 // Field 15 plus Count codes must all be present, meaning divs.Count must be at
-                // least Count + 16. When it is shorter, BaseData stays null and the later
-                // DataToString and GetBinary calls touch BaseData.Length.
+                // least Count + 16. When it is shorter, BaseData stays an empty array.
                 if (divs.Count > Count + 15)
                 {
                     BaseData = new SU1EPA_ExtPositionMsg_OBDDTC[Count];
