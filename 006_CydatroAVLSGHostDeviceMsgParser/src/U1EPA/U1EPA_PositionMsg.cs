@@ -279,9 +279,9 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.U1EPA
 						break;
 				}
 				tc+=TByteArray.GetBitFromValue((int)bytevalues[0],4,2).ToString();
-				tc+=TByteArray.GetBitFromValue((int)bytevalues[0],0,4).ToString();
-				tc+=TByteArray.GetBitFromValue((int)bytevalues[1],4,4).ToString();
-				tc+=TByteArray.GetBitFromValue((int)bytevalues[1],0,4).ToString();
+				tc+=TByteArray.GetBitFromValue((int)bytevalues[0],0,4).ToString("X");
+				tc+=TByteArray.GetBitFromValue((int)bytevalues[1],4,4).ToString("X");
+				tc+=TByteArray.GetBitFromValue((int)bytevalues[1],0,4).ToString("X");
 			}
 			else
 				return "";
