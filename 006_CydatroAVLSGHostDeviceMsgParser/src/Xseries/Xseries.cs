@@ -79,7 +79,7 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.Xseries
 							break;
 						case EMsgType.Xseries_ResponseMsg:
 							// The first head-size characters hold the command name. Removing the
-							// punctuation, the tag and the title leaves the bare command used to
+							// punctuation, the tag marker and the title leaves the bare command used to
 							// pick the response kind.
 							string Command	= StrData.Substring( 0, Info.Header.GetHeadSize() );
 							if ( Command.Trim().Length > 1 )
@@ -88,7 +88,7 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.Xseries
 								Command		= Command.Replace( ":", "" );
 								Command		= Command.Replace( "=", "" );
 								if ( Info.Header.Tag != "" )
-									Command	= Command.Replace( Info.Header.Tag, "" );
+									Command	= Command.Replace( "+", "" );
 								if ( Info.Header.MsgTitle != "" )
 									Command	= Command.Replace( Info.Header.MsgTitle, "" );
 							}
