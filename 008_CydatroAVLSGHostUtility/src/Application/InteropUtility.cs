@@ -9,9 +9,11 @@ namespace Cydatro.AVLS.GHost.Utility.Application
     public class TSysInfo:IMonitorObj
     {
         /// <summary>
-        /// One counter object is shared by all items and re-pointed before each read.
+        /// The counter of the item currently being read; each item keeps its own counter.
         /// </summary>
         private System.Diagnostics.PerformanceCounter FProcessorUsage;
+
+        private Dictionary<TSysInfoItem, System.Diagnostics.PerformanceCounter> FCounters = new Dictionary<TSysInfoItem, System.Diagnostics.PerformanceCounter>();
 
         private List<TSysInfoItem> FSysInfoItemsList = new List<TSysInfoItem>();
 
@@ -41,6 +43,7 @@ namespace Cydatro.AVLS.GHost.Utility.Application
         public void Clear()
         {
             FSysInfoItemsList.Clear();
+            FCounters.Clear();
         }
 
         /// <summary>
@@ -68,7 +71,12 @@ namespace Cydatro.AVLS.GHost.Utility.Application
         /// <param name="Item">物件資訊</param>
         private TMonitorItem GetItemValue(TSysInfoItem Item)
         {
-            // Setting these three properties re-targets the shared counter to this item.
+            // Each item has its own counter, so rate counters keep their previous sample.
+            if (!FCounters.TryGetValue(Item, out FProcessorUsage))
+            {
+                FProcessorUsage = new System.Diagnostics.PerformanceCounter();
+                FCounters.Add(Item, FProcessorUsage);
+            }
             FProcessorUsage.CategoryName = Item.CategoryName;
             FProcessorUsage.CounterName = Item.CounterName;
             FProcessorUsage.InstanceName = Item.InstanceName;
