@@ -160,7 +160,7 @@ namespace Cydatro.AVLS.GHost.Utility.Application
 
                 TimeSpan TS = TimeSpan.FromTicks(tickdiff);
 
-                FTime.Interval = TS.TotalMilliseconds;
+                FTime.Interval = Math.Min(TS.TotalMilliseconds, int.MaxValue);
 
                 FTime.Start();//啟動
 
