@@ -1604,12 +1604,13 @@ namespace Cydatro.AVLS.GHost.Utility.Application
 			Phone1 = TByteArray.GetNumber(Phone1);
 			Phone2 = TByteArray.GetNumber(Phone2);
 			// Everything up to and including the first "886" is dropped, wherever it occurs in the
-			// digits. For example, "+886-912-345-678" becomes "912345678".
+			// digits, as long as at least MinimalLength digits remain after it. For example,
+			// "+886-912-345-678" becomes "912345678".
 			int Location1 = Phone1.IndexOf(this.RegionCode);
-			if (Location1 >= 0)
+			if (Location1 >= 0 && Phone1.Length - Location1 - this.RegionCode.Length >= this.MinimalLength)
 				Phone1 = Phone1.Substring(Location1 + this.RegionCode.Length);
 			Location1 = Phone2.IndexOf(this.RegionCode);
-			if (Location1 >= 0)
+			if (Location1 >= 0 && Phone2.Length - Location1 - this.RegionCode.Length >= this.MinimalLength)
 				Phone2 = Phone2.Substring(Location1 + this.RegionCode.Length);
 			//比對電話
 			if (Phone1.Length >= this.MinimalLength
