@@ -37,10 +37,12 @@ namespace Cydatro.AVLS.GHost.Utility.Common
                     case MemberTypes.Property:
                         if (IsMemberTypeInArray(IncludeTypes, MemberTypes.Property))
                         {
-                            // The lookup by name throws AmbiguousMatchException when properties
-                            // share a name, for example overloaded indexers. GetValue on an
-                            // indexer with a null index list throws.
-                            PropertyInfo thisInfo = ObjType.GetProperty(Info.Name);
+                            // The member itself is used rather than a lookup by name, since
+                            // properties may share a name, for example overloaded indexers.
+                            // Indexers are skipped, as they cannot be read without an index.
+                            PropertyInfo thisInfo = (PropertyInfo)Info;
+                            if (thisInfo.GetIndexParameters().Length > 0)
+                                break;
                             SObjMember aMember = new SObjMember();
                             aMember.Name = Info.Name;
                             Object ObjVal = thisInfo.GetValue(aobj, null);
