@@ -59,9 +59,9 @@ namespace Cydatro.AVLS.GHost.Utility.Common
             {
                 if (((TObjectUnit)obj).FType == FType)
                 {
-                    // Only the integer and string codes fill Data1 and Data2. For any other code
-                    // both stay "", so two units of, say, Double compare equal whatever their
-                    // values.
+                    // Integer and string codes fill Data1 and Data2; the other primitive value codes
+                    // compare with Equals. For any other code both stay "", so two units of, say,
+                    // Object compare equal whatever their values.
                     switch (FType)
                     {
                         case TypeCode.UInt16:
@@ -79,6 +79,15 @@ namespace Cydatro.AVLS.GHost.Utility.Common
                             Data1 = (String)Base;
                             Data2 = (String)((TObjectUnit)obj).Base;
                             break;
+                        case TypeCode.Boolean:
+                        case TypeCode.Char:
+                        case TypeCode.SByte:
+                        case TypeCode.Byte:
+                        case TypeCode.Single:
+                        case TypeCode.Double:
+                        case TypeCode.Decimal:
+                        case TypeCode.DateTime:
+                            return Base.Equals(((TObjectUnit)obj).Base);
                     }
                     // CompareTo is culture-sensitive.
                     if (Data1.CompareTo(Data2) == 0)
@@ -94,9 +103,18 @@ namespace Cydatro.AVLS.GHost.Utility.Common
         /// </summary>
         public override int GetHashCode()
         {
-            // Equals compares by value while this hash is taken per instance, so equal units can
-            // hash differently in dictionaries and sets.
-            return base.GetHashCode();
+            // Equals compares by value, so the hash follows the same value rules.
+            switch (FType)
+            {
+                case TypeCode.Object:
+                case TypeCode.DBNull:
+                case TypeCode.Empty:
+                    return FType.GetHashCode();
+                case TypeCode.String:
+                    return StringComparer.CurrentCulture.GetHashCode((String)FBase);
+                default:
+                    return FBase.GetHashCode();
+            }
         }
         /// <summary>
         /// 轉換為字串
