@@ -67,14 +67,19 @@ namespace Cydatro.AVLS.GHost.Utility.Database
             OleDbConnection Conn;
             if (!CreateFile(FilePathName, out Conn)) return;
 
-            for (int i = 0; i < FDataBase.Count; i++)
+            try
             {
-                WriteTable(FDataBase[i], Conn);
+                for (int i = 0; i < FDataBase.Count; i++)
+                {
+                    WriteTable(FDataBase[i], Conn);
+                }
             }
-
-            Conn.Close();
-            Conn.Dispose();
-            Conn = null;
+            finally
+            {
+                Conn.Close();
+                Conn.Dispose();
+                Conn = null;
+            }
         }
 
         private bool CreateFile(string FilePathName, out OleDbConnection Conn)
@@ -129,25 +134,16 @@ namespace Cydatro.AVLS.GHost.Utility.Database
                 }
 
                 SQLCreate += QuoteName(aTable.Columns[i].ColumnName) + " " + Type;
-                // Parameter names use the raw column name, so a space or symbol in a name would
-                // break the SQL.
-                SQLValue += "@" + aTable.Columns[i].ColumnName;
+                // Positional placeholders, so column names with spaces or symbols stay valid.
+                SQLValue += "?";
             }
             SQLCreate += ")";
             SQLValue += ")";
 
             OleDbCommand myCommand = new OleDbCommand(SQLCreate, Conn);
-            try
-            {
-                myCommand.ExecuteNonQuery();
-            }
-            catch
-            {
-                // A CREATE failure, such as a duplicate sheet name, closes the shared connection.
-                // Later tables then fail too, and SaveFile closes it again.
-                Conn.Close();
-                return;
-            }
+            // A CREATE failure, such as a duplicate sheet name, is passed to the caller; SaveFile
+            // closes the shared connection.
+            myCommand.ExecuteNonQuery();
 
             string SqlCmd = "Insert into " + QuoteName(aTable.TableName) + "(";
             for (int i = 0; i < aTable.Columns.Count; i++)
