@@ -84,10 +84,9 @@ namespace Cydatro.AVLS.GHost.Utility.ExtreSource
                             return OutValue;
                         if (Byte.TryParse(lpDefault, out OutValue))
                             return OutValue;
-                        // The bare 0 and false literals are boxed as Int32 and Boolean, not as the
-                        // requested type, so a caller that unboxes to Byte or Double on this path
-                        // throws InvalidCastException.
-                        return 0;
+                        // The fallback zero is boxed as the requested type, so a caller can unbox
+                        // it to that type on this path.
+                        return (Byte)0;
                     }
                 case TypeCode.Double:
                     {
@@ -96,7 +95,7 @@ namespace Cydatro.AVLS.GHost.Utility.ExtreSource
                             return OutValue;
                         if (Double.TryParse(lpDefault, out OutValue))
                             return OutValue;
-                        return 0;
+                        return (Double)0;
                     }
                 case TypeCode.Int16:
                     {
@@ -105,7 +104,7 @@ namespace Cydatro.AVLS.GHost.Utility.ExtreSource
                             return OutValue;
                         if (Int16.TryParse(lpDefault, out OutValue))
                             return OutValue;
-                        return 0;
+                        return (Int16)0;
                     }
                 case TypeCode.Int32:
                     {
@@ -123,7 +122,7 @@ namespace Cydatro.AVLS.GHost.Utility.ExtreSource
                             return OutValue;
                         if (Int64.TryParse(lpDefault, out OutValue))
                             return OutValue;
-                        return 0;
+                        return (Int64)0;
                     }
                 case TypeCode.SByte:
                     {
@@ -132,7 +131,7 @@ namespace Cydatro.AVLS.GHost.Utility.ExtreSource
                             return OutValue;
                         if (SByte.TryParse(lpDefault, out OutValue))
                             return OutValue;
-                        return 0;
+                        return (SByte)0;
                     }
                 case TypeCode.Single:
                     {
@@ -141,7 +140,7 @@ namespace Cydatro.AVLS.GHost.Utility.ExtreSource
                             return OutValue;
                         if (Single.TryParse(lpDefault, out OutValue))
                             return OutValue;
-                        return 0;
+                        return (Single)0;
                     }
 
                 case TypeCode.UInt16:
@@ -151,7 +150,7 @@ namespace Cydatro.AVLS.GHost.Utility.ExtreSource
                             return OutValue;
                         if (UInt16.TryParse(lpDefault, out OutValue))
                             return OutValue;
-                        return 0;
+                        return (UInt16)0;
                     }
                 case TypeCode.UInt32:
                     {
@@ -160,7 +159,7 @@ namespace Cydatro.AVLS.GHost.Utility.ExtreSource
                             return OutValue;
                         if (UInt32.TryParse(lpDefault, out OutValue))
                             return OutValue;
-                        return 0;
+                        return (UInt32)0;
                     }
                 case TypeCode.UInt64:
                     {
@@ -169,7 +168,7 @@ namespace Cydatro.AVLS.GHost.Utility.ExtreSource
                             return OutValue;
                         if (UInt64.TryParse(lpDefault, out OutValue))
                             return OutValue;
-                        return 0;
+                        return (UInt64)0;
                     }
                 case TypeCode.String:
                     {
