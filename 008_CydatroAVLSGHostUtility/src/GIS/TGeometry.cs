@@ -204,17 +204,17 @@ namespace Cydatro.AVLS.GHost.Utility.GIS
             }
             else
             {
-                // The operands are ints, so the division inside Atan is integer division and the
-                // angle is truncated.
-                theta = 180 / Math.PI * Math.Atan((Center.X - Target.X) / (Center.Y - Target.Y));
+                // The operands are ints, so one is cast to double to keep the fraction of the
+                // division inside Atan.
+                theta = 180 / Math.PI * Math.Atan((double)(Center.X - Target.X) / (Center.Y - Target.Y));
                 if (Center.Y - Target.Y > 0) theta = (360 + theta) % 360;
                 else theta = 180 + theta;
             }
 
-            // Convert.ToInt32 rounds half to even. The result is capped at 7 so values near 360°
-            // stay in range.
-            theta = Convert.ToInt32((theta + 22.5) / 45);
-            if (theta > 7) theta = 7;
+            // Math.Floor picks the sector after the half-sector shift. Index 8 wraps to 0 so values
+            // near 360° come back to N.
+            theta = Math.Floor((theta + 22.5) / 45);
+            if (theta > 7) theta = 0;
 
             return (EAngleType)theta;
         }
