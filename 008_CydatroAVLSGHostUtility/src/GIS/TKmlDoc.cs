@@ -68,10 +68,11 @@ namespace Cydatro.AVLS.GHost.Utility.GIS
             setting.IndentChars = " ";
 
             // Path.GetDirectoryName returns an empty string for a bare file name, and
-            // Directory.Exists then reports false, so CreateDirectory is called with "".
-            if (!Directory.Exists(Path.GetDirectoryName(FilePath)))
+            // no directory needs to be created in that case.
+            string dirName = Path.GetDirectoryName(FilePath);
+            if (!string.IsNullOrEmpty(dirName) && !Directory.Exists(dirName))
             {
-                Directory.CreateDirectory(Path.GetDirectoryName(FilePath));
+                Directory.CreateDirectory(dirName);
             }
 
             // Children are written through this field in ObjectWrite, so it must be assigned
