@@ -1,3 +1,4 @@
+using System.Globalization;
 using System.Text;
 using System.Xml;
 
@@ -47,7 +48,7 @@ namespace Cydatro.AVLS.GHost.Utility.GIS
                 {
                     // KML order is longitude,latitude,altitude. Altitude is 0 because the point is
                     // clamped to the ground.
-                    Writer.WriteElementString("coordinates", FLongitude.ToString() + "," + FLatitude.ToString() + ",0");
+                    Writer.WriteElementString("coordinates", FLongitude.ToString(CultureInfo.InvariantCulture) + "," + FLatitude.ToString(CultureInfo.InvariantCulture) + ",0");
                 }
                 Writer.WriteEndElement();
             }
