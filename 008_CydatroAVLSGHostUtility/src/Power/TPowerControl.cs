@@ -177,9 +177,9 @@ namespace Cydatro.AVLS.GHost.Utility.Power
                         //重開
                         TPowerControl.Reboot();
                         break;
-                    // This case leads to LogoOff.
+                    // This case clears the pending event without shutting down or logging off.
                     case "取消":
-                        TPowerControl.LogoOff();
+                        eventStr = "";
                         break;
                 }
             }
