@@ -81,9 +81,8 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.A1
         }
 
         /// <summary>
-        /// BaseData is dereferenced without a null check, so this throws when no barcode block was
-        /// parsed or imported. The extended bytes follow the position bytes directly, with no
-        /// length prefix.
+        /// When no barcode block was parsed or imported, only the position bytes are written. The
+        /// extended bytes follow the position bytes directly, with no length prefix.
         /// </summary>
         public override byte[] GetBinary()
         {
@@ -91,7 +90,8 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.A1
             BinaryWriter BufWriter = new BinaryWriter(Packet);
 
             BufWriter.Write(base.GetBinary());
-            BufWriter.Write(BaseData.GetBinary());
+            if (BaseData != null)
+                BufWriter.Write(BaseData.GetBinary());
 
             return Packet.ToArray();
         }
@@ -157,8 +157,8 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.A1
         }
 
         /// <summary>
-        /// This throws when BaseData is null, that is, when the body was too short to hold the
-        /// alert block.
+        /// When BaseData is null, that is, when the body was too short to hold the alert block, only
+        /// the position bytes are written.
         /// </summary>
         public override byte[] GetBinary()
         {
@@ -166,7 +166,8 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.A1
             BinaryWriter BufWriter = new BinaryWriter(Packet);
 
             BufWriter.Write(base.GetBinary());
-            BufWriter.Write(BaseData.GetBinary());
+            if (BaseData != null)
+                BufWriter.Write(BaseData.GetBinary());
 
             return Packet.ToArray();
         }       
@@ -230,7 +231,7 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.A1
         }
 
         /// <summary>
-        /// BaseData must be set here, because the extended bytes are written without a null check.
+        /// The extended bytes are written only when BaseData is set.
         /// </summary>
         public override byte[] GetBinary()
         {
@@ -238,7 +239,8 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.A1
             BinaryWriter BufWriter = new BinaryWriter(Packet);
 
             BufWriter.Write(base.GetBinary());
-            BufWriter.Write(BaseData.GetBinary());
+            if (BaseData != null)
+                BufWriter.Write(BaseData.GetBinary());
 
             return Packet.ToArray();
         }
@@ -302,8 +304,7 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.A1
         }
 
         /// <summary>
-        /// This needs a parsed or imported power alert block, because BaseData is written
-        /// unconditionally.
+        /// The power alert block is written only when one was parsed or imported.
         /// </summary>
         public override byte[] GetBinary()
         {
@@ -311,7 +312,8 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.A1
             BinaryWriter BufWriter = new BinaryWriter(Packet);
 
             BufWriter.Write(base.GetBinary());
-            BufWriter.Write(BaseData.GetBinary());
+            if (BaseData != null)
+                BufWriter.Write(BaseData.GetBinary());
 
             return Packet.ToArray();
 
@@ -376,7 +378,7 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.A1
         }
 
         /// <summary>
-        /// This throws when the impact block was never set.
+        /// The impact block is written only when it was set.
         /// </summary>
         public override byte[] GetBinary()
         {
@@ -384,7 +386,8 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.A1
             BinaryWriter BufWriter = new BinaryWriter(Packet);
 
             BufWriter.Write(base.GetBinary());
-            BufWriter.Write(BaseData.GetBinary());
+            if (BaseData != null)
+                BufWriter.Write(BaseData.GetBinary());
 
             return Packet.ToArray();
 
@@ -448,8 +451,7 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.A1
         }
 
         /// <summary>
-        /// This needs BaseData, because the idle bytes are appended after the position bytes with
-        /// no null check.
+        /// The idle bytes, when BaseData is set, are appended after the position bytes.
         /// </summary>
         public override byte[] GetBinary()
         {
@@ -457,7 +459,8 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.A1
             BinaryWriter BufWriter = new BinaryWriter(Packet);
 
             BufWriter.Write(base.GetBinary());
-            BufWriter.Write(BaseData.GetBinary());
+            if (BaseData != null)
+                BufWriter.Write(BaseData.GetBinary());
 
             return Packet.ToArray();
 
@@ -519,8 +522,8 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.A1
         }
 
         /// <summary>
-        /// This throws when BaseData is null. The vehicle bus bytes are appended directly after the
-        /// position bytes.
+        /// When BaseData is set, the vehicle bus bytes are appended directly after the position
+        /// bytes.
         /// </summary>
         public override byte[] GetBinary()
         {
@@ -528,7 +531,8 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.A1
             BinaryWriter BufWriter = new BinaryWriter(Packet);
 
             BufWriter.Write(base.GetBinary());
-            BufWriter.Write(BaseData.GetBinary());
+            if (BaseData != null)
+                BufWriter.Write(BaseData.GetBinary());
 
             return Packet.ToArray();
 

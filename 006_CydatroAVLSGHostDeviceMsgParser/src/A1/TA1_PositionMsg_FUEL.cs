@@ -11,8 +11,8 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.A1
     public class TA1_PositionMsg_FUEL : TA1_PositionMsg_GPS
     {
         /// <summary>
-        /// Null until paser finds enough bytes or Import supplies data. GetBinary requires it to be
-        /// set.
+        /// Null until paser finds enough bytes or Import supplies data. GetBinary omits it when
+        /// unset.
         /// </summary>
         private TA1_ExtendPosData_FUEL BaseData;
 
@@ -87,8 +87,11 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.A1
             MemoryStream _MemoryStream = new MemoryStream();
             BinaryWriter _BinaryWriter = new BinaryWriter(_MemoryStream);
             _BinaryWriter.Write(base.GetBinary());
-            // Throws if BaseData was never set, because no null check is made here.
-            _BinaryWriter.Write(BaseData.GetBinary());
+            // The fuel data is written only when BaseData was set.
+            if (BaseData != null)
+            {
+                _BinaryWriter.Write(BaseData.GetBinary());
+            }
             return _MemoryStream.ToArray();
         }
     }

@@ -29,7 +29,7 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.U1
 			// Depends on base.paser having set FDataLength and left only the trailing bytes in
 			// bodyData.
 			int iExDataLength = FDataLength - TU1_PositionMsg_GPS.PositionBodySize;
-			// Too few bytes leaves BaseData null, so GetBinary would then fail.
+			// Too few bytes leaves BaseData null, so GetBinary then writes only the position data.
 			if( bodyData.Length >= iExDataLength )
 				BaseData = new TU1_ExtendPosData_J1708_OBDTFU(msginfo,bodyData,iExDataLength);
 		}
@@ -79,7 +79,8 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.U1
 			//write position data
 			bw.Write (base.GetBinary());
 			//write extend data
-			bw.Write (BaseData.GetBinary());
+			if( BaseData != null)
+				bw.Write (BaseData.GetBinary());
 			return ms.ToArray ();
 		}
 	

@@ -71,7 +71,7 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.U1
 		
 		/// <summary>
 		/// Output is position bytes then extension bytes, matching the order paser reads them;
-		/// BaseData must be set.
+		/// the extension bytes only when BaseData is set.
 		/// </summary>
 		public override byte[] GetBinary()
 		{
@@ -81,7 +81,8 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.U1
 			//write position data
 			bw.Write (base.GetBinary());
 			//write extend data
-			bw.Write (BaseData.GetBinary());
+			if( BaseData != null)
+				bw.Write (BaseData.GetBinary());
 			return ms.ToArray ();
 		}
 	

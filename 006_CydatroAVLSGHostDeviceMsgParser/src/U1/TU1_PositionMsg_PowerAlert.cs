@@ -11,7 +11,7 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.U1
     {
         /// <summary>
         /// Null until paser finds enough bytes or Import supplies a record that carries an
-        /// extension. DataToString tolerates null here, but GetBinary does not.
+        /// extension. DataToString and GetBinary then leave the extension out.
         /// </summary>
         private TU1_ExtendPosData_PowerAlert BaseData;
 
@@ -91,7 +91,7 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.U1
         }
         /// <summary>
         /// Writes the position bytes, then the extension bytes, in the same order paser reads them.
-        /// BaseData must already be set by parsing or Import.
+        /// The extension bytes are written only when parsing or Import set BaseData.
         /// </summary>
         public override byte[] GetBinary()
         {
@@ -100,8 +100,8 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.U1
             // BinaryWriter.Write(byte[]) adds no length prefix, so the result is a plain
             // concatenation of the two parts.
             bw.Write(base.GetBinary());
-            // Throws NullReferenceException when no extension was parsed or imported.
-            bw.Write(BaseData.GetBinary());
+            if (BaseData != null)
+                bw.Write(BaseData.GetBinary());
             return ms.ToArray();
         }
     }
@@ -113,7 +113,7 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.U1
     public class TU1_PositionMsg_ImpactDetectedAlert : TU1_PositionMsg_GPS
     {
         /// <summary>
-        /// Null until parsed or imported. GetBinary requires it to be set.
+        /// Null until parsed or imported. GetBinary then writes only the position bytes.
         /// </summary>
         private TU1_ExtendPosData_ImpactDetectedAlert BaseData;
 
@@ -165,7 +165,8 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.U1
             MemoryStream ms = new MemoryStream();
             BinaryWriter bw = new BinaryWriter(ms);
             bw.Write(base.GetBinary());
-            bw.Write(BaseData.GetBinary());
+            if (BaseData != null)
+                bw.Write(BaseData.GetBinary());
             return ms.ToArray();
         }
     }
@@ -177,7 +178,7 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.U1
     public class TU1_PositionMsg_Idle : TU1_PositionMsg_GPS
     {
         /// <summary>
-        /// Null until parsed or imported. GetBinary requires it to be set.
+        /// Null until parsed or imported. GetBinary then writes only the position bytes.
         /// </summary>
         private TU1_ExtendPosData_Idle BaseData;
 
@@ -228,7 +229,8 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.U1
             MemoryStream ms = new MemoryStream();
             BinaryWriter bw = new BinaryWriter(ms);
             bw.Write(base.GetBinary());
-            bw.Write(BaseData.GetBinary());
+            if (BaseData != null)
+                bw.Write(BaseData.GetBinary());
             return ms.ToArray();
         }
     }
@@ -240,7 +242,7 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.U1
     public class TU1_PositionMsg_TemperatureSensor : TU1_PositionMsg_GPS
     {
         /// <summary>
-        /// Null until parsed or imported. GetBinary requires it to be set.
+        /// Null until parsed or imported. GetBinary then writes only the position bytes.
         /// </summary>
         private TU1_ExtendPosData_TemperatureSensor BaseData;
 
@@ -291,7 +293,8 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.U1
             MemoryStream ms = new MemoryStream();
             BinaryWriter bw = new BinaryWriter(ms);
             bw.Write(base.GetBinary());
-            bw.Write(BaseData.GetBinary());
+            if (BaseData != null)
+                bw.Write(BaseData.GetBinary());
             return ms.ToArray();
         }
     }
@@ -302,7 +305,7 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.U1
     public class TU1_PositionMsg_J1979 : TU1_PositionMsg_GPS
     {
         /// <summary>
-        /// Null until parsed or imported. GetBinary requires it to be set.
+        /// Null until parsed or imported. GetBinary then writes only the position bytes.
         /// </summary>
         private TU1_ExtendPosData_J1979 BaseData;
 
@@ -352,7 +355,8 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.U1
             MemoryStream ms = new MemoryStream();
             BinaryWriter bw = new BinaryWriter(ms);
             bw.Write(base.GetBinary());
-            bw.Write(BaseData.GetBinary());
+            if (BaseData != null)
+                bw.Write(BaseData.GetBinary());
             return ms.ToArray();
         }
     }
@@ -363,7 +367,7 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.U1
     public class TU1_PositionMsg_J1979_OBDDTC : TU1_PositionMsg_GPS
     {
         /// <summary>
-        /// Null until parsed or imported. GetBinary requires it to be set.
+        /// Null until parsed or imported. GetBinary then writes only the position bytes.
         /// </summary>
         private TU1_ExtendPosData_J1979_OBDDTC BaseData;
 
@@ -413,7 +417,8 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.U1
             MemoryStream ms = new MemoryStream();
             BinaryWriter bw = new BinaryWriter(ms);
             bw.Write(base.GetBinary());
-            bw.Write(BaseData.GetBinary());
+            if (BaseData != null)
+                bw.Write(BaseData.GetBinary());
             return ms.ToArray();
         }
     }
@@ -424,7 +429,7 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.U1
     public class TU1_PositionMsg_J1939_301 : TU1_PositionMsg_GPS
     {
         /// <summary>
-        /// Null until parsed or imported. GetBinary requires it to be set.
+        /// Null until parsed or imported. GetBinary then writes only the position bytes.
         /// </summary>
         private TU1_ExtendPosData_J1939_301 BaseData;
 
@@ -474,7 +479,8 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.U1
             MemoryStream ms = new MemoryStream();
             BinaryWriter bw = new BinaryWriter(ms);
             bw.Write(base.GetBinary());
-            bw.Write(BaseData.GetBinary());
+            if (BaseData != null)
+                bw.Write(BaseData.GetBinary());
             return ms.ToArray();
         }
     }
@@ -485,7 +491,7 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.U1
     public class TU1_PositionMsg_J1939_302 : TU1_PositionMsg_GPS
     {
         /// <summary>
-        /// Null until parsed or imported. GetBinary requires it to be set.
+        /// Null until parsed or imported. GetBinary then writes only the position bytes.
         /// </summary>
         private TU1_ExtendPosData_J1939_302 BaseData;
 
@@ -535,7 +541,8 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.U1
             MemoryStream ms = new MemoryStream();
             BinaryWriter bw = new BinaryWriter(ms);
             bw.Write(base.GetBinary());
-            bw.Write(BaseData.GetBinary());
+            if (BaseData != null)
+                bw.Write(BaseData.GetBinary());
             return ms.ToArray();
         }
     }
@@ -546,7 +553,7 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.U1
     public class TU1_PositionMsg_J1939_303 : TU1_PositionMsg_GPS
     {
         /// <summary>
-        /// Null until parsed or imported. GetBinary requires it to be set.
+        /// Null until parsed or imported. GetBinary then writes only the position bytes.
         /// </summary>
         private TU1_ExtendPosData_J1939_303 BaseData;
 
@@ -596,7 +603,8 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.U1
             MemoryStream ms = new MemoryStream();
             BinaryWriter bw = new BinaryWriter(ms);
             bw.Write(base.GetBinary());
-            bw.Write(BaseData.GetBinary());
+            if (BaseData != null)
+                bw.Write(BaseData.GetBinary());
             return ms.ToArray();
         }
     }
@@ -607,7 +615,7 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.U1
     public class TU1_PositionMsg_J1939_304 : TU1_PositionMsg_GPS
     {
         /// <summary>
-        /// Null until parsed or imported. GetBinary requires it to be set.
+        /// Null until parsed or imported. GetBinary then writes only the position bytes.
         /// </summary>
         private TU1_ExtendPosData_J1939_304 BaseData;
 
@@ -657,7 +665,8 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.U1
             MemoryStream ms = new MemoryStream();
             BinaryWriter bw = new BinaryWriter(ms);
             bw.Write(base.GetBinary());
-            bw.Write(BaseData.GetBinary());
+            if (BaseData != null)
+                bw.Write(BaseData.GetBinary());
             return ms.ToArray();
         }
     }
@@ -668,7 +677,7 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.U1
     public class TU1_PositionMsg_J1939_305 : TU1_PositionMsg_GPS
     {
         /// <summary>
-        /// Null until parsed or imported. GetBinary requires it to be set.
+        /// Null until parsed or imported. GetBinary then writes only the position bytes.
         /// </summary>
         private TU1_ExtendPosData_J1939_305 BaseData;
 
@@ -719,7 +728,8 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.U1
             MemoryStream ms = new MemoryStream();
             BinaryWriter bw = new BinaryWriter(ms);
             bw.Write(base.GetBinary());
-            bw.Write(BaseData.GetBinary());
+            if (BaseData != null)
+                bw.Write(BaseData.GetBinary());
             return ms.ToArray();
         }
     }
@@ -730,7 +740,7 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.U1
     public class TU1_PositionMsg_J1939_OBDDTC : TU1_PositionMsg_GPS
     {
         /// <summary>
-        /// Null until parsed or imported. GetBinary requires it to be set.
+        /// Null until parsed or imported. GetBinary then writes only the position bytes.
         /// </summary>
         private TU1_ExtendPosData_J1939_OBDDTC BaseData;
 
@@ -781,7 +791,8 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.U1
             MemoryStream ms = new MemoryStream();
             BinaryWriter bw = new BinaryWriter(ms);
             bw.Write(base.GetBinary());
-            bw.Write(BaseData.GetBinary());
+            if (BaseData != null)
+                bw.Write(BaseData.GetBinary());
             return ms.ToArray();
         }
     }
@@ -792,7 +803,7 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.U1
     public class TU1_PositionMsg_J1939_OBDRPM : TU1_PositionMsg_GPS
     {
         /// <summary>
-        /// Null until parsed or imported. GetBinary requires it to be set.
+        /// Null until parsed or imported. GetBinary then writes only the position bytes.
         /// </summary>
         private TU1_ExtendPosData_J1939_OBDRPM BaseData;
 
@@ -842,7 +853,8 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.U1
             MemoryStream ms = new MemoryStream();
             BinaryWriter bw = new BinaryWriter(ms);
             bw.Write(base.GetBinary());
-            bw.Write(BaseData.GetBinary());
+            if (BaseData != null)
+                bw.Write(BaseData.GetBinary());
             return ms.ToArray();
         }
     }
@@ -853,7 +865,7 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.U1
     public class TU1_PositionMsg_J1939_OBDECT : TU1_PositionMsg_GPS
     {
         /// <summary>
-        /// Null until parsed or imported. GetBinary requires it to be set.
+        /// Null until parsed or imported. GetBinary then writes only the position bytes.
         /// </summary>
         private TU1_ExtendPosData_J1939_OBDECT BaseData;
 
@@ -903,7 +915,8 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.U1
             MemoryStream ms = new MemoryStream();
             BinaryWriter bw = new BinaryWriter(ms);
             bw.Write(base.GetBinary());
-            bw.Write(BaseData.GetBinary());
+            if (BaseData != null)
+                bw.Write(BaseData.GetBinary());
             return ms.ToArray();
         }
     }
@@ -914,7 +927,7 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.U1
     public class TU1_PositionMsg_J1939_OBDPDL : TU1_PositionMsg_GPS
     {
         /// <summary>
-        /// Null until parsed or imported. GetBinary requires it to be set.
+        /// Null until parsed or imported. GetBinary then writes only the position bytes.
         /// </summary>
         private TU1_ExtendPosData_J1939_OBDPDL BaseData;
 
@@ -964,7 +977,8 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.U1
             MemoryStream ms = new MemoryStream();
             BinaryWriter bw = new BinaryWriter(ms);
             bw.Write(base.GetBinary());
-            bw.Write(BaseData.GetBinary());
+            if (BaseData != null)
+                bw.Write(BaseData.GetBinary());
             return ms.ToArray();
         }
     }
@@ -975,7 +989,7 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.U1
     public class TU1_PositionMsg_J1939_OBDLFL : TU1_PositionMsg_GPS
     {
         /// <summary>
-        /// Null until parsed or imported. GetBinary requires it to be set.
+        /// Null until parsed or imported. GetBinary then writes only the position bytes.
         /// </summary>
         private TU1_ExtendPosData_J1939_OBDLFL BaseData;
 
@@ -1025,7 +1039,8 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.U1
             MemoryStream ms = new MemoryStream();
             BinaryWriter bw = new BinaryWriter(ms);
             bw.Write(base.GetBinary());
-            bw.Write(BaseData.GetBinary());
+            if (BaseData != null)
+                bw.Write(BaseData.GetBinary());
             return ms.ToArray();
         }
     }
@@ -1036,7 +1051,7 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.U1
     public class TU1_PositionMsg_J1939_OBDAFE : TU1_PositionMsg_GPS
     {
         /// <summary>
-        /// Null until parsed or imported. GetBinary requires it to be set.
+        /// Null until parsed or imported. GetBinary then writes only the position bytes.
         /// </summary>
         private TU1_ExtendPosData_J1939_OBDAFE BaseData;
 
@@ -1087,7 +1102,8 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.U1
             MemoryStream ms = new MemoryStream();
             BinaryWriter bw = new BinaryWriter(ms);
             bw.Write(base.GetBinary());
-            bw.Write(BaseData.GetBinary());
+            if (BaseData != null)
+                bw.Write(BaseData.GetBinary());
             return ms.ToArray();
         }
     }
@@ -1098,7 +1114,7 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.U1
     public class TU1_PositionMsg_J1939_OBDTFU : TU1_PositionMsg_GPS
     {
         /// <summary>
-        /// Null until parsed or imported. GetBinary requires it to be set.
+        /// Null until parsed or imported. GetBinary then writes only the position bytes.
         /// </summary>
         private TU1_ExtendPosData_J1939_OBDTFU BaseData;
 
@@ -1148,7 +1164,8 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.U1
             MemoryStream ms = new MemoryStream();
             BinaryWriter bw = new BinaryWriter(ms);
             bw.Write(base.GetBinary());
-            bw.Write(BaseData.GetBinary());
+            if (BaseData != null)
+                bw.Write(BaseData.GetBinary());
             return ms.ToArray();
         }
     }
