@@ -552,15 +552,14 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.A1
         }
 
         /// <summary>
-        /// Only the low byte of the year is kept, so 2024 is stored as 232. A device year given as
-        /// two digits has to be handled by the caller.
+        /// The year is kept as two digits, so 2024 is stored as 24, as in the P1 and U1 heartbeats.
         /// </summary>
         public TA1_PositionMsg_MsgHeartBeat(DateTime RTCTime)
         {
             BaseData.RTCHour = (byte)RTCTime.Hour;
             BaseData.RTCMinute = (byte)RTCTime.Minute;
             BaseData.RTCSeconds = (byte)RTCTime.Second;
-            BaseData.RTCYear = (byte)RTCTime.Year;
+            BaseData.RTCYear = (byte)(RTCTime.Year % 100);
             BaseData.RTCMonth = (byte)RTCTime.Month;
             BaseData.RTCDay = (byte)RTCTime.Day;
         }
