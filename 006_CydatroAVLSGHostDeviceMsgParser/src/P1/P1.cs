@@ -378,8 +378,8 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.P1
         #region CommandKey
 
         /// <summary>
-        /// float.Parse uses the current culture. Under a culture with a comma decimal separator,
-        /// "37.5" will not parse as 37.5.
+        /// The coordinates are parsed with the invariant culture, so "37.5" is 37.5 under any
+        /// culture.
         /// </summary>
         static public SP1_Command_AGPS Parser(string ATCommand)
         {
@@ -393,8 +393,8 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.P1
             if (ParsedString.Count >= 4)
             {
                 Result.Mode = (SP1_Command_AGPS.EMode)Int32.Parse(ParsedString[0]);
-                Result.Latitude = float.Parse(ParsedString[1]);
-                Result.Longitude = float.Parse(ParsedString[2]);
+                Result.Latitude = float.Parse(ParsedString[1], System.Globalization.CultureInfo.InvariantCulture);
+                Result.Longitude = float.Parse(ParsedString[2], System.Globalization.CultureInfo.InvariantCulture);
                 Result.UpdateTime = Int32.Parse(ParsedString[3]);
             }
             return Result;
@@ -668,8 +668,8 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.P1
                     SP1_Command_GF TmpGF = new SP1_Command_GF();
                     TmpGF.Index = Int32.Parse(CommandValue[0]);
                     TmpGF.Type = Int32.Parse(CommandValue[1]);
-                    TmpGF.Latitude = float.Parse(CommandValue[2]);
-                    TmpGF.Longitude = float.Parse(CommandValue[3]);
+                    TmpGF.Latitude = float.Parse(CommandValue[2], System.Globalization.CultureInfo.InvariantCulture);
+                    TmpGF.Longitude = float.Parse(CommandValue[3], System.Globalization.CultureInfo.InvariantCulture);
                     TmpGF.Entry_Radius = Int32.Parse(CommandValue[4]);
                     TmpGF.Exit_Radius = Int32.Parse(CommandValue[5]);
                     TmpGF.Destination = Byte.Parse(CommandValue[6]);

@@ -174,12 +174,12 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.P1
 
                         // In text, longitude comes before latitude, the reverse of the binary
                         // order. Degrees are scaled to 1e-5 units, so 121.56543 becomes 12156543.
-                        FLongitude = (Int32)(Convert.ToSingle(d[2]) * 100000);
-                        FLatitude = (Int32)(Convert.ToSingle(d[3]) * 100000);
+                        FLongitude = (Int32)(Convert.ToSingle(d[2], System.Globalization.CultureInfo.InvariantCulture) * 100000);
+                        FLatitude = (Int32)(Convert.ToSingle(d[3], System.Globalization.CultureInfo.InvariantCulture) * 100000);
                         // Speed and direction are stored in tenths, so 45.3 becomes 453. Casting a
                         // negative value to ushort does not give a meaningful number.
-                        FSpeed = (ushort)(Convert.ToSingle(d[4]) * 10);
-                        FDirection = (ushort)(Convert.ToSingle(d[5]) * 10);
+                        FSpeed = (ushort)(Convert.ToSingle(d[4], System.Globalization.CultureInfo.InvariantCulture) * 10);
+                        FDirection = (ushort)(Convert.ToSingle(d[5], System.Globalization.CultureInfo.InvariantCulture) * 10);
                         FAltitude = Convert.ToInt32(d[6]);
                         FSatellites = Convert.ToByte(d[7]);
                         FMessageID = Convert.ToUInt16(d[8]);
@@ -189,8 +189,8 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.P1
                         FIOStatus = Convert.ToUInt16((Convert.ToUInt16(d[9]) << 8) + Convert.ToUInt16(d[10]));
                         // Analog readings are stored in thousandths, so 12.345 becomes 12345.
                         // Values above 65.535 do not fit in a ushort.
-                        FAnalogInput1 = (ushort)(Convert.ToSingle(d[11]) * 1000);
-                        FAnalogInput2 = (ushort)(Convert.ToSingle(d[12]) * 1000);
+                        FAnalogInput1 = (ushort)(Convert.ToSingle(d[11], System.Globalization.CultureInfo.InvariantCulture) * 1000);
+                        FAnalogInput2 = (ushort)(Convert.ToSingle(d[12], System.Globalization.CultureInfo.InvariantCulture) * 1000);
 
                         if (d[13].Length == 14)
                         {
@@ -207,7 +207,7 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.P1
                         // present in text, so they stay at zero.
                         if (d.Count >= 15)
                         {
-                            FOdometer = (uint)(Convert.ToDouble(d[14]) * 1000);
+                            FOdometer = (uint)(Convert.ToDouble(d[14], System.Globalization.CultureInfo.InvariantCulture) * 1000);
                         }
                     }
                     break;

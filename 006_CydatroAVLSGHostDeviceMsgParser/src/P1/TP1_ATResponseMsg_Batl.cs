@@ -65,9 +65,9 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.P1
                 // The voltage is optional and read only when a third field is there.
                 if (parameters.Count >= 3)
                 {
-                    // float.Parse uses the current culture, so a reply such as "3.7" can parse
-                    // differently where the decimal separator is a comma.
-                    ATStruct.Voltage = float.Parse(parameters[2]);
+                    // Parsed with the invariant culture, so a reply such as "3.7" reads the same
+                    // where the decimal separator is a comma.
+                    ATStruct.Voltage = float.Parse(parameters[2], System.Globalization.CultureInfo.InvariantCulture);
                 }
             }
 
