@@ -1,4 +1,5 @@
 using System.Collections.Generic;
+using System.Globalization;
 using System.Xml;
 
 namespace Cydatro.AVLS.GHost.Utility.GIS
@@ -50,7 +51,7 @@ namespace Cydatro.AVLS.GHost.Utility.GIS
 
             for (int i = 0; i < KmlObj.Count; i++)
             {
-                Str += KmlObj[i].Longitude.ToString() + "," + KmlObj[i].Latitude.ToString() + ",0 ";
+                Str += KmlObj[i].Longitude.ToString(CultureInfo.InvariantCulture) + "," + KmlObj[i].Latitude.ToString(CultureInfo.InvariantCulture) + ",0 ";
             }
 
             return Str;
