@@ -53,7 +53,8 @@ namespace GHost.Tests.CommBase
             ((ICommBase_AVL)server).DataReceiveHandler = (msg, conn) => { center.AddConnection(conn); atServer.Add(Tuple.Create(msg, conn)); };
             ((ICommBase_AVL)server).DataErrorHandler = (ex, conn) => { };
             ((ICommBase_AVL)client).DataReceiveHandler = (msg, conn) => atClient.Add(msg);
-            ((ICommBase_AVL)client).DataErrorHandler = (ex, conn) => { };
+            int errors = 0;
+            ((ICommBase_AVL)client).DataErrorHandler = (ex, conn) => Interlocked.Increment(ref errors);
             try
             {
                 Assert.True(server.OpenPort());
@@ -75,6 +76,14 @@ namespace GHost.Tests.CommBase
                 byte[] reply;
                 Assert.True(atClient.TryTake(out reply, 5000));
                 Assert.Equal(new byte[] { 9, 8 }, reply);
+
+                if (type == EConnectionType.tcp)
+                {
+                    // The server ends the link: the client reports it once.
+                    found.Free();
+                    Thread.Sleep(500);
+                    Assert.Equal(1, errors);
+                }
             }
             finally
             {

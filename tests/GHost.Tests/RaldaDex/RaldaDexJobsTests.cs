@@ -125,6 +125,10 @@ namespace GHost.Tests.RaldaDex
                 using (Modals modals = new Modals())
                 {
                     form.Show();
+                    // With no port listed, 開啟 says the port can't be opened.
+                    Ui.Get<ComboBox>(form, "comb_device").DataSource = new string[0];
+                    Ui.Click(form, "bu_open_Click");
+                    Assert.Equal("無法開啟連接埠", Ui.Get<Label>(form, "le_FirstLogTime").Text);
                     Ui.Get<ComboBox>(form, "comb_device").DataSource = new[] { link };
                     Ui.Click(form, "bu_open_Click");
                     Assert.Equal("關閉", Ui.Get<Button>(form, "bu_open").Text);
@@ -239,6 +243,12 @@ namespace GHost.Tests.RaldaDex
                     int k = (int)(at - start).TotalSeconds;
                     Assert.Equal((k % 100).ToString(), Ui.Get<TextBox>(form, "te_CurSpeed").Text);
                     Assert.Equal(day[k].Mileage_Mile.ToString("F1"), Ui.Get<TextBox>(form, "te_CurMileage").Text);
+
+                    // With the range box emptied, the wheel and a row click leave the chart as it is.
+                    Ui.Get<TextBox>(form, "te_Range").Text = "";
+                    Ui.Call(form, "OnMouseWheel", new MouseEventArgs(MouseButtons.None, 0, 0, 0, 120));
+                    list.Items[301].Selected = true;
+                    Assert.Equal(row.AddMinutes(-5).ToOADate(), chart.ChartAreas[0].AxisX.Minimum, 9);
 
                     SaveFileDialog save = Ui.Get<SaveFileDialog>(form, "saveFileDialog1");
                     foreach (Tuple<int, string, string> kind in new[] { Tuple.Create(1, "chart.jpeg", "FF-D8"), Tuple.Create(2, "chart.bmp", "42-4D") })

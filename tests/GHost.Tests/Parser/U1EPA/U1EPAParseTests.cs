@@ -82,12 +82,14 @@ namespace GHost.Tests.Parser.U1EPA
         [InlineData(EMsgConnectionType.udp, 161, typeof(TU1EPA_PositionMsg_EngineAlert))]
         [InlineData(EMsgConnectionType.console, 165, typeof(TU1EPA_PositionMsg_MsgPos))]
         [InlineData(EMsgConnectionType.tcp, 999, typeof(TU1EPA_PositionMsg_MsgPos))]
+        [InlineData(EMsgConnectionType.tcp, 321, typeof(TU1EPA_PositionMsg_OBDRPM))]
         public void AlertPositionIsChosenByMessageID(EMsgConnectionType type, int msgid, Type expected)
         {
             TBaseMsg msg = ParseOne(Wire(Line(msgid, "4"), type), type);
 
             Assert.IsType(expected, msg);
             Assert.Equal(msgid, ((TU1EPA_PositionMsg)msg).MessageID);
+            Assert.StartsWith("3001234567,", msg.DataToString());
         }
 
         [Theory]

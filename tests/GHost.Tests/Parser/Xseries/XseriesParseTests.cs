@@ -75,6 +75,16 @@ namespace GHost.Tests.Parser.Xseries
             Assert.Equal(tag, ((TXseries_MsgInfo)msg.MsgInfo).Header.Tag);
         }
 
+        [Fact]
+        public void MessageQueryGivesItsTimeAndText()
+        {
+            TXseries_ATResponseMsg_MMSG msg = Assert.IsType<TXseries_ATResponseMsg_MMSG>(Assert.Single(Parse(Wire("$QR:+MMSG=20261215103045,hello\r\n", EMsgConnectionType.tcp), EMsgConnectionType.tcp)));
+
+            Assert.Equal(EResponseType.MMSG, msg.ResponseType);
+            Assert.Equal(new DateTime(2026, 12, 15, 10, 30, 45), msg.MsgDateTime);
+            Assert.Equal("hello", msg.MMSGText);
+        }
+
         [Theory]
         [InlineData(EMsgConnectionType.tcp, "$ER:+HB=5", 5)]
         [InlineData(EMsgConnectionType.udp, "$ERR:+PDSR=12 \0", 12)]
