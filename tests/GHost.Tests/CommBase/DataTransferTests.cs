@@ -46,7 +46,7 @@ namespace GHost.Tests.CommBase
 
     public class DataTransferTests
     {
-        // Job 3: host-to-host transfer routes by (ID, SubID) both ways; a TCP peer that leaves goes offline.
+        // Host-to-host transfer routes by (ID, SubID) both ways; a TCP peer that leaves goes offline.
         [Theory]
         [InlineData(EConnectionType.tcp, EDataStructType.S1)]
         [InlineData(EConnectionType.tcp, EDataStructType.XML)]

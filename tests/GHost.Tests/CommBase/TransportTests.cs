@@ -26,7 +26,7 @@ namespace GHost.Tests.CommBase
             return port;
         }
 
-        // Jobs 1 and 2: an AVL server (built with its host setting) hands the client's bytes up
+        // An AVL server (built with its host setting) hands the client's bytes up
         // with the connection, the connection center finds it, and the reply sent to it reaches
         // the client.
         [Theory]

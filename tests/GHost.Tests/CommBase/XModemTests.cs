@@ -5,7 +5,7 @@ namespace GHost.Tests.CommBase
 {
     public class XModemTests
     {
-        // Job 4: a 1K frame from data (block number, its complement, SUB padding, checksum of the
+        // A 1K frame from data (block number, its complement, SUB padding, checksum of the
         // 1024 bytes sent), and EOT last.
         [Fact]
         public void MakePackageBuildsFrame()

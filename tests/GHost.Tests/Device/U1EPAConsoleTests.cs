@@ -33,7 +33,7 @@ namespace GHost.Tests.Device
             return p;
         }
 
-        // Job 3: a tracker on a serial line; the command goes out, the day's position lines and
+        // A tracker on a serial line; the command goes out, the day's position lines and
         // the command result come in with a console node.
         [Fact]
         public void TrackerIsServedOverASerialConsole()

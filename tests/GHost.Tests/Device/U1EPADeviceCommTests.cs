@@ -45,7 +45,7 @@ namespace GHost.Tests.Device
             public void Dispose() { if (tcp != null) tcp.Close(); if (udp != null) udp.Close(); }
         }
 
-        // Jobs 1, 2 and 5: a device's position reaches ReceiveMsgHandler with its GPRS node, a
+        // A device's position reaches ReceiveMsgHandler with its GPRS node, a
         // command goes back to it in the text encoding set (an unknown code page gives
         // Encoding.Default), a synch is echoed, the log records the traffic, and a device that
         // leaves is removed.

@@ -52,7 +52,7 @@ namespace GHost.Tests.Device
             Assert.False(comm.Start());
         }
 
-        // Job 4: the modem stand-in (stubs/gsmmodem) hands SMSCOMM an SMS with a position line;
+        // The modem stand-in (stubs/gsmmodem) hands SMSCOMM an SMS with a position line;
         // it reaches ReceiveMsgHandler with the sender's SMS node, and a command sent to that node
         // leaves the modem as an SMS to that number, international with its "+" in both modes. The
         // modem's echo of ate0 is no message.

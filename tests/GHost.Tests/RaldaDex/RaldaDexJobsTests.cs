@@ -27,7 +27,7 @@ namespace GHost.Tests.RaldaDex
             return dir;
         }
 
-        // Jobs 1 and 5: Program.Main opens Main with its menus in Chinese and the report names of
+        // Program.Main opens Main with its menus in Chinese and the report names of
         // RaldaDex.INI; 關於 shows the version; 讀取文字檔 opens again after its window was closed;
         // 離開 ends the program after 讀取行車記錄 and 報表 were shown.
         [Fact]
@@ -109,7 +109,7 @@ namespace GHost.Tests.RaldaDex
             Assert.True(main.IsDisposed);
         }
 
-        // Job 2: 讀取行車記錄 against the tracker stand-in: open its port, read a day of records with
+        // 讀取行車記錄 against the tracker stand-in: open its port, read a day of records with
         // an event report id (a row a second and the count), 存檔 the encrypted .Bin into the Export folder, a day without records, 關閉.
         [Fact]
         public void GetLogReadsSavesAndCloses()
@@ -189,7 +189,7 @@ namespace GHost.Tests.RaldaDex
             }
         }
 
-        // Job 3: 報表 opens a .Bin, lists it and charts the speed over the chosen hours (the first
+        // 報表 opens a .Bin, lists it and charts the speed over the chosen hours (the first
         // record too); 重繪 over other hours, and a bad range is refused; a row click and the wheel
         // zoom around the row; pressing on the chart shows time, speed and mileage there; 另存圖檔
         // saves JPEG or BMP.
@@ -267,7 +267,7 @@ namespace GHost.Tests.RaldaDex
             }
         }
 
-        // Job 4: 讀取文字檔 turns a .txt of U1EPA position lines into <name>.Bin beside it, which
+        // 讀取文字檔 turns a .txt of U1EPA position lines into <name>.Bin beside it, which
         // 報表 then opens.
         [Fact]
         public void TextFileBecomesABinTheReportOpens()
