@@ -364,7 +364,6 @@ namespace Cydatro.AVLS.GHost.CommBase
         private void PortWrite(Object Arg)
         {
             byte[] bBuff = (byte[])Arg;
-            bool RetErr = true;
             try
             {
                 // strlen stops at the first zero byte, so the write ends at the first zero in the

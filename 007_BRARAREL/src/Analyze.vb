@@ -37,29 +37,19 @@ Public Class Analyze
             Speed_Limit = SpeedLimit
         End If
         Dim Line As Integer = 1
-        Dim aa, a As String
-        Dim Count1, Count2, count_idle, Sum2, OverSpeed_Count1, OverRPM_Count As Integer
+        Dim a As String
+        Dim Count1, Count2, count_idle, Sum2 As Integer
         Dim Sum1 As Double
-        Dim bb, bb0, kk As Boolean
-        Dim IsTrip1, IsTrip2, IsStart, IsStart1, IsStart2 As Boolean
-        Dim IsOverSpeed, IsOverRPM As Boolean
-        Dim OverSpeed_Start, OverSpeed_End, OverSpeed_KM As Integer
-        Dim OverSpeed_Max As Double
-        Dim OverSpeed_80 As Boolean
-        Dim Rec1 As Boolean
-        Dim Count_Kind As Integer
+        Dim IsStart As Boolean
         Dim IsEventStart As Boolean = False
         Dim is_Not_IdleStart As Boolean = False
         Dim total_dist As Double = 0
         Dim total_dist_count As Integer = 0
         Dim row_last As Integer = 0
-        Dim AAA As Double
 
         Dim Events As New [Event]
         Dim Events1 As New [Event]
         Dim IDLE As New [Event]
-        Dim errormessage As String
-        Dim dataError As Boolean
         a = "000000000000"
         Dim _trip As Trip = Nothing
         Dim _lastrecord As Record

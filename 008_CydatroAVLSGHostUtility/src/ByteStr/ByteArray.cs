@@ -1512,7 +1512,6 @@ namespace Cydatro.AVLS.GHost.Utility.Application
 		/// </summary>
 		public TGlobalizationPhoneNumberCompare()
 		{
-			int a = System.Globalization.CultureInfo.CurrentCulture.LCID;
 		}
 
 		/// <summary>
