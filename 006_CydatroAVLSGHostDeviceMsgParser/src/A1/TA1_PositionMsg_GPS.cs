@@ -172,9 +172,9 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.A1
                     FLongitude = TByteArray.Int32ConvertSequela(ref bodyData);
                     // Altitude is a 3-byte signed value, and GetBinary writes it back as 3 bytes.
                     FAltitude = TByteArray.Int24ConvertSequela(ref bodyData);
-                    FSpeed = (UInt16)TByteArray.UInt16ConvertSequela(ref bodyData);
-                    FDirection = (UInt16)TByteArray.UInt16ConvertSequela(ref bodyData);
-                    FOdometer = (UInt32)TByteArray.UInt32ConvertSequela(ref bodyData);
+                    FSpeed = TByteArray.UInt16ConvertSequela(ref bodyData);
+                    FDirection = TByteArray.UInt16ConvertSequela(ref bodyData);
+                    FOdometer = TByteArray.UInt32ConvertSequela(ref bodyData);
                     FHDOP = TByteArray.ByteConvert(ref bodyData);
                     FSatellites = TByteArray.ByteConvert(ref bodyData);
                     FIOStatus = TByteArray.UInt16ConvertSequela(ref bodyData);

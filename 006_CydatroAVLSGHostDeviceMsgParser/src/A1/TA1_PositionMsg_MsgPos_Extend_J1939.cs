@@ -42,20 +42,20 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.A1
                 case EMsgConnectionType.udp:
                     BaseData = new SA1_positionMsg_MsgPos_Extend_J1939();
                     BaseData.FVSS = TByteArray.ByteConvert(ref bodyData);
-                    BaseData.FRPM = (UInt16)TByteArray.UInt16ConvertSequela(ref bodyData);
+                    BaseData.FRPM = TByteArray.UInt16ConvertSequela(ref bodyData);
                     BaseData.FECT = TByteArray.Int16ConvertSequela(ref bodyData);
                     BaseData.FFLL = TByteArray.ByteConvert(ref bodyData);
-                    BaseData.FFLC = (UInt16)TByteArray.UInt16ConvertSequela(ref bodyData);
+                    BaseData.FFLC = TByteArray.UInt16ConvertSequela(ref bodyData);
                     BaseData.FEOT = TByteArray.Int16ConvertSequela(ref bodyData);
                     BaseData.FTBC = TByteArray.UInt16ConvertSequela(ref bodyData);
                     BaseData.FTPL = TByteArray.ByteConvert(ref bodyData);
-                    BaseData.FAxleWeight = (UInt16)TByteArray.UInt16ConvertSequela(ref bodyData);
-                    BaseData.FTotalDistance = (UInt32)TByteArray.UInt32ConvertSequela(ref bodyData);
+                    BaseData.FAxleWeight = TByteArray.UInt16ConvertSequela(ref bodyData);
+                    BaseData.FTotalDistance = TByteArray.UInt32ConvertSequela(ref bodyData);
                     // FBreakPriPress is present only when more than 19 bytes are given. Otherwise
                     // it stays 0.
                     if (FDataLength > 19)
                     {
-                        BaseData.FBreakPriPress = (UInt16)TByteArray.UInt16ConvertSequela(ref bodyData);
+                        BaseData.FBreakPriPress = TByteArray.UInt16ConvertSequela(ref bodyData);
                     }
                     break;
                 // SMS reports carry no J1939 data, so BaseData stays at its default.

@@ -54,24 +54,24 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.TTIA
 
         public void Import(ref byte[] data)
         {
-            Satellite = (byte)TByteArray.ByteConvert(ref data);
-            GPSStatus = (byte)TByteArray.ByteConvert(ref data);
-            Longitude_Du = (byte)TByteArray.ByteConvert(ref data);
-            Longitude_Fen = (byte)TByteArray.ByteConvert(ref data);
+            Satellite = TByteArray.ByteConvert(ref data);
+            GPSStatus = TByteArray.ByteConvert(ref data);
+            Longitude_Du = TByteArray.ByteConvert(ref data);
+            Longitude_Fen = TByteArray.ByteConvert(ref data);
             Longitude_Miao = TByteArray.UInt16Convert(ref data);
-            Longitude_Quadrant = (byte)TByteArray.ByteConvert(ref data);
-            Latitude_Du = (byte)TByteArray.ByteConvert(ref data);
-            Latitude_Fen = (byte)TByteArray.ByteConvert(ref data);
+            Longitude_Quadrant = TByteArray.ByteConvert(ref data);
+            Latitude_Du = TByteArray.ByteConvert(ref data);
+            Latitude_Fen = TByteArray.ByteConvert(ref data);
             Latitude_Miao = TByteArray.UInt16Convert(ref data);
-            Latitude_Quadrant = (byte)TByteArray.ByteConvert(ref data);
+            Latitude_Quadrant = TByteArray.ByteConvert(ref data);
             Direction = TByteArray.UInt16Convert(ref data);
             IntSpeed = TByteArray.UInt16Convert(ref data);
-            Year = (byte)TByteArray.ByteConvert(ref data);
-            Month = (byte)TByteArray.ByteConvert(ref data);
-            Day = (byte)TByteArray.ByteConvert(ref data);
-            Hour = (byte)TByteArray.ByteConvert(ref data);
-            Minute = (byte)TByteArray.ByteConvert(ref data);
-            Second = (byte)TByteArray.ByteConvert(ref data);
+            Year = TByteArray.ByteConvert(ref data);
+            Month = TByteArray.ByteConvert(ref data);
+            Day = TByteArray.ByteConvert(ref data);
+            Hour = TByteArray.ByteConvert(ref data);
+            Minute = TByteArray.ByteConvert(ref data);
+            Second = TByteArray.ByteConvert(ref data);
         }
 
         public byte[] DataToBytes()

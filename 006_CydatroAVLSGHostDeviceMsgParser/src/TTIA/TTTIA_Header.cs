@@ -29,15 +29,15 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.TTIA
             FProtocolID = System.Text.Encoding.ASCII.GetString(
                 TByteArray.ASCIIFilter(TByteArray.CutBytes(ref msg, 0, 4),
                 TByteArray.EFilterMode.fmNull));
-            FProtocolVer = (byte)TByteArray.ByteConvert(ref msg);
-            FMessageID = (byte)TByteArray.ByteConvert(ref msg);
+            FProtocolVer = TByteArray.ByteConvert(ref msg);
+            FMessageID = TByteArray.ByteConvert(ref msg);
             FCustomerID = TByteArray.UInt16Convert(ref msg);
             FCarID = TByteArray.UInt16Convert(ref msg);
-            FIDStorage = (byte)TByteArray.ByteConvert(ref msg);
+            FIDStorage = TByteArray.ByteConvert(ref msg);
             FDriverID = TByteArray.UInt32Convert(ref msg);
             FSequence = TByteArray.UInt16Convert(ref msg);
-            FReserved = (byte)TByteArray.ByteConvert(ref msg);
-            FLen = (ushort)TByteArray.UInt16Convert(ref msg);
+            FReserved = TByteArray.ByteConvert(ref msg);
+            FLen = TByteArray.UInt16Convert(ref msg);
         }
 
         public int DataLength

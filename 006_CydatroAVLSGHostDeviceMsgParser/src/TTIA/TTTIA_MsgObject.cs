@@ -142,11 +142,11 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.TTIA
             byte[] tmp2 = TByteArray.CutBytes(ref data, 0, 15);
             IMEI = System.Text.Encoding.ASCII.GetString(TByteArray.ASCIIFilter(tmp2,
                 TByteArray.EFilterMode.fmNull));
-            Manufacturer = (byte)TByteArray.ByteConvert(ref data);
+            Manufacturer = TByteArray.ByteConvert(ref data);
             OBUVersion = TByteArray.CutBytes(ref data, 0, 8);
-            RegType = (byte)TByteArray.ByteConvert(ref data);
-            DriverIDType = (byte)TByteArray.ByteConvert(ref data);
-            FileNumber = (byte)TByteArray.ByteConvert(ref data);
+            RegType = TByteArray.ByteConvert(ref data);
+            DriverIDType = TByteArray.ByteConvert(ref data);
+            FileNumber = TByteArray.ByteConvert(ref data);
             FileInfo = new STTIA_File[FileNumber];
             for (int i = 0; i < FileNumber; i++)
                 FileInfo[i].Import(ref data);

@@ -20,7 +20,7 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.U1
 			this.FHeadeType = EHeadeType.U1_GPRS;
 			// Each TByteArray call consumes bytes from the front of msg through the ref argument,
 			// so these three reads must stay in this order: id, then encoding, then type.
-			this.FTransactionID = (ushort)TByteArray.UInt16ConvertSequela(ref msg);
+			this.FTransactionID = TByteArray.UInt16ConvertSequela(ref msg);
 			this.FMesEncoding	= TByteArray.ByteConvert(ref msg);
 			this.FMessageType	= TByteArray.ByteConvert(ref msg);
 		}

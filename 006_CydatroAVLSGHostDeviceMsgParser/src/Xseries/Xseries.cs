@@ -691,8 +691,8 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.Xseries
 			// The first read skips the two marker bytes; the sync id and the unit id follow in
 			// that order.
 			TByteArray.UInt16Convert( ref data );
-			FSyncID					= (ushort)TByteArray.UInt16Convert( ref data );
-			FUnitID					= (uint)TByteArray.UInt32Convert( ref data );
+			FSyncID					= TByteArray.UInt16Convert( ref data );
+			FUnitID					= TByteArray.UInt32Convert( ref data );
 		}
 
 		#region Implement
