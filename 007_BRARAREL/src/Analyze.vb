@@ -188,6 +188,7 @@ Public Class Analyze
                     ' Clearing the flags drops any event still open at trip end, so it is never
                     ' added to the trip.
                     IsStart = False
+                    IDLE = New [Event]
                     is_Not_IdleStart = False
                     IsEventStart = False
 
@@ -207,9 +208,6 @@ Public Class Analyze
         If trips.Count > 0 Then
 
             Dim _trip = trips.Item(0)
-            ' Only the first trip's day is cleared before inserting. Each trip is still written
-            ' with its own begin date as data_date.
-            Dim _d = Format(_trip.begin_at, "yyyy-MM-dd")
 
             Dim vehicles = VehiclesTableAdapter.GetData
             Dim flag As Boolean = True
@@ -225,58 +223,66 @@ Public Class Analyze
             Dim oleConnection As New System.Data.OleDb.OleDbConnection
             oleConnection.ConnectionString = My.MySettings.Default.BRARARELConnectionString
             oleConnection.Open()
-            Dim sqlstring As String
-            ' Events are deleted first because they are found through the trips rows that the next
-            ' statement removes.
-            sqlstring = "delete from events where trip_id in (select id from trips where vehicle_number = ? and data_date = #" & _d & "# )"
-            Dim sqlcommand As New Data.OleDb.OleDbCommand(sqlstring, oleConnection)
-            ' OLE DB binds ? placeholders by position, so parameters must be added in the order
-            ' they appear. A Nothing number is sent as an empty string.
-            sqlcommand.Parameters.AddWithValue("@vehicle_number", If(_trip.vehicle_number, ""))
-            sqlcommand.ExecuteNonQuery()
+            Try
+                Dim sqlstring As String
+                Dim sqlcommand As Data.OleDb.OleDbCommand
+                ' Every trip's begin day is cleared before inserting. Each trip is still written
+                ' with its own begin date as data_date.
+                For Each _d In trips.Select(Function(t) Format(t.begin_at, "yyyy-MM-dd")).Distinct()
+                    ' Events are deleted first because they are found through the trips rows that the next
+                    ' statement removes.
+                    sqlstring = "delete from events where trip_id in (select id from trips where vehicle_number = ? and data_date = #" & _d & "# )"
+                    sqlcommand = New Data.OleDb.OleDbCommand(sqlstring, oleConnection)
+                    ' OLE DB binds ? placeholders by position, so parameters must be added in the order
+                    ' they appear. A Nothing number is sent as an empty string.
+                    sqlcommand.Parameters.AddWithValue("@vehicle_number", If(_trip.vehicle_number, ""))
+                    sqlcommand.ExecuteNonQuery()
 
-            sqlstring = "delete from trips where vehicle_number = ? and data_date = #" & _d & "#"
-            sqlcommand = New Data.OleDb.OleDbCommand(sqlstring, oleConnection)
-            sqlcommand.Parameters.AddWithValue("@vehicle_number", If(_trip.vehicle_number, ""))
-            sqlcommand.ExecuteNonQuery()
+                    sqlstring = "delete from trips where vehicle_number = ? and data_date = #" & _d & "#"
+                    sqlcommand = New Data.OleDb.OleDbCommand(sqlstring, oleConnection)
+                    sqlcommand.Parameters.AddWithValue("@vehicle_number", If(_trip.vehicle_number, ""))
+                    sqlcommand.ExecuteNonQuery()
+                Next
 
 
-            For Each _trip In trips
-                sqlstring = "insert into trips (driver_number,vehicle_number,begin_at,end_at,distance,data_date) values ("
-                sqlstring &= "?,"
-                sqlstring &= "?,"
-                sqlstring &= "'" & Format(_trip.begin_at, "yyyy-MM-dd HH:mm:ss") & "',"
-                sqlstring &= "'" & Format(_trip.end_at, "yyyy-MM-dd HH:mm:ss") & "',"
-                sqlstring &= "'" & _trip.distance.ToString & "',"
-                sqlstring &= "'" & Format(_trip.begin_at, "yyyy-MM-dd") & "'"
-                sqlstring &= ");"
-                sqlcommand = New Data.OleDb.OleDbCommand(sqlstring, oleConnection)
-                sqlcommand.Parameters.AddWithValue("@driver_number", If(_trip.driver_number, ""))
-                sqlcommand.Parameters.AddWithValue("@vehicle_number", If(_trip.vehicle_number, ""))
-                sqlcommand.ExecuteNonQuery()
+                For Each _trip In trips
+                    sqlstring = "insert into trips (driver_number,vehicle_number,begin_at,end_at,distance,data_date) values ("
+                    sqlstring &= "?,"
+                    sqlstring &= "?,"
+                    sqlstring &= "'" & Format(_trip.begin_at, "yyyy-MM-dd HH:mm:ss") & "',"
+                    sqlstring &= "'" & Format(_trip.end_at, "yyyy-MM-dd HH:mm:ss") & "',"
+                    sqlstring &= "'" & _trip.distance.ToString & "',"
+                    sqlstring &= "'" & Format(_trip.begin_at, "yyyy-MM-dd") & "'"
+                    sqlstring &= ");"
+                    sqlcommand = New Data.OleDb.OleDbCommand(sqlstring, oleConnection)
+                    sqlcommand.Parameters.AddWithValue("@driver_number", If(_trip.driver_number, ""))
+                    sqlcommand.Parameters.AddWithValue("@vehicle_number", If(_trip.vehicle_number, ""))
+                    sqlcommand.ExecuteNonQuery()
 
-                ' The highest id is taken as the id of the trip just inserted.
-                sqlstring = "select MAX(id) as id from trips"
-                sqlcommand = New Data.OleDb.OleDbCommand(sqlstring, oleConnection)
-                Dim new_trip_id = sqlcommand.ExecuteScalar()
-                If _trip.events.Count > 0 Then
-                    For Each _evt As [Event] In _trip.events
-                        ' value is wrapped in backticks because it is a reserved word in this SQL
-                        ' dialect.
-                        sqlstring = "insert into events (trip_id,type,reference,`value`,event_datetime) values ("
-                        sqlstring &= "'" & new_trip_id.ToString & "',"
-                        sqlstring &= "?,"
-                        sqlstring &= "'" & _evt.reference.ToString & "',"
-                        sqlstring &= "'" & _evt.value.ToString & "',"
-                        sqlstring &= "#" & Format(_evt.DateTime, "yyyy-MM-dd HH:mm:ss") & "#"
-                        sqlstring &= ")"
-                        sqlcommand = New Data.OleDb.OleDbCommand(sqlstring, oleConnection)
-                        sqlcommand.Parameters.AddWithValue("@type", If(_evt.type, ""))
-                        sqlcommand.ExecuteNonQuery()
-                    Next
-                End If
-            Next
-            oleConnection.Close()
+                    ' The highest id is taken as the id of the trip just inserted.
+                    sqlstring = "select MAX(id) as id from trips"
+                    sqlcommand = New Data.OleDb.OleDbCommand(sqlstring, oleConnection)
+                    Dim new_trip_id = sqlcommand.ExecuteScalar()
+                    If _trip.events.Count > 0 Then
+                        For Each _evt As [Event] In _trip.events
+                            ' value is wrapped in backticks because it is a reserved word in this SQL
+                            ' dialect.
+                            sqlstring = "insert into events (trip_id,type,reference,`value`,event_datetime) values ("
+                            sqlstring &= "'" & new_trip_id.ToString & "',"
+                            sqlstring &= "?,"
+                            sqlstring &= "'" & _evt.reference.ToString & "',"
+                            sqlstring &= "'" & _evt.value.ToString & "',"
+                            sqlstring &= "#" & Format(_evt.DateTime, "yyyy-MM-dd HH:mm:ss") & "#"
+                            sqlstring &= ")"
+                            sqlcommand = New Data.OleDb.OleDbCommand(sqlstring, oleConnection)
+                            sqlcommand.Parameters.AddWithValue("@type", If(_evt.type, ""))
+                            sqlcommand.ExecuteNonQuery()
+                        Next
+                    End If
+                Next
+            Finally
+                oleConnection.Close()
+            End Try
         End If
     End Sub
 End Class

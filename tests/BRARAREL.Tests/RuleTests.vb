@@ -89,6 +89,20 @@ Public Class RuleTests
     End Sub
 
     ''' <summary>
+    ''' A gap in the records ends the trip with its idling still open; the next trip counts its own.
+    ''' </summary>
+    <Fact>
+    Public Sub IdlingLeftOpenByAGapIsNotCountedIntoTheNextTrip()
+        Dim decoder = Decode(Sdd("ID-1", #8/1/2016 8:00:00 AM#, "D001", {S(0, 800, 1, 14), S(0, 0, 0)}))
+        decoder.records(8 * 3600 + 10) = Nothing
+        Dim analyzer As New BRARAREL.Analyze(decoder.records, decoder.vehicleNumber)
+        Assert.True(analyzer.process())
+        Dim trips = CType(Field(analyzer, "trips"), List(Of BRARAREL.Trip))
+        Assert.Equal({0, 1}, trips.Select(Function(t) CType(t.events(), List(Of BRARAREL.Event)).Count))
+        Assert.Equal(4.0F, CType(trips(1).events(), List(Of BRARAREL.Event)).Single().value)
+    End Sub
+
+    ''' <summary>
     ''' The vehicle's own speed limit wins over the setting; an empty one leaves the setting.
     ''' </summary>
     <Theory>
@@ -111,5 +125,14 @@ Public Class RuleTests
         Assert.Equal(0.486, CDbl(trips.Rows(0)("distance")), 3)
         Assert.Equal(3, Query("select * from events where trip_id = ?", trips.Rows(0)("id")).Rows.Count)
         Assert.Single(Query("select * from vehicles where number = ?", "DB-1").Rows)
+
+        ' A log that runs past midnight holds a trip of each day; saving it again replaces both.
+        Dim night = Decode(Sdd("DB-2", #9/1/2016 11:59:50 PM#, "D001", {S(0, 800, 1, 4), S(0, 0, 0, 5), S(0, 800, 1, 4), S(0, 0, 0)}))
+        For Each time In {1, 2}
+            Dim analyzer As New BRARAREL.Analyze(night.records, night.vehicleNumber)
+            Assert.True(analyzer.process())
+            analyzer.save()
+        Next
+        Assert.Equal({"2016-09-01", "2016-09-02"}, Query("select * from trips where vehicle_number = ? order by begin_at", "DB-2").Rows.Cast(Of DataRow)().Select(Function(r) CDate(r("data_date")).ToString("yyyy-MM-dd")))
     End Sub
 End Class
