@@ -18,12 +18,13 @@ Public Class Form2
         Dim c As New OleDb.OleDbConnection
         c.ConnectionString = My.Settings.BRARARELConnectionString
         c.Open()
+        Try
 
 
-        ' Only trips with at least one event inside the picked days come back: the join keeps the
-        ' counted event rows, and the where clause needs a matching trip. Event times run from
-        ' 00:00:00 of the first day to 23:59:59 of the last.
-        Dim query = "
+            ' Only trips with at least one event inside the picked days come back: the join keeps the
+            ' counted event rows, and the where clause needs a matching trip. Event times run from
+            ' 00:00:00 of the first day to 23:59:59 of the last.
+            Dim query = "
 select 
     vehicle_number, 
     driver_number , 
@@ -51,54 +52,54 @@ order by
     vehicle_number , begin_at
 "
 
-        Dim da As New OleDb.OleDbDataAdapter(query, c)
-        For Each vehicleNumber In vehicleNumbers
-            ' OLE DB binds parameters by position and ignores the name, so they must be added in
-            ' the same order and count as the ? marks in v.
-            da.SelectCommand.Parameters.AddWithValue("?", vehicleNumber)
-        Next
-        Dim ds As New DataTable
-        da.Fill(ds)
+            Dim da As New OleDb.OleDbDataAdapter(query, c)
+            For Each vehicleNumber In vehicleNumbers
+                ' OLE DB binds parameters by position and ignores the name, so they must be added in
+                ' the same order and count as the ? marks in v.
+                da.SelectCommand.Parameters.AddWithValue("?", vehicleNumber)
+            Next
+            Dim ds As New DataTable
+            da.Fill(ds)
 
-        Dim nd As New DataTable
-        nd.Columns.Add()
-        nd.Columns.Add()
-        nd.Columns.Add()
-        nd.Columns.Add()
-        nd.Columns.Add()
-        Dim last As DataRow = Nothing
-        ' Rows come sorted by vehicle_number, so a row holding only the vehicle number is inserted
-        ' whenever it changes. For trips A, A, B this gives: A, trip, trip, B, trip.
-        For Each row As DataRow In ds.Rows
-            Dim nr As DataRow = nd.NewRow
-            '新的車號
-            If last Is Nothing OrElse last.Item(0) <> row.Item(0) Then
-                nr.Item(0) = row.Item(0)
+            Dim nd As New DataTable
+            nd.Columns.Add()
+            nd.Columns.Add()
+            nd.Columns.Add()
+            nd.Columns.Add()
+            nd.Columns.Add()
+            Dim last As DataRow = Nothing
+            ' Rows come sorted by vehicle_number, so a row holding only the vehicle number is inserted
+            ' whenever it changes. For trips A, A, B this gives: A, trip, trip, B, trip.
+            For Each row As DataRow In ds.Rows
+                Dim nr As DataRow = nd.NewRow
+                '新的車號
+                If last Is Nothing OrElse last.Item(0) <> row.Item(0) Then
+                    nr.Item(0) = row.Item(0)
+                    nd.Rows.Add(nr)
+                    nr = nd.NewRow
+                End If
+
+                nr.Item(0) = ""
+                nr.Item(1) = Format(CDate(row("begin_at")), "yyyy-MM-dd")
+                nr.Item(2) = Format(CDate(row("begin_at")), "HH:mm:ss") + " ~ " + Format(CDate(row("end_at")), "HH:mm:ss")
+                nr.Item(3) = row("driver_name") + "[" + row("driver_number") + "]"
+                nr.Item(4) = row("error_count")
+
                 nd.Rows.Add(nr)
-                nr = nd.NewRow
-            End If
-
-            nr.Item(0) = ""
-            nr.Item(1) = Format(CDate(row("begin_at")), "yyyy-MM-dd")
-            nr.Item(2) = Format(CDate(row("begin_at")), "HH:mm:ss") + " ~ " + Format(CDate(row("end_at")), "HH:mm:ss")
-            nr.Item(3) = row("driver_name") + "[" + row("driver_number") + "]"
-            nr.Item(4) = row("error_count")
-
-            nd.Rows.Add(nr)
-            last = row
-        Next
-        Dim nd_v As New DataView(nd)
-        ' Columns are generated when DataSource is set, so headers can only be renamed after
-        ' binding.
-        DataGridView1.DataSource = nd_v
-        DataGridView1.Columns(0).HeaderCell.Value = "車號"
-        DataGridView1.Columns(1).HeaderCell.Value = "日期"
-        DataGridView1.Columns(2).HeaderCell.Value = "時間"
-        DataGridView1.Columns(3).HeaderCell.Value = "駕駛"
-        DataGridView1.Columns(4).HeaderCell.Value = "異常次數"
+                last = row
+            Next
+            Dim nd_v As New DataView(nd)
+            ' Columns are generated when DataSource is set, so headers can only be renamed after
+            ' binding.
+            DataGridView1.DataSource = nd_v
+            DataGridView1.Columns(0).HeaderCell.Value = "車號"
+            DataGridView1.Columns(1).HeaderCell.Value = "日期"
+            DataGridView1.Columns(2).HeaderCell.Value = "時間"
+            DataGridView1.Columns(3).HeaderCell.Value = "駕駛"
+            DataGridView1.Columns(4).HeaderCell.Value = "異常次數"
 
 
-        query = "
+            query = "
 select 
     vehicle_number, 
     driver_number , 
@@ -124,43 +125,45 @@ order by
 
 "
 
-        da = New OleDb.OleDbDataAdapter(query, c)
-        ' The new adapter has its own command, so the same values must be bound again for the
-        ' reused v list.
-        For Each vehicleNumber In vehicleNumbers
-            da.SelectCommand.Parameters.AddWithValue("?", vehicleNumber)
-        Next
-        ds = New DataTable
-        da.Fill(ds)
+            da = New OleDb.OleDbDataAdapter(query, c)
+            ' The new adapter has its own command, so the same values must be bound again for the
+            ' reused v list.
+            For Each vehicleNumber In vehicleNumbers
+                da.SelectCommand.Parameters.AddWithValue("?", vehicleNumber)
+            Next
+            ds = New DataTable
+            da.Fill(ds)
 
-        nd = New DataTable
-        nd.Columns.Add()
-        nd.Columns.Add()
-        nd.Columns.Add()
-        nd.Columns.Add()
-        nd.Columns.Add()
-        nd.Columns.Add()
+            nd = New DataTable
+            nd.Columns.Add()
+            nd.Columns.Add()
+            nd.Columns.Add()
+            nd.Columns.Add()
+            nd.Columns.Add()
+            nd.Columns.Add()
 
-        For Each row As DataRow In ds.Rows
-            Dim nr As DataRow = nd.NewRow
-            nr.Item(0) = row("vehicle_number")
-            nr.Item(1) = row("driver_name") + "[" + row("driver_number") + "]"
-            nr.Item(2) = Format(row("event_datetime"), "yyyy-MM-dd HH:mm:ss")
-            nr.Item(3) = row("type")
-            nr.Item(4) = row("reference")
-            nr.Item(5) = row("value")
-            nd.Rows.Add(nr)
-        Next
-        nd_v = New DataView(nd)
-        DataGridView2.DataSource = nd_v
-        DataGridView2.Columns(0).HeaderCell.Value = "車號"
-        DataGridView2.Columns(1).HeaderCell.Value = "駕駛"
-        DataGridView2.Columns(2).HeaderCell.Value = "日期時間"
-        DataGridView2.Columns(3).HeaderCell.Value = "類型"
-        DataGridView2.Columns(4).HeaderCell.Value = "參考值"
-        DataGridView2.Columns(5).HeaderCell.Value = "異常數值"
+            For Each row As DataRow In ds.Rows
+                Dim nr As DataRow = nd.NewRow
+                nr.Item(0) = row("vehicle_number")
+                nr.Item(1) = row("driver_name") + "[" + row("driver_number") + "]"
+                nr.Item(2) = Format(row("event_datetime"), "yyyy-MM-dd HH:mm:ss")
+                nr.Item(3) = row("type")
+                nr.Item(4) = row("reference")
+                nr.Item(5) = row("value")
+                nd.Rows.Add(nr)
+            Next
+            nd_v = New DataView(nd)
+            DataGridView2.DataSource = nd_v
+            DataGridView2.Columns(0).HeaderCell.Value = "車號"
+            DataGridView2.Columns(1).HeaderCell.Value = "駕駛"
+            DataGridView2.Columns(2).HeaderCell.Value = "日期時間"
+            DataGridView2.Columns(3).HeaderCell.Value = "類型"
+            DataGridView2.Columns(4).HeaderCell.Value = "參考值"
+            DataGridView2.Columns(5).HeaderCell.Value = "異常數值"
 
-        c.Close()
+        Finally
+            c.Close()
+        End Try
 
     End Sub
 
