@@ -54,6 +54,7 @@ Public Class SaveCurve
         AVGRPM_mf = New CurveImage(st, hdc, New Rectangle(0, 0, All_Data_Range, RPM_Limit + 1), MetafileFrameUnit.Pixel)
         g.ReleaseHdc(hdc)
         g.Dispose()
+        d.Dispose()
 
         Dim x_g As CurveImage = Speed_mf
         Dim x_g_RPM As CurveImage = RPM_mf
@@ -214,6 +215,7 @@ Public Class SaveCurve
         pt(2).Y = Curve_Box.Height
         pt(3).X = Curve_Box.Right - 29
         pt(3).Y = Curve_Box.Height
+        x_g.FillPolygon(Brushes.White, pt)
 
 
         Dim i As Integer
