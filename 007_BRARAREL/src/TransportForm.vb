@@ -49,7 +49,7 @@ Public Class TransportForm
                             My.Computer.FileSystem.CreateDirectory(newPath)
                         End If
                         Dim newFile As String = newPath & Format(fileDecoder.DataDate, "yyyy-MM-dd") & " " & fileDecoder.vehicleNumber & ".SDD"
-                        If oldFile <> newFile Then
+                        If Not String.Equals(System.IO.Path.GetFullPath(oldFile), System.IO.Path.GetFullPath(newFile), StringComparison.OrdinalIgnoreCase) Then
                             ' MoveFile fails on an existing target, so a backup with the same date
                             ' and vehicle is replaced.
                             If My.Computer.FileSystem.FileExists(newFile) Then

@@ -28,6 +28,13 @@ Public Class JobTests
         Assert.False(File.Exists(first))
         Assert.True(File.Exists(bad))
         Assert.Equal(2, Query("select * from trips where vehicle_number = ?", "TF-1").Rows.Count)
+
+        ' A backed-up file picked again, its path spelled apart from the one built, stays.
+        Using form As New BRARAREL.TransportForm()
+            form.Show()
+            Assert.Empty(Click(form.Button2, form.OpenFileDialog1, {Path.Combine(backup, "2016-04-01 TF-1.SDD")}))
+        End Using
+        Assert.True(File.Exists(Path.Combine(backup, "2016-04-01 TF-1.SDD")))
     End Sub
 
     <Fact>
