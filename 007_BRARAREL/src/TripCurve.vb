@@ -323,10 +323,8 @@ Public Class TripCurve
         SpeedG.Dispose()
         RPMG.Dispose()
 
-        If USE_AVG_DATA Then
-            AVGSpeedG.Dispose()
-            AVGRPMG.Dispose()
-        End If
+        AVGSpeedG.Dispose()
+        AVGRPMG.Dispose()
 
 
     End Sub
@@ -532,6 +530,10 @@ Public Class TripCurve
         Curve_Box.Image = BMPB
         Curve_Box.Update()
         BMPBG.Dispose()
+        LinePen.Dispose()
+        HLinePen.Dispose()
+        TextFont.Dispose()
+        Drawformat.Dispose()
     End Sub
 
     ''' <summary>
@@ -584,9 +586,11 @@ Public Class TripCurve
         SPP = Get_Span_Tick() / (Curve_Box.Right - 60)
 
 
-        Current_Second = CType(HScrollBar1.Value + (e.X - 30) * SPP, Integer)
+        Dim New_Second As Integer = CType(HScrollBar1.Value + (e.X - 30) * SPP, Integer)
         ' This keeps the second within the day, so it is a valid index into records.
-        If Current_Second >= 86400 OrElse Current_Second < 0 Then Return
+        If New_Second >= 86400 OrElse New_Second < 0 Then Return
+        Current_Second = New_Second
+        Has_Show_Line = False
         Current_Time = System.TimeSpan.FromSeconds(Current_Second).ToString
 
         Curve_Box.Refresh()
@@ -618,7 +622,10 @@ Public Class TripCurve
 
         Dim r As Record = Data_Decoder.records.Item(Current_Second)
         ' An empty second keeps the red line but shows no balloon.
-        If r Is Nothing Then Return
+        If r Is Nothing Then
+            Curve_Box_G.Dispose()
+            Return
+        End If
         Curve_Box_G.DrawRectangle(Pens.Black, InfoBalloon)
 
         Dim ItemFont As Font = New Font("Times New Roman", 8, FontStyle.Regular)
@@ -652,6 +659,8 @@ Public Class TripCurve
         If r.D7 = "1" Then Curve_Box_G.DrawString("煞車 : ON", ItemFont, Brushes.Blue, InfoBalloon.X + 85, InfoBalloon.Y + 110) Else Curve_Box_G.DrawString("煞車 : OFF", ItemFont, Brushes.Black, InfoBalloon.X + 85, InfoBalloon.Y + 110)
 
 
+        ItemFont.Dispose()
+        Curve_Box_G.Dispose()
         Has_Show_Line = True
         Curve_Box.Update()
     End Sub
@@ -940,6 +949,7 @@ Public Class TripCurve
 
         e.Graphics.DrawImage(BMPB, 20, 20)
 
+        TextFont.Dispose()
         TextFont = New Font("Times New Roman", 20, FontStyle.Regular)
 
         ' The header with the vehicle number and date goes above the chart image.
@@ -947,6 +957,11 @@ Public Class TripCurve
 
         e.HasMorePages = False
         BMPBG.Dispose()
+        LinePen.Dispose()
+        HLinePen.Dispose()
+        TextFont.Dispose()
+        Drawformat.Dispose()
+        BMPB.Dispose()
     End Sub
 
 
@@ -1053,6 +1068,8 @@ Public Class TripCurve
         Else
             BMPB_1_G.DrawString("煞車 : OFF", ItemFont, Brushes.Black, InfoBalloon.X + 85, InfoBalloon.Y + 110)
         End If
+        ItemFont.Dispose()
+        BMPB_1_G.Dispose()
     End Sub
 
 End Class

@@ -59,6 +59,10 @@ Public Class JobTests
             form.Draw_Line(New MouseEventArgs(MouseButtons.Right, 1, 30 + (form.Curve_Box.Width - 60) * 25 \ 1800, 100, 0))
             Assert.InRange(CInt(Field(form, "Current_Second")), 28824, 28826)
             Assert.True(CBool(Field(form, "Has_Show_Line")))
+            ' The cursor moved onto a second with no record prints without its balloon.
+            form.Draw_Line(New MouseEventArgs(MouseButtons.Right, 1, form.Curve_Box.Width - 40, 100, 0))
+            form.PrintDocument1.PrintController = New PreviewPrintController()
+            form.PrintDocument1.Print()
 
             Raise(form, "Curve_Box_MouseWheel", New MouseEventArgs(MouseButtons.None, 0, 0, 0, -120))
             Assert.Equal(30600, form.HScrollBar1.Value)
