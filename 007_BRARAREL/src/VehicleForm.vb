@@ -22,8 +22,9 @@ Public Class VehicleForm
             Dim sql As String = "ALTER TABLE vehicles ADD COLUMN speed_limit VARCHAR(255);"
             command = New OleDbCommand(sql, conn)
             command.ExecuteNonQuery()
+        Finally
+            conn.Close()
         End Try
-        conn.Close()
         ' Refill so rows reflect the table after any added column.
         Me.VehiclesTableAdapter.Fill(Me._BRARARELDataSet.vehicles)
         DataGridView1.DataSource = VehiclesBindingSource
