@@ -136,21 +136,21 @@ Public Class SaveCurve
         Next
         Dim LastDataLength As Integer = CDate("1972-09-05 00:00:00").Hour * 3600 + CDate("1972-09-05 00:00:00").Minute * 60 + CDate("1972-09-05 00:00:00").Second
         '畫表頭終止線
-        x_g.DrawLine(Pens.Blue, p.X, Speed_Limit, 86400, Speed_Limit)
+        x_g.DrawLine(Pens.Blue, p.X, Speed_Limit, All_Data_Range, Speed_Limit)
         ' Closes the curve with a flat run at zero from the last vertex to second 86400.
-        x_g_RPM.DrawLine(Pens.Black, p_r.X, RPM_Limit, 86400, RPM_Limit)
+        x_g_RPM.DrawLine(Pens.Black, p_r.X, RPM_Limit, All_Data_Range, RPM_Limit)
 
         '畫平均速終止線
-        x_g_avg.DrawLine(Pens.Blue, p_avg.X, Speed_Limit, 86400, Speed_Limit)
-        x_g_RPM_avg.DrawLine(Pens.Black, p_r_avg.X, RPM_Limit, 86400, RPM_Limit)
+        x_g_avg.DrawLine(Pens.Blue, p_avg.X, Speed_Limit, All_Data_Range, Speed_Limit)
+        x_g_RPM_avg.DrawLine(Pens.Black, p_r_avg.X, RPM_Limit, All_Data_Range, RPM_Limit)
 
         ' Reference lines go only on the averaged speed metafile, which is the one Draw_Curve
         ' places, and only when the setting reads as positive. A setting of 60 gives y = 90.
         If Val(My.Settings.Speed_Reference_1) > 0 Then
-            x_g_avg.DrawLine(Pens.Red, 0, (Speed_Limit - Integer.Parse(My.Settings.Speed_Reference_1)), 86400, (Speed_Limit - Integer.Parse(My.Settings.Speed_Reference_1)))
+            x_g_avg.DrawLine(Pens.Red, 0, (Speed_Limit - Integer.Parse(My.Settings.Speed_Reference_1)), All_Data_Range, (Speed_Limit - Integer.Parse(My.Settings.Speed_Reference_1)))
         End If
         If Val(My.Settings.Speed_Reference_2) > 0 Then
-            x_g_avg.DrawLine(Pens.Red, 0, (Speed_Limit - Integer.Parse(My.Settings.Speed_Reference_2)), 86400, (Speed_Limit - Integer.Parse(My.Settings.Speed_Reference_2)))
+            x_g_avg.DrawLine(Pens.Red, 0, (Speed_Limit - Integer.Parse(My.Settings.Speed_Reference_2)), All_Data_Range, (Speed_Limit - Integer.Parse(My.Settings.Speed_Reference_2)))
         End If
 
         x_g.Dispose()
@@ -244,7 +244,7 @@ Public Class SaveCurve
             If i Mod 4 = 0 Then
                 ' 1000 * i \ 2 is (1000 * i) \ 2, so i = 4 reads 13000. A label and a dashed grid
                 ' line appear every 2000 RPM.
-                x_g.DrawString(CStr(15000 - (1000 * i \ 2)), FontA, Brushes.Black, Curve_Box.Right - 30, 20 + i * iHeightUnitRPM \ 1, StringFormatA)
+                x_g.DrawString(CStr(RPM_Limit - (1000 * i \ 2)), FontA, Brushes.Black, Curve_Box.Right - 30, 20 + i * iHeightUnitRPM \ 1, StringFormatA)
                 x_g.DrawLine(p_dash, 30, 20 + i * iHeightUnitRPM \ 1, Curve_Box.Right - 30, 20 + i * iHeightUnitRPM \ 1)
             End If
         Next
@@ -293,10 +293,10 @@ Public Class SaveCurve
     ''' 400.
     ''' </summary>
     Public Function Time_To_Pix(ByVal Current_Second As Integer) As Integer
-        Dim Unit_Pixel As Double = (Curve_Box.Right - 60) / 86400
+        Dim Unit_Pixel As Double = (Curve_Box.Right - 60) / All_Data_Range
         Return CInt((Current_Second - 0) * Unit_Pixel + 30)
     End Function
     Public Function Get_Span_Tick() As Integer
-        Return 86400
+        Return All_Data_Range
     End Function
 End Class

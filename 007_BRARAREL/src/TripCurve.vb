@@ -25,8 +25,7 @@ Public Class TripCurve
     ''' </summary>
     Private Speed_Limit As Integer = 150
     ''' <summary>
-    ''' This is the RPM frame height, the same idea as Speed_Limit. Several places write the literal
-    ''' 15000 instead, so both must stay equal.
+    ''' This is the RPM frame height, the same idea as Speed_Limit.
     ''' </summary>
     Private RPM_Limit As Integer = 15000
     ''' <summary>
@@ -104,7 +103,7 @@ Public Class TripCurve
         Inital_Trips_Curve()
         TrackBar1.Value = 0 'fit all data in time range
         HScrollBar1.Value = 0
-        HScrollBar1.LargeChange = 86400
+        HScrollBar1.LargeChange = All_Data_Range
         Set_ScrollBar()
         Draw_Curve()
     End Sub
@@ -135,10 +134,10 @@ Public Class TripCurve
         ' The frame is 86400 wide by Speed_Limit + 1 high. For example, 60 km/h lands at y = 90.
         Speed_mf = New CurveImage(Ws_M, hDC, New Rectangle(0, 0, All_Data_Range, Speed_Limit + 1), System.Drawing.Imaging.MetafileFrameUnit.Pixel)
         ' The RPM frame is 15001 high. For example, 3000 RPM lands at y = 12000.
-        RPM_mf = New CurveImage(Ws_M, hDC, New Rectangle(0, 0, All_Data_Range, 15000 + 1), System.Drawing.Imaging.MetafileFrameUnit.Pixel)
+        RPM_mf = New CurveImage(Ws_M, hDC, New Rectangle(0, 0, All_Data_Range, RPM_Limit + 1), System.Drawing.Imaging.MetafileFrameUnit.Pixel)
 
         AVGSpeed_mf = New CurveImage(Ws_M, hDC, New Rectangle(0, 0, All_Data_Range, Speed_Limit + 1), System.Drawing.Imaging.MetafileFrameUnit.Pixel)
-        AVGRPM_mf = New CurveImage(Ws_M, hDC, New Rectangle(0, 0, All_Data_Range, 15000 + 1), System.Drawing.Imaging.MetafileFrameUnit.Pixel)
+        AVGRPM_mf = New CurveImage(Ws_M, hDC, New Rectangle(0, 0, All_Data_Range, RPM_Limit + 1), System.Drawing.Imaging.MetafileFrameUnit.Pixel)
 
         g.ReleaseHdc(hDC)
         g.Dispose()
@@ -157,9 +156,9 @@ Public Class TripCurve
 
         ' Starting at the baseline makes the first segment rise from zero.
         Dim Previous_SpeedPoint As New Point(0, Speed_Limit)
-        Dim Previous_RPMPoint As New Point(0, 15000)
+        Dim Previous_RPMPoint As New Point(0, RPM_Limit)
         Dim Previous_AVGSpeedPoint As New Point(0, Speed_Limit)
-        Dim Previous_AVGRPMPoint As New Point(0, 15000)
+        Dim Previous_AVGRPMPoint As New Point(0, RPM_Limit)
 
 
         Dim Current_SpeedPoint As New Point(0, 0)
@@ -238,7 +237,7 @@ Public Class TripCurve
                 Current_AVGRPMPoint.X = i
 
                 Current_SpeedPoint.Y = Speed_Limit - (r.Speed)
-                Current_RPMPoint.Y = 15000 - (r.RPM)
+                Current_RPMPoint.Y = RPM_Limit - (r.RPM)
 
                 If USE_AVG_DATA Then
                     Current_AVGSpeedPoint.Y = Speed_Limit - SecondsQueue.avg()
@@ -259,11 +258,11 @@ Public Class TripCurve
 
                 Else
                     SpeedG.DrawLine(Pens.Blue, Current_SpeedPoint.X, Speed_Limit, Current_SpeedPoint.X, Current_SpeedPoint.Y)
-                    RPMG.DrawLine(Pens.Black, Current_RPMPoint.X, 15000, Current_RPMPoint.X, Current_RPMPoint.Y)
+                    RPMG.DrawLine(Pens.Black, Current_RPMPoint.X, RPM_Limit, Current_RPMPoint.X, Current_RPMPoint.Y)
 
                     If USE_AVG_DATA Then
                         AVGSpeedG.DrawLine(Pens.Blue, Current_AVGSpeedPoint.X, Speed_Limit, Current_AVGSpeedPoint.X, Current_AVGSpeedPoint.Y)
-                        AVGRPMG.DrawLine(Pens.Black, Current_AVGRPMPoint.X, 15000, Current_AVGRPMPoint.X, Current_AVGRPMPoint.Y)
+                        AVGRPMG.DrawLine(Pens.Black, Current_AVGRPMPoint.X, RPM_Limit, Current_AVGRPMPoint.X, Current_AVGRPMPoint.Y)
                     End If
 
                 End If
@@ -302,22 +301,22 @@ Public Class TripCurve
 
         ' This closes the curve from the last drawn point back to the baseline, out to the end of
         ' the day.
-        SpeedG.DrawLine(Pens.Blue, Previous_SpeedPoint.X, Speed_Limit, 86400, Speed_Limit)
-        RPMG.DrawLine(Pens.Black, Previous_RPMPoint.X, 15000, 86400, 15000)
+        SpeedG.DrawLine(Pens.Blue, Previous_SpeedPoint.X, Speed_Limit, All_Data_Range, Speed_Limit)
+        RPMG.DrawLine(Pens.Black, Previous_RPMPoint.X, RPM_Limit, All_Data_Range, RPM_Limit)
 
         ' The reference lines come from settings. A value of 90 draws a red line at y = 60 across
         ' the whole day.
         If Val(My.Settings.Speed_Reference_1) > 0 Then
-            SpeedG.DrawLine(Pens.Red, 0, Speed_Limit - Integer.Parse(My.Settings.Speed_Reference_1), 86400, Speed_Limit - Integer.Parse(My.Settings.Speed_Reference_1))
+            SpeedG.DrawLine(Pens.Red, 0, Speed_Limit - Integer.Parse(My.Settings.Speed_Reference_1), All_Data_Range, Speed_Limit - Integer.Parse(My.Settings.Speed_Reference_1))
         End If
         If Val(My.Settings.Speed_Reference_2) > 0 Then
-            SpeedG.DrawLine(Pens.Red, 0, Speed_Limit - Integer.Parse(My.Settings.Speed_Reference_2), 86400, Speed_Limit - Integer.Parse(My.Settings.Speed_Reference_2))
+            SpeedG.DrawLine(Pens.Red, 0, Speed_Limit - Integer.Parse(My.Settings.Speed_Reference_2), All_Data_Range, Speed_Limit - Integer.Parse(My.Settings.Speed_Reference_2))
         End If
 
 
         If USE_AVG_DATA Then
-            AVGSpeedG.DrawLine(Pens.Blue, Previous_AVGSpeedPoint.X, Speed_Limit, 86400, Speed_Limit)
-            AVGRPMG.DrawLine(Pens.Black, Previous_AVGRPMPoint.X, RPM_Limit, 86400, RPM_Limit)
+            AVGSpeedG.DrawLine(Pens.Blue, Previous_AVGSpeedPoint.X, Speed_Limit, All_Data_Range, Speed_Limit)
+            AVGRPMG.DrawLine(Pens.Black, Previous_AVGRPMPoint.X, RPM_Limit, All_Data_Range, RPM_Limit)
         End If
 
         SpeedG.Dispose()
@@ -364,7 +363,7 @@ Public Class TripCurve
             BMPBG.DrawImage(AVGRPM_mf, New Rectangle(30, 20, Curve_Box.Right - 60, Curve_Box.Bottom - 41), New Rectangle(HScrollBar1.Value, 0, Get_Span_Tick(), RPM_Limit + 1), GraphicsUnit.Pixel)
         Else
             BMPBG.DrawImage(Speed_mf, New Rectangle(30, 20, Curve_Box.Right - 60, Curve_Box.Bottom - 41), New Rectangle(HScrollBar1.Value, 0, Get_Span_Tick(), Speed_Limit + 1), GraphicsUnit.Pixel)
-            BMPBG.DrawImage(RPM_mf, New Rectangle(30, 20, Curve_Box.Right - 60, Curve_Box.Bottom - 41), New Rectangle(HScrollBar1.Value, 0, Get_Span_Tick(), 15000 + 1), GraphicsUnit.Pixel)
+            BMPBG.DrawImage(RPM_mf, New Rectangle(30, 20, Curve_Box.Right - 60, Curve_Box.Bottom - 41), New Rectangle(HScrollBar1.Value, 0, Get_Span_Tick(), RPM_Limit + 1), GraphicsUnit.Pixel)
         End If
 
         Dim LinePen As New Pen(Color.Gray)
@@ -440,7 +439,7 @@ Public Class TripCurve
             If i Mod 4 = 0 Then
                 ' On the RPM side each band is 500 RPM. Every 4th tick is labelled and gets a
                 ' dashed grid line; for example, i = 4 gives 13000.
-                BMPBG.DrawString(CType(((15000) - 1000 * i / 2), String), TextFont, Brushes.Black, Curve_Box.Right - 30, 20 + RPMPPV * i \ 1, Drawformat)
+                BMPBG.DrawString(CType(((RPM_Limit) - 1000 * i / 2), String), TextFont, Brushes.Black, Curve_Box.Right - 30, 20 + RPMPPV * i \ 1, Drawformat)
                 BMPBG.DrawLine(HLinePen, 0 + 30, 20 + RPMPPV * i \ 1, Curve_Box.Right - 30, 20 + RPMPPV * i \ 1)
             End If
         Next
@@ -501,7 +500,7 @@ Public Class TripCurve
         Dim TimeText As String
         ' For example, a 4-hour spacing gives 6 steps. The loop is inclusive, so i reaches 86400,
         ' which TimeSpan renders as "1.00:00:00" and which is labelled 0.
-        Dim MaxUnit As Integer = CInt(86400 / TimeUnitSeconds)
+        Dim MaxUnit As Integer = CInt(All_Data_Range / TimeUnitSeconds)
 
 
         For i = 0 To MaxUnit
@@ -588,7 +587,7 @@ Public Class TripCurve
 
         Dim New_Second As Integer = CType(HScrollBar1.Value + (e.X - 30) * SPP, Integer)
         ' This keeps the second within the day, so it is a valid index into records.
-        If New_Second >= 86400 OrElse New_Second < 0 Then Return
+        If New_Second >= All_Data_Range OrElse New_Second < 0 Then Return
         Current_Second = New_Second
         Has_Show_Line = False
         Current_Time = System.TimeSpan.FromSeconds(Current_Second).ToString
@@ -618,7 +617,7 @@ Public Class TripCurve
             End If
         End If
 
-        If Current_Second > 86400 Then Exit Sub
+        If Current_Second > All_Data_Range Then Exit Sub
 
         Dim r As Record = Data_Decoder.records.Item(Current_Second)
         ' An empty second keeps the red line but shows no balloon.
@@ -678,10 +677,10 @@ Public Class TripCurve
             End If
             Draw_Curve()
         Else
-            If HScrollBar1.Value + HScrollBar1.LargeChange < 86400 Then       '86400 = 每天秒數
+            If HScrollBar1.Value + HScrollBar1.LargeChange < All_Data_Range Then       '86400 = 每天秒數
                 HScrollBar1.Value = HScrollBar1.Value + HScrollBar1.LargeChange
             Else
-                HScrollBar1.Value = 86400 - HScrollBar1.LargeChange
+                HScrollBar1.Value = All_Data_Range - HScrollBar1.LargeChange
             End If
             Draw_Curve()
         End If
@@ -706,7 +705,7 @@ Public Class TripCurve
     Public Function Get_Span_Tick() As Integer
         Select Case TrackBar1.Value
             Case 0
-                Return 86400
+                Return All_Data_Range
             Case 1
                 Return 60 * 60 * 12
             Case 2
@@ -794,10 +793,10 @@ Public Class TripCurve
         BMPBG.FillRectangle(Brushes.White, 0, 0, _printWidth, 520)
         If USE_AVG_DATA Then
             BMPBG.DrawImage(AVGSpeed_mf, New Rectangle(30, 20, BMPB.Width - 60, BMPB.Height - 41), New Rectangle(HScrollBar1.Value, 0, Get_Span_Tick(), Speed_Limit + 1), GraphicsUnit.Pixel)
-            BMPBG.DrawImage(AVGRPM_mf, New Rectangle(30, 20, BMPB.Width - 60, BMPB.Height - 41), New Rectangle(HScrollBar1.Value, 0, Get_Span_Tick(), 15000 + 1), GraphicsUnit.Pixel)
+            BMPBG.DrawImage(AVGRPM_mf, New Rectangle(30, 20, BMPB.Width - 60, BMPB.Height - 41), New Rectangle(HScrollBar1.Value, 0, Get_Span_Tick(), RPM_Limit + 1), GraphicsUnit.Pixel)
         Else
             BMPBG.DrawImage(Speed_mf, New Rectangle(30, 20, BMPB.Width - 60, BMPB.Height - 41), New Rectangle(HScrollBar1.Value, 0, Get_Span_Tick(), Speed_Limit + 1), GraphicsUnit.Pixel)
-            BMPBG.DrawImage(RPM_mf, New Rectangle(30, 20, BMPB.Width - 60, BMPB.Height - 41), New Rectangle(HScrollBar1.Value, 0, Get_Span_Tick(), 15000 + 1), GraphicsUnit.Pixel)
+            BMPBG.DrawImage(RPM_mf, New Rectangle(30, 20, BMPB.Width - 60, BMPB.Height - 41), New Rectangle(HScrollBar1.Value, 0, Get_Span_Tick(), RPM_Limit + 1), GraphicsUnit.Pixel)
         End If
 
 
@@ -872,7 +871,7 @@ Public Class TripCurve
             BMPBG.DrawLine(LinePen, BMPB.Width - 30, 20 + RPMPPV * i \ 1, BMPB.Width - 30 + 3, 20 + RPMPPV * i \ 1)
 
             If i Mod 4 = 0 Then
-                BMPBG.DrawString(CType(((15000) - 1000 * i / 2), String), TextFont, Brushes.Black, BMPB.Width - 30, 20 + RPMPPV * i \ 1, Drawformat)
+                BMPBG.DrawString(CType(((RPM_Limit) - 1000 * i / 2), String), TextFont, Brushes.Black, BMPB.Width - 30, 20 + RPMPPV * i \ 1, Drawformat)
                 BMPBG.DrawLine(HLinePen, 0 + 30, 20 + RPMPPV * i \ 1, BMPB.Width - 30, 20 + RPMPPV * i \ 1)
             End If
         Next
@@ -923,7 +922,7 @@ Public Class TripCurve
         HLinePen.Color = Color.Red
 
         Dim TimeText As String
-        Dim MaxUnit As Integer = CInt(86400 / TimeUnitSeconds)
+        Dim MaxUnit As Integer = CInt(All_Data_Range / TimeUnitSeconds)
 
 
         For i = 0 To MaxUnit
@@ -992,7 +991,7 @@ Public Class TripCurve
 
         InfoBalloon.Y = 20
 
-        If Current_Second > 86400 Then Exit Sub
+        If Current_Second > All_Data_Range Then Exit Sub
         Dim r As Record
         r = Data_Decoder.records.Item(Current_Second)
 
