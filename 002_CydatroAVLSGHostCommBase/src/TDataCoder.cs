@@ -1,5 +1,6 @@
 using System;
 using System.IO;
+using System.Runtime.Serialization;
 using System.Runtime.Serialization.Formatters;
 using System.Runtime.Serialization.Formatters.Binary;
 using Cydatro.AVLS.GHost.Utility.ByteStr;
@@ -34,14 +35,38 @@ namespace Cydatro.AVLS.GHost.CommBase
 			}
 		}
 		
-		public static SSerialContainer UnSerialize(byte[] data)
+		public static SSerialContainer UnSerialize(byte[] data, Type[] SerialTypes = null)
 		{
 			using(MemoryStream mem = new MemoryStream(data)) {
 				BinaryFormatter formatter = new BinaryFormatter();
 				formatter.AssemblyFormat = FormatterAssemblyStyle.Simple;
+				// Only the container and the caller's types are made, as the XML coder allows.
+				formatter.Binder = new TSerialTypeBinder(SerialTypes);
 				
 				SSerialContainer ret = (SSerialContainer)formatter.Deserialize(mem);
 				return ret;
+			}
+		}
+
+		/// <summary>
+		/// Binds SSerialContainer and the listed types; any other type in the stream is refused.
+		/// </summary>
+		private class TSerialTypeBinder : SerializationBinder
+		{
+			private Type[] FSerialTypes;
+			public TSerialTypeBinder(Type[] SerialTypes)
+			{
+				FSerialTypes = SerialTypes ?? new Type[0];
+			}
+
+			public override Type BindToType(string assemblyName, string typeName)
+			{
+				if (typeName == typeof(SSerialContainer).FullName)
+					return typeof(SSerialContainer);
+				foreach (Type t in FSerialTypes)
+					if (t.FullName == typeName)
+						return t;
+				throw new SerializationException("Type not expected: " + typeName);
 			}
 		}
 	}

@@ -28,7 +28,7 @@ namespace Cydatro.AVLS.GHost.CommBase
             switch (StructType)
             {
                 case EDataStructType.S1:
-                    return new TDataDecoder_S1();
+                    return new TDataDecoder_S1(SerialTypes);
                 case EDataStructType.XML:
                     return new TDataDecoder_XML(SerialTypes);
                 default:

@@ -19,12 +19,23 @@ namespace Cydatro.AVLS.GHost.CommBase
     /// </summary>
     public class TDataDecoder_S1 : TDataDecoder
     {
+        private Type[] FSerialTypes = null;
+
         /// <summary>
         /// Constructor for TDataDecoder_S1 
         /// </summary>
         public TDataDecoder_S1()
         {
             FDataStructType = EDataStructType.S1;
+        }
+
+        /// <summary>
+        /// Constructor for TDataDecoder_S1 whose payloads may hold the given types
+        /// </summary>
+        public TDataDecoder_S1(Type[] SerialTypes)
+            : this()
+        {
+            FSerialTypes = SerialTypes;
         }
 
         /// <summary>
@@ -51,7 +62,7 @@ namespace Cydatro.AVLS.GHost.CommBase
         /// </summary>
         /// <param name="data">byte[]</param>
         /// <returns>TDataStruct_S1</returns>
-        public static TDataStruct_S1 Parser(byte[] data)
+        public static TDataStruct_S1 Parser(byte[] data, Type[] SerialTypes = null)
         {
 
             TDataStruct_S1 tempVar = new TDataStruct_S1();
@@ -87,7 +98,7 @@ namespace Cydatro.AVLS.GHost.CommBase
                     Int32 DataLength = sr.ReadInt32();
                     // Do decompression  
                     byte[] tempData = sr.ReadBytes(DataLength);
-                    tempVar.FSourceData = (SSerialContainer)TDatacoder.UnSerialize(Cydatro.AVLS.GHost.Utility.Encryption.TEncryption.DataRestore(ref tempData));
+                    tempVar.FSourceData = (SSerialContainer)TDatacoder.UnSerialize(Cydatro.AVLS.GHost.Utility.Encryption.TEncryption.DataRestore(ref tempData), SerialTypes);
                 }
                 catch (SystemException)
                 {
@@ -108,7 +119,7 @@ namespace Cydatro.AVLS.GHost.CommBase
         /// <param name="data">byte[]</param>
         public override void ImportData(byte[] data)
         {
-            FSourceData = TDataDecoder_S1.Parser(data);
+            FSourceData = TDataDecoder_S1.Parser(data, FSerialTypes);
         }
     }
 }

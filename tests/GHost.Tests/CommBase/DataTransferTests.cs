@@ -106,5 +106,16 @@ namespace GHost.Tests.CommBase
                 server.Enable = false;
             }
         }
+
+        // An S1 frame whose payload is of a type the receiver does not list is dropped, as the XML coder drops it.
+        [Fact]
+        public void S1FrameOfAnUnlistedTypeIsDropped()
+        {
+            TDataEncoder encoder = TDataEncoder.GetInstance(EDataStructType.S1, null);
+            encoder.ImportData(new TDataStruct_S1(new Version(1, 2), 7, 1));
+            TDataDecoder decoder = TDataDecoder.GetInstance(EDataStructType.S1, new Type[] { typeof(Payload) });
+            decoder.ImportData(encoder.Export());
+            Assert.Null(decoder.SourceData);
+        }
     }
 }
