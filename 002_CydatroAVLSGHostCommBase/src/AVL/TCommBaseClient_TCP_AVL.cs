@@ -48,7 +48,8 @@ namespace Cydatro.AVLS.GHost.CommBase.AVL
         private void OnReceiveMsgHandler(byte[] data, Socket receivePoint)
         {
             TConnectionInfo ConnectionInfo = new TConnectionInfo_TCP(receivePoint);
-            ((ICommBase_AVL)this).DataReceive(data, null);
+            TConnection_NetWork Connection = new TConnection_NetWork(ConnectionInfo);
+            ((ICommBase_AVL)this).DataReceive(data, Connection);
         }
 
         /// <summary>
@@ -61,7 +62,8 @@ namespace Cydatro.AVLS.GHost.CommBase.AVL
         private void OnErrorHandler(Socket receivePoint, Exception ex)
         {
             TConnectionInfo ConnectionInfo = new TConnectionInfo_TCP(receivePoint);
-            ((ICommBase_AVL)this).OnErrorException(ex, null);
+            TConnection_NetWork Connection = new TConnection_NetWork(ConnectionInfo);
+            ((ICommBase_AVL)this).OnErrorException(ex, Connection);
         }
 
 

@@ -47,7 +47,8 @@ namespace Cydatro.AVLS.GHost.CommBase.AVL
         private void OnReceiveMsgHandler(byte[] data, IPEndPoint receivePoint)
         {
             TConnectionInfo ConnectionInfo = new TConnectionInfo_UDP(receivePoint);
-            ((ICommBase_AVL)this).DataReceive(data, null);
+            TConnection_NetWork Connection = new TConnection_NetWork(ConnectionInfo);
+            ((ICommBase_AVL)this).DataReceive(data, Connection);
         }
 
         /// <summary>
@@ -60,7 +61,8 @@ namespace Cydatro.AVLS.GHost.CommBase.AVL
         private void OnErrorHandler(IPEndPoint receivePoint, Exception ex)
         {
             TConnectionInfo ConnectionInfo = new TConnectionInfo_UDP(receivePoint);
-            ((ICommBase_AVL)this).OnErrorException(ex, null);
+            TConnection_NetWork Connection = new TConnection_NetWork(ConnectionInfo);
+            ((ICommBase_AVL)this).OnErrorException(ex, Connection);
         }
 
 

@@ -49,10 +49,10 @@ namespace GHost.Tests.CommBase
             }
             TConnectionCenter center = new TConnectionCenter();
             BlockingCollection<Tuple<byte[], TConnection>> atServer = new BlockingCollection<Tuple<byte[], TConnection>>();
-            BlockingCollection<byte[]> atClient = new BlockingCollection<byte[]>();
+            BlockingCollection<Tuple<byte[], TConnection>> atClient = new BlockingCollection<Tuple<byte[], TConnection>>();
             ((ICommBase_AVL)server).DataReceiveHandler = (msg, conn) => { center.AddConnection(conn); atServer.Add(Tuple.Create(msg, conn)); };
             ((ICommBase_AVL)server).DataErrorHandler = (ex, conn) => { };
-            ((ICommBase_AVL)client).DataReceiveHandler = (msg, conn) => atClient.Add(msg);
+            ((ICommBase_AVL)client).DataReceiveHandler = (msg, conn) => atClient.Add(Tuple.Create(msg, conn));
             int errors = 0;
             ((ICommBase_AVL)client).DataErrorHandler = (ex, conn) => Interlocked.Increment(ref errors);
             try
@@ -73,9 +73,12 @@ namespace GHost.Tests.CommBase
                     ? (object)((TConnectionInfo_TCP)found.ConnectionInfo).WorkSocket
                     : ((TConnectionInfo_UDP)found.ConnectionInfo).ReceivePoint;
                 Assert.True(server.CommandSend(new byte[] { 9, 8 }, peer));
-                byte[] reply;
+                Tuple<byte[], TConnection> reply;
                 Assert.True(atClient.TryTake(out reply, 5000));
-                Assert.Equal(new byte[] { 9, 8 }, reply);
+                Assert.Equal(new byte[] { 9, 8 }, reply.Item1);
+                // The client hands the reply up with the link it came from, as the server does.
+                Assert.Equal(type, reply.Item2.ConnectType);
+                Assert.Equal(port, reply.Item2.ConnectionInfo.GetPort());
 
                 if (type == EConnectionType.tcp)
                 {
