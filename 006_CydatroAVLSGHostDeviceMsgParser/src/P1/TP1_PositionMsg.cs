@@ -39,21 +39,20 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.P1
             sMsg = sMsg + ModemID.ToString() + ",";
             sMsg = sMsg + MessageID.ToString() + ",";
             sMsg = sMsg + GPSTime.ToString("yyyy/MM/dd HH:mm:ss") + ",";
-            // float.ToString follows the current culture. A decimal comma would add extra
-            // separators to this comma-joined text.
-            sMsg = sMsg + Latitude.ToString() + ",";
-            sMsg = sMsg + Longitude.ToString() + ",";
+            // Floats are written with the invariant culture, so a decimal comma adds no field.
+            sMsg = sMsg + Latitude.ToString(System.Globalization.CultureInfo.InvariantCulture) + ",";
+            sMsg = sMsg + Longitude.ToString(System.Globalization.CultureInfo.InvariantCulture) + ",";
             sMsg = sMsg + Altitude.ToString() + ",";
-            sMsg = sMsg + Speed.ToString() + ",";
-            sMsg = sMsg + Direction.ToString() + ",";
+            sMsg = sMsg + Speed.ToString(System.Globalization.CultureInfo.InvariantCulture) + ",";
+            sMsg = sMsg + Direction.ToString(System.Globalization.CultureInfo.InvariantCulture) + ",";
             sMsg = sMsg + Odometer.ToString() + ",";
-            sMsg = sMsg + HDOP.ToString() + ",";
+            sMsg = sMsg + HDOP.ToString(System.Globalization.CultureInfo.InvariantCulture) + ",";
             sMsg = sMsg + Satellites.ToString() + ",";
             sMsg = sMsg + IOInput.ToString() + ",";
             sMsg = sMsg + IOOutput.ToString() + ",";
             sMsg = sMsg + VehicleStatus.ToString() + ",";
-            sMsg = sMsg + AnalogInput1.ToString() + ",";
-            sMsg = sMsg + AnalogInput2.ToString() + ",";
+            sMsg = sMsg + AnalogInput1.ToString(System.Globalization.CultureInfo.InvariantCulture) + ",";
+            sMsg = sMsg + AnalogInput2.ToString(System.Globalization.CultureInfo.InvariantCulture) + ",";
             sMsg = sMsg + RTCTime.ToString("yyyy/MM/dd HH:mm:ss") + ",";
             sMsg = sMsg + SendingTime.ToString("yyyy/MM/dd HH:mm:ss") + ",";
 
@@ -90,10 +89,10 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.P1
             sMsg = sMsg + LOCIdentify.ToString() + ",";
             sMsg = sMsg + ModemID.ToString() + ",";
             sMsg = sMsg + GPSTime.ToString("yyyy/MM/dd HH:mm:ss") + ",";
-            sMsg = sMsg + Longitude.ToString() + ",";
-            sMsg = sMsg + Latitude.ToString() + ",";
-            sMsg = sMsg + Speed.ToString() + ",";
-            sMsg = sMsg + Direction.ToString() + ",";
+            sMsg = sMsg + Longitude.ToString(System.Globalization.CultureInfo.InvariantCulture) + ",";
+            sMsg = sMsg + Latitude.ToString(System.Globalization.CultureInfo.InvariantCulture) + ",";
+            sMsg = sMsg + Speed.ToString(System.Globalization.CultureInfo.InvariantCulture) + ",";
+            sMsg = sMsg + Direction.ToString(System.Globalization.CultureInfo.InvariantCulture) + ",";
             sMsg = sMsg + Altitude.ToString() + ",";
             sMsg = sMsg + Satellites.ToString() + ",";
             sMsg = sMsg + LocMessageID.ToString() + ",";
@@ -511,10 +510,9 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.P1
         {
             string sMsg = "";
             sMsg += ((int)Mode).ToString() + ",";
-            // Coordinates follow the current culture's number format. A decimal comma breaks the
-            // field count.
-            sMsg += Latitude.ToString() + ",";
-            sMsg += Longitude.ToString() + ",";
+            // Coordinates are written with the invariant culture, as the parser reads them.
+            sMsg += Latitude.ToString(System.Globalization.CultureInfo.InvariantCulture) + ",";
+            sMsg += Longitude.ToString(System.Globalization.CultureInfo.InvariantCulture) + ",";
             sMsg += UpdateTime.ToString();
             return sMsg;
         }
@@ -601,7 +599,7 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.P1
             string sMsg = "";
             sMsg += BatteryEvent.ToString() + ",";
             sMsg += ShutdownTime.ToString() + ",";
-            sMsg += Voltage.ToString();
+            sMsg += Voltage.ToString(System.Globalization.CultureInfo.InvariantCulture);
             return sMsg;
         }
 
@@ -878,9 +876,9 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.P1
         /// </summary>
         public Boolean CompareTo(SP1_Command_Hosts P1_Command_Hosts)
         {
-            // Unlike DataToString, this throws when either IPAddress is null. Addresses are
-            // compared by their text form.
-            if (P1_Command_Hosts.Index == Index && P1_Command_Hosts.FQDN == FQDN && P1_Command_Hosts.IPAddress.ToString().CompareTo(IPAddress.ToString()) == 0 && P1_Command_Hosts.Port == Port)
+            // A null IPAddress matches only another null one. Addresses are compared by their
+            // text form.
+            if (P1_Command_Hosts.Index == Index && P1_Command_Hosts.FQDN == FQDN && Convert.ToString(P1_Command_Hosts.IPAddress).CompareTo(Convert.ToString(IPAddress)) == 0 && P1_Command_Hosts.Port == Port)
                 return true;
             else
                 return false;
@@ -1056,10 +1054,9 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.P1
             string sMsg = "";
             sMsg += Index.ToString() + ",";
             sMsg += Type.ToString() + ",";
-            // Coordinates follow the current culture's number format. A decimal comma adds extra
-            // fields.
-            sMsg += Latitude.ToString() + ",";
-            sMsg += Longitude.ToString() + ",";
+            // Coordinates are written with the invariant culture, as the parser reads them.
+            sMsg += Latitude.ToString(System.Globalization.CultureInfo.InvariantCulture) + ",";
+            sMsg += Longitude.ToString(System.Globalization.CultureInfo.InvariantCulture) + ",";
             sMsg += Entry_Radius.ToString() + ",";
             sMsg += Exit_Radius.ToString() + ",";
             sMsg += Destination.ToString() + ",";

@@ -435,12 +435,11 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.U1
             return HexPDUStr;
         }
         /// <summary>
-        /// Calls ToString on both IPAddress values, so a null address on either side throws here,
-        /// unlike in DataToString.
+        /// A null IPAddress matches only another null one; addresses are compared by their text form.
         /// </summary>
         public bool CompareTo(SU1_Command_Hosts U1_Command_Hosts)
         {
-            if ((U1_Command_Hosts.Index == Index) & (U1_Command_Hosts.FQDN == FQDN) & (U1_Command_Hosts.IPAddress.ToString().CompareTo(IPAddress.ToString()) == 0)
+            if ((U1_Command_Hosts.Index == Index) & (U1_Command_Hosts.FQDN == FQDN) & (Convert.ToString(U1_Command_Hosts.IPAddress).CompareTo(Convert.ToString(IPAddress)) == 0)
                 & (U1_Command_Hosts.Port == Port))
                 return true;
             else

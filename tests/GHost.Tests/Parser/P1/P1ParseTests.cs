@@ -1,6 +1,8 @@
 using System;
 using System.Collections.Generic;
+using System.Globalization;
 using System.Text;
+using System.Threading;
 using Cydatro.AVLS.GHost.DeviceMsgParser;
 using Cydatro.AVLS.GHost.DeviceMsgParser.P1;
 using Xunit;
@@ -206,6 +208,36 @@ namespace GHost.Tests.Parser.P1
             Assert.Equal("1234", Assert.IsType<TP1_ATResponseMsg_PWD>(ParseOne(Text("$PWD=1234", type), type)).DataToStruct().Password);
             Assert.Equal("0912345678", Assert.IsType<TP1_ATResponseMsg_SMSDST>(ParseOne(Text("$SMSDST=0912345678", type), type)).DataToStruct().Address);
             Assert.Equal(3.6f, Assert.IsType<TP1_ATResponseMsg_Batl>(ParseOne(Text("$BATL=1,10,3.6", type), type)).DataToStruct().Voltage);
+        }
+
+        // Under a culture with a decimal comma, the text of a position, a text message and the
+        // AGPS, battery and geofence replies keeps its decimal points, where the parsers read them.
+        [Fact]
+        public void TextKeepsTheDecimalPointUnderACommaCulture()
+        {
+            EMsgConnectionType tcp = EMsgConnectionType.tcp;
+            CultureInfo was = Thread.CurrentThread.CurrentCulture;
+            Thread.CurrentThread.CurrentCulture = new CultureInfo("de-DE");
+            try
+            {
+                string[] f = ((TP1_PositionMsg_GPS)ParseOne(BinaryPosition(2), tcp)).DataToStruct().DataToString().Split(',');
+                Assert.Equal(19, f.Length);
+                Assert.Equal("25.0625,121.5125,35,60.5,270,123456,1.2,9,3,1,5,1.25,2.5", string.Join(",", f, 3, 13));
+                string line = "$GPSMSG=1,X3001234567,20261215103045,121.5125,25.0625,60.5,270,35,9,13,0,0,0,0,20261215103046,0912345678\r\n";
+                List<byte> b = new List<byte>();
+                BE(b, (ulong)line.Length, 2);
+                b.AddRange(Encoding.ASCII.GetBytes(line));
+                f = ParseOne(Frame(2, 2, b), tcp).DataToString().Split(',');
+                Assert.Equal(12, f.Length);
+                Assert.Equal("121.5125,25.0625,60.5,270", string.Join(",", f, 3, 4));
+                Assert.Equal("1,25.5,121.5,60", ParseOne(Text("$AGPS=1,25.5,121.5,60", tcp), tcp).DataToString());
+                Assert.Equal("1,10,3.6", ParseOne(Text("$BATL=1,10,3.6", tcp), tcp).DataToString());
+                Assert.Equal("1,0,25.5,121.5,100,200,5,60,Home,1", ParseOne(Text("$GF=1,0,25.5,121.5,100,200,5,60,Home,1", tcp), tcp).DataToString());
+            }
+            finally
+            {
+                Thread.CurrentThread.CurrentCulture = was;
+            }
         }
 
         [Fact]

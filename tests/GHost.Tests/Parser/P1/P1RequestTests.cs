@@ -39,6 +39,10 @@ namespace GHost.Tests.Parser.P1
             SP1_Command_Hosts hosts = new SP1_Command_Hosts { Index = 1, FQDN = SP1_Command_Hosts.EFQDN.IP, IPAddress = IPAddress.Loopback, Port = 5000 };
 
             Assert.Equal("AT$HOSTS=1,0,127.0.0.1,5000", new TP1_ATRequestMsg_Hosts(hosts, ERequestType.Setting).ToATCommand());
+            // An unset address compares without throwing, and equals only another unset one.
+            SP1_Command_Hosts unset = new SP1_Command_Hosts { Index = 1, Port = 5000 };
+            Assert.True(unset.CompareTo(unset));
+            Assert.False(hosts.CompareTo(unset));
             Assert.Equal("AT$HOSTS?", new TP1_ATRequestMsg_Hosts(ERequestType.Query).ToATCommand());
             Assert.Equal("AT$MODID=3001234567", new TP1_ATRequestMsg_ModemID(new SP1_Command_ModemID { ModemID = 3001234567 }, ERequestType.Setting).ToATCommand());
             Assert.Equal(Encoding.ASCII.GetBytes("AT$GPS1\r\n"), new TP1_ATRequestMsg_FreeCommand("AT$GPS1").Get_RequestMsg(1, EMsgConnectionType.console));

@@ -58,5 +58,14 @@ namespace GHost.Tests.Parser.U1
                 Assert.Equal(fields, msg.DataToString());
             }
         }
+
+        // A host reply with no readable address leaves it unset, and that entry still compares.
+        [Fact]
+        public void HostWithoutAddressCompares()
+        {
+            SU1_Command_Hosts h = Assert.IsType<TU1_ATResponseMsg_Hosts>(Assert.Single(Parse(Encoding.Unicode.GetBytes("$HOSTS=1,1,,8080\r\n"), EMsgConnectionType.console))).DataToStruct()[0];
+            Assert.Null(h.IPAddress);
+            Assert.True(h.CompareTo(h));
+        }
     }
 }
