@@ -529,14 +529,13 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.U1
                 string s1 = System.Text.Encoding.Unicode.GetString(bodyData);
                 List<String> dataattlist = TByteArray.divideSring(s1, ",");
                 const int ExtDataUnicodeStringBegOffset = 15;
-                if (dataattlist.Count > ExtDataUnicodeStringBegOffset + 8)
+                if (dataattlist.Count > ExtDataUnicodeStringBegOffset + 7)
                 {
                     int dataposition = ExtDataUnicodeStringBegOffset;
-                    // The text form carries three sensors, not four. They are read as
-                    // ID,temperature pairs at fields 15..20. The guard still requires the count to
-                    // exceed 23 (15 + 8).
-                    BaseData = new SU1_ExtPositionMsg_TemperatureSensor[3];
-                    for (int i = 0; i < 3; i++)
+                    // The text form carries the same four sensors as ID,temperature pairs at
+                    // fields 15..22, so the count must exceed 22 (15 + 7).
+                    BaseData = new SU1_ExtPositionMsg_TemperatureSensor[4];
+                    for (int i = 0; i < 4; i++)
                     {
                         BaseData[i].SensorID = ulong.Parse(dataattlist[dataposition]);
                         BaseData[i].SensorTemperature = int.Parse(dataattlist[dataposition + 1]);

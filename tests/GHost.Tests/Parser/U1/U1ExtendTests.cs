@@ -21,7 +21,7 @@ namespace GHost.Tests.Parser.U1
         [InlineData(0xb5, "FB0AEC", ",-5,10,-20", "-5,10,-20")]
         [InlineData(0xb8, "012C", ",300", "300")]
         [InlineData(0xc3, "03E800190050", ",1000,25,80", "1000,25,80")]
-        [InlineData(0xde, "000000000000000100190000000000000002001E0000000000000003000A0000000000000004000B", ",1,25,2,30,3,10,0,0,0", "1,25,2,30,3,10,4,11")]
+        [InlineData(0xde, "000000000000000100190000000000000002001E0000000000000003000A0000000000000004000B", ",1,25,2,30,3,10,4,11", "1,25,2,30,3,10,4,11")]
         [InlineData(300, "015A5F1E2B0BB8323C01F4210E10000A50640D0A1E2D012C5208", ",1,90,95,30,43,3000,50,60,500,33,3600,10,80,100,3338,30,45,300,21000", "1,90,95,30,43,3000,50,60,500,33,3600,10,80,100,3338,30,45,300,21000")]
         [InlineData(320, "0201334123", ",2,307,16675", "2,307(P0133),16675(C0123)")]
         [InlineData(301, "505A64780BB8012C0FA0007D0001E24000500000000A", ",80,90,100,120,3000,300,4000,125,123456,80,10", "80,90,100,120,3000,300,4000,125,123456,80,10")]
@@ -35,8 +35,7 @@ namespace GHost.Tests.Parser.U1
             TU1_ExtendPosData con = ((TU1_PositionMsg_GPS)Assert.Single(Parse(Text(msgid, text), EMsgConnectionType.console))).DataToStruct().ExtendPosData;
 
             Assert.Equal(expected, tcp.DataToString());
-            // The text form carries three temperature sensors, the binary form four.
-            Assert.Equal(msgid == 0xde ? "1,25,2,30,3,10" : expected, con.DataToString());
+            Assert.Equal(expected, con.DataToString());
         }
     }
 }
