@@ -112,9 +112,7 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.U1
 			bw.Write((byte)(EIdType.fvdt_ModemID+1));
 			bw.Write(TByteArray.GetBytesSequela(FModemID));
 			bw.Write(TByteArray.GetBytesSequela((UInt16)EMessage_ID.Heartbeat));
-			// Length is written with BitConverter in machine byte order, unlike the fields before
-			// it that use the Sequela helpers.
-			bw.Write(BitConverter.GetBytes(PosDatalen));
+			bw.Write(TByteArray.GetBytesSequela(PosDatalen));
 			//write heartbeat data
 			bw.Write(PosData);
 
