@@ -1673,9 +1673,6 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.U1EPA
         public byte CC;
 
 
-        /// <summary>
-        /// Writes nine values for eight fields, PBS appearing both first and fifth.
-        /// </summary>
         public string DataToString()
         {
             string Data = "";
@@ -1683,7 +1680,6 @@ namespace Cydatro.AVLS.GHost.DeviceMsgParser.U1EPA
             Data = Data + FL + ",";
             Data = Data + ETBP + ",";
             Data = Data + EIM1T + ",";
-            Data = Data + PBS + ",";
             Data = Data + EFR + ",";
             Data = Data + EIFE + ",";
             Data = Data + PS + ",";

@@ -92,6 +92,15 @@ namespace GHost.Tests.Parser.U1EPA
             Assert.StartsWith("3001234567,", msg.DataToString());
         }
 
+        // A J1939 305 report gives its eight fields in order.
+        [Fact]
+        public void J1939_305GivesItsEightFields()
+        {
+            string line = "3001234567,20261215103045,121.5125,25.0625,60.5,270,35,9,305,3,1,1.25,2.5,20261215103046,123456,1,2,3,4,500,600,7,8";
+            TU1EPA_PositionMsg_J1939_305 msg = Assert.IsType<TU1EPA_PositionMsg_J1939_305>(ParseOne(Wire(line, EMsgConnectionType.tcp), EMsgConnectionType.tcp));
+            Assert.Equal("1,2,3,4,500,600,7,8", msg.DataToStruct().ExtendPosData.DataToString());
+        }
+
         [Theory]
         [InlineData(EMsgConnectionType.tcp, "OK:PDSR", TU1EPA_ATResponseMsg_CommandResult.EResult.OK, ECommandType.U1EPA_PDSR)]
         [InlineData(EMsgConnectionType.console, "ERROR:HB", TU1EPA_ATResponseMsg_CommandResult.EResult.Error, ECommandType.U1EPA_HeartBeat)]
