@@ -274,7 +274,7 @@ namespace Cydatro.AVLS.GHost.CommBase
                 m_InitModeCommandList.Clear();
             m_InitModeCommandList.Add("ate0");
             m_InitModeCommandList.Add("AT+CMEE=1");
-            if (m_SMSServiceCenter!=string.Empty)
+            if (!string.IsNullOrEmpty(m_SMSServiceCenter))
                 m_InitModeCommandList.Add("AT+CSCA=");
             string ss=string.Format("AT+CMGF={0}", m_CommunicationMode);
             m_InitModeCommandList.Add(ss);
@@ -396,7 +396,7 @@ namespace Cydatro.AVLS.GHost.CommBase
             if(comPortProp<10)
                 portName = string.Format("COM{0}", comPortProp);
             else
-                portName = string.Format("\\\\\\\\.\\\\COM{0}", comPortProp);
+                portName = string.Format("\\\\.\\COM{0}", comPortProp);
             port.PortName=portName;
             port.BaudRate=m_baudRate;
             port.Parity = Parity.None;
@@ -424,7 +424,7 @@ namespace Cydatro.AVLS.GHost.CommBase
                 // storage.
                 m_InitModeCommandList.Add("ate0");
                 m_InitModeCommandList.Add("AT+CMEE=1");
-                if (m_SMSServiceCenter != string.Empty)
+                if (!string.IsNullOrEmpty(m_SMSServiceCenter))
                     m_InitModeCommandList.Add("AT+CSCA=");
                 string ss = string.Format("AT+CMGF={0}", m_CommunicationMode);
                 m_InitModeCommandList.Add(ss);
@@ -746,6 +746,7 @@ namespace Cydatro.AVLS.GHost.CommBase
                 {
                     // is7bit counts octets, not characters. Every 7 octets unpack to 8 characters,
                     // so 7 octets give 8 characters.
+                    IncomingMsg = new char[MAX_MESSAGE_LENGTH];
                     SeptetsToStr(IncomingMsg, v_MessageData, is7bit);
                     m_MessageLength = is7bit;
                 }
@@ -835,9 +836,9 @@ namespace Cydatro.AVLS.GHost.CommBase
                         }
                         else
                         {
-                            // Once the init list is empty, a zero SIM count leads to
-                            // AT+CNMI=2,2,0,0,0, which asks for incoming messages to be pushed to
-                            // the port.
+                            // Once the init list is empty, AT+CNMI=2,2,0,0,0 asks for incoming
+                            // messages to be pushed to the port, whether or not the SIM holds
+                            // stored messages.
                             if (m_iSIMCount != 0)
                             {
                                 if(m_iSIMCount==0)
@@ -848,6 +849,7 @@ namespace Cydatro.AVLS.GHost.CommBase
                                 }
                                 else
                                 {
+                                    m_SendMsg = "AT+CNMI=2,2,0,0,0";
                                 }
                                 SendCommandMsg(m_SendMsg);
                             }
@@ -966,8 +968,8 @@ namespace Cydatro.AVLS.GHost.CommBase
                                 outmess = (OUTMESSAGE)m_MessageList[0];
                                 m_SendMsg = "AT+CMGS=" + outmess.m_CommandLength;
                                 SendCommandMsg(m_SendMsg);
-                                MessageSendEvent(m_SendID, errorcode);
                             }
+                            MessageSendEvent(m_SendID, errorcode);
                         }
                     }
                     else if (m_RespondMsg.IndexOf("+CMT") == 0)

@@ -10,6 +10,7 @@ of 3GPP TS 27.005/27.007 that SMSCOMM uses, with verbose result codes (CR LF OK 
            PDU mode   AT+CMGS=<octets>, "> ", an SMS-SUBMIT in hex up to Ctrl-Z, checked against
                       the octet count (+CMS ERROR: 304 if they differ).
   Each message sent is printed as a line: SMS to <number> (<coding>): <text>
+  A message to the --refuse number is not sent: +CMS ERROR: 500.
 Echo is on until ATE0, as on a modem fresh from reset. Once AT+CNMI asks for new messages to be
 routed to the terminal (mt=2), each --sms NUMBER TEXT is handed over as +CMT, --wait seconds
 apart: in text mode +CMT: "<number>",,"<time>" and the text on the next line; in PDU mode
@@ -27,6 +28,7 @@ p.add_argument("--smsc", default="+886932400821", help="service centre named in 
 p.add_argument("--operator", default="Chunghwa Telecom")
 p.add_argument("--rssi", type=int, default=20, help="AT+CSQ signal, 0-31 or 99")
 p.add_argument("--wait", type=float, default=0.5, help="seconds before each incoming message")
+p.add_argument("--refuse", help="a number the network refuses messages to")
 a = p.parse_args()
 
 # GSM 03.38 default alphabet and its extension table (reached through escape 0x1B).
@@ -227,6 +229,9 @@ def body_done(data):
         sent = submit_text(data.decode("ascii", "replace").strip(), int(arg))
     if sent is None:
         error(304)
+        return
+    if sent[0] == a.refuse:
+        error(500)
         return
     state["mr"] = (state["mr"] + 1) % 256
     print("SMS to %s (%s): %s" % (sent[0], sent[1], sent[2].encode("unicode_escape").decode("ascii")),

@@ -129,6 +129,43 @@ namespace GHost.Tests.CommBase
             }
         }
 
+        // An SMS server with no service centre sends the modem none, gets each incoming PDU as
+        // its own text (a short one after a longer one) and reports the modem's error for the only
+        // message it sends.
+        [Fact]
+        public void SmsServerReceivesEachTextAndReportsAFailedSend()
+        {
+            string link = Path.Combine(Environment.CurrentDirectory, "COM4");
+            BlockingCollection<string> modemSays = new BlockingCollection<string>();
+            Process modem = U1EPASmsTests.StartModem(link, "--refuse +886900000000 --sms +886912345678 a-longer-message --sms +886912345678 short", modemSays);
+            TCommBaseServer server = new TCommBaseServer_SMS_AVL(new THostSetting_SMS(115200, 4, null, ESMSCommunicationMode.PDU, Handshake.None));
+            BlockingCollection<string> got = new BlockingCollection<string>();
+            BlockingCollection<Exception> errors = new BlockingCollection<Exception>();
+            ((ICommBase_AVL)server).DataReceiveHandler = (msg, conn) => got.Add(Encoding.Unicode.GetString(msg));
+            ((ICommBase_AVL)server).DataErrorHandler = (ex, conn) => errors.Add(ex);
+            try
+            {
+                Assert.True(server.OpenPort());
+                string text;
+                Assert.True(got.TryTake(out text, 10000), "nothing handed up");
+                Assert.Equal("a-longer-message", text);
+                Assert.True(got.TryTake(out text, 5000), "second message not handed up");
+                Assert.Equal("short", text);
+                Assert.DoesNotContain(modemSays, line => line.StartsWith("< AT+CSCA"));
+
+                Assert.False(server.CommandSend(Encoding.ASCII.GetBytes("AT$GETPDS=0"), "+886900000000"));
+                Exception error;
+                Assert.True(errors.TryTake(out error, 1000), "no error reported");
+                Assert.Equal(500, Assert.IsType<SMSException>(error).ErrorCode);
+            }
+            finally
+            {
+                server.ClosePort();
+                modem.Kill();
+                File.Delete(link);
+            }
+        }
+
         // A UDP port in use is refused as a TCP one is.
         [Fact]
         public void UdpServerRefusesAPortInUse()
