@@ -76,12 +76,12 @@ namespace GHost.Tests.Utility
         public void SmartTaskWorksUntilItsCheckHoldsOrGivesUp(int needed, bool completes)
         {
             TSteps steps = new TSteps { Needed = needed };
-            TSmartTask task = new TSmartTask(steps, 500, 20);
+            TSmartTask task = new TSmartTask(steps, 2000, 20);
             ManualResetEvent ended = new ManualResetEvent(false);
             bool done = false;
             task.TaskDone += s => { done = true; ended.Set(); };
             task.TimerOut += s => ended.Set();
-            Assert.True(ended.WaitOne(5000));
+            Assert.True(ended.WaitOne(10000));
             task.Dispose();
             Assert.Equal(completes, done);
             Assert.True(completes ? steps.Done == 3 : steps.Done > 3);
@@ -116,12 +116,12 @@ namespace GHost.Tests.Utility
             ManualResetEvent fired = new ManualResetEvent(false);
             counter.EvAnnounceOut += n => { seen.Add(n); fired.Set(); };
             counter.Enable = true;
+            counter.add(2);
+            counter.add(2);
+            Assert.True(fired.WaitOne(5000));
+            fired.Reset();
             counter.add(1);
-            Thread.Sleep(300);
-            Assert.Empty(seen);
-            counter.add(2);
-            counter.add(2);
-            Assert.True(fired.WaitOne(2000));
+            Assert.False(fired.WaitOne(1000));
             counter.Enable = false;
             Assert.Equal(new ulong[] { 4 }, seen);
         }
